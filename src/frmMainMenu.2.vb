@@ -1,0 +1,3 @@
+Partial Public Class frmMainMenu
+    Inherits System.Windows.Forms.Form
+End Class
