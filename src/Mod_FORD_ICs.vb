@@ -1,5 +1,8 @@
 Module Mod_FORD_ICs
 
+    Public strFordRAMStart As String
+    Public strFordBlkSize As String
+
 
     ''' <summary>
     ''' Sends a command ending in "&lt;" and then one ending in ";" for the selected part number. A

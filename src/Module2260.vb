@@ -46,6 +46,7 @@ Module Module2260
     Public Esc As String
     Public Tab As String
     Public Null As String
+    Public HT As String = vbTab
     Public strInitialNulls50 As String
     Public strArrowToRubout As String
     Public strEnding2Nulls
@@ -698,5 +699,29 @@ Module Module2260
         End If
 
     End Sub
+
+    'Two short beeps that mark the end of a job.
+    Public Sub Beep2()
+        Beep()
+        System.Threading.Thread.Sleep(100)
+        Beep()
+    End Sub
+
+    'Convert response to Backslash Format: control characters shown as \r, \n, \t, \e, \0 or \xNN.
+    Public Function Format_for_TextDisplay(ByVal strText As String) As String
+        Dim sb As New System.Text.StringBuilder
+        For Each c As Char In If(strText, "")
+            Select Case AscW(c)
+                Case 13 : sb.Append("\r")
+                Case 10 : sb.Append("\n")
+                Case 9 : sb.Append("\t")
+                Case 27 : sb.Append("\e")
+                Case 0 : sb.Append("\0")
+                Case Is < 32 : sb.Append("\x" & Hex(AscW(c)).PadLeft(2, "0"c))
+                Case Else : sb.Append(c)
+            End Select
+        Next
+        Return sb.ToString
+    End Function
 
 End Module

@@ -21,6 +21,7 @@ Private Sub btnLoadFile_Click(ByVal sender As System.Object, ByVal e As System.E
         Dim h As Integer
         Dim strSetSize As String
         Dim tspTimeDifference As TimeSpan
+        Dim dtmTimeStart, dtmTimeEnd As DateTime
 
         btn = CType(sender, System.Windows.Forms.Button)
         Dim X As Integer

@@ -31,6 +31,7 @@ Partial Public Class frmMainMenu
         Dim intLoop As Integer
         Dim sw As Stopwatch
         Dim strPins() As String
+        Dim CommPort As String
 
         CommPort = lbxCOMMPort.SelectedItem
         If CommPort = "" Then

@@ -20,7 +20,8 @@ Partial Public Class frmMainMenu
     ''' <summary>
     ''' These String fields start as Nothing, not as empty strings, until something assigns them.
     ''' </summary>
-    Private strRead, strRead1, strCmd, UserResponse As String
+    Friend strRead As String
+    Private strRead1, strCmd, UserResponse As String
     Private RAMTest As Boolean 'form OData follows this   'Mod3
     Private bFam_Pin_Current As Boolean
     ''' <summary>

@@ -2,7 +2,7 @@ Imports System.IO
 
 Public Class frmUniFamICDetails
 
-    Private sortColumn As [Integer] = -1
+    Private sortColumn As Integer = -1
 
     Private Sub frmUniFamICDetails_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim strSrcFile As String
@@ -260,7 +260,7 @@ Public Class frmUniFamICDetails
     Private Sub DataGridView2_CellDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView2.CellDoubleClick
         ' The row comes from the current selection, not from e.RowIndex. Columns 1, 2 and 5 are
         ' MFG, Part Number and Footnotes.
-        Dim ix As Integer = CType(DataGridView2.SelectedCells(0).RowIndex.ToString(), [Integer])
+        Dim ix As Integer = CType(DataGridView2.SelectedCells(0).RowIndex.ToString(), Integer)
         Dim strMfgName As String = DataGridView2.Rows(ix).Cells(1).Value.ToString
         Dim strDevNum As String = DataGridView2.Rows(ix).Cells(2).Value.ToString
         Dim strDevNote As String = DataGridView2.Rows(ix).Cells(5).Value.ToString
@@ -282,7 +282,7 @@ Public Class frmUniFamICDetails
     Private Sub DataGridView1_CellDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellDoubleClick
         ' Same flow as DataGridView2_CellDoubleClick, reading the complete list instead of the
         ' matches.
-        Dim ix As Integer = CType(DataGridView1.SelectedCells(0).RowIndex.ToString(), [Integer])
+        Dim ix As Integer = CType(DataGridView1.SelectedCells(0).RowIndex.ToString(), Integer)
         Dim strDevNote As String = DataGridView1.Rows(ix).Cells(5).Value.ToString
         Dim strMfgName As String = DataGridView1.Rows(ix).Cells(1).Value.ToString
         Dim strDevNum As String = DataGridView1.Rows(ix).Cells(2).Value.ToString

@@ -60,7 +60,7 @@ Public Class frmXlateFormat
 
                 ' Hex drops leading zeros, so the value is padded back to 8 digits, e.g. 1A2B
                 ' becomes "00001A2B" and then "0x00001A2B".
-                txtCRC32.Text = Right(Hex(CRC32a.ComputeChecksum(srcdata16)), 8) 'up to 8 hex characters
+                txtCRC32.Text = Microsoft.VisualBasic.Right(Hex(CRC32a.ComputeChecksum(srcdata16)), 8) 'up to 8 hex characters
                 If Len(txtCRC32.Text) < 8 Then
                     txtCRC32.Text = txtCRC32.Text.PadLeft(8, CChar("0"))
                 End If

@@ -1,0 +1,3 @@
+Public Class frm4A
+    Inherits System.Windows.Forms.Form
+End Class

@@ -1,0 +1,2 @@
+Public Class frmCRC32
+End Class

@@ -1,0 +1,2 @@
+Public Class frmDeviceNotes
+End Class

@@ -1,0 +1,2 @@
+Public Class frmDevice_ID_Search
+End Class

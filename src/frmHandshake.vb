@@ -1,0 +1,2 @@
+Public Class frmHandshake
+End Class
