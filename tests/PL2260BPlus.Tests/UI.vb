@@ -1,0 +1,112 @@
+Imports System.Collections.Generic
+Imports System.Threading
+
+' Test harness: runs a job on its own UI thread (the program's default form instances belong to
+' the thread that makes them), answers the dialogs the job opens and records what they said.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+Public Module UI
+
+    Public ReadOnly Seen As New List(Of String)
+    Private ReadOnly Answers As New Queue(Of Object)
+    Private CurrentForm As Form
+    Public Dir As String
+
+    ' Each answer, in order, closes the next dialog: "OK", "Yes", "No", "Cancel" click that button;
+    ' a path fills a file dialog; "=text" types text into an InputBox; an Action(Of Form) does
+    ' what it says. A dialog with no answer left is closed with Cancel or OK.
+    Public Sub Answer(ParamArray items() As Object)
+        For Each i In items : Answers.Enqueue(i) : Next
+    End Sub
+
+    ' Runs body on a new thread in a fresh copy of the data folder; fails on a hang or an error.
+    Public Sub Run(body As Action, Optional seconds As Integer = 120)
+        Seen.Clear() : Answers.Clear()
+        Dir = Path.Combine(Path.GetTempPath(), "pl2260t-" & Guid.NewGuid().ToString("N").Substring(0, 8))
+        Directory.CreateDirectory(Dir)
+        Dim src = Path.GetDirectoryName(GetType(PL2260B_Plus.Crc32a).Assembly.Location)
+        For Each f In Directory.GetFiles(src)
+            If ".csv.txt.str".Contains(Path.GetExtension(f).ToLower()) Then File.Copy(f, Path.Combine(Dir, Path.GetFileName(f)))
+        Next
+        Environment.CurrentDirectory = Dir
+        Dim err As Exception = Nothing
+        Dim t As New Thread(Sub()
+                                Dim tm As New Windows.Forms.Timer With {.Interval = 150}
+                                AddHandler tm.Tick, AddressOf Tick
+                                tm.Start()
+                                Try
+                                    body()
+                                Catch ex As Exception
+                                    err = ex
+                                Finally
+                                    tm.Stop()
+                                    For Each f In Application.OpenForms.Cast(Of Form).ToList() : f.Dispose() : Next
+                                End Try
+                            End Sub)
+        t.SetApartmentState(ApartmentState.STA)
+        t.Start()
+        If Not t.Join(seconds * 1000) Then Throw New TimeoutException("job hung; dialogs: " & String.Join(" | ", Seen))
+        If err IsNot Nothing Then Throw New Exception(err.Message & " | dialogs: " & String.Join(" | ", Seen), err)
+    End Sub
+
+    Private Sub Tick(sender As Object, e As EventArgs)
+        Dim dlg = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
+        If dlg Is Nothing OrElse dlg Is CurrentForm Then Return
+        CurrentForm = dlg
+        Dim a As Object = If(Answers.Count > 0, Answers.Dequeue(), Nothing)
+        Seen.Add(Describe(dlg))
+        Try
+            If TypeOf a Is Action(Of Form) Then
+                DirectCast(a, Action(Of Form))(dlg)
+            ElseIf a IsNot Nothing AndAlso (CStr(a).Contains("/") OrElse CStr(a).StartsWith("=")) Then
+                Dim box = AllControls(dlg).FirstOrDefault(Function(c) TypeOf c Is TextBox OrElse
+                    (TypeOf c Is ComboBox AndAlso DirectCast(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown))
+                box.Text = CStr(a).TrimStart("="c)
+                PressButton(dlg, "OK", "Open", "Save")
+            Else
+                PressButton(dlg, If(a Is Nothing, "Cancel", CStr(a)), "OK", "Cancel")
+            End If
+        Finally
+            CurrentForm = Nothing
+        End Try
+    End Sub
+
+    Private Sub PressButton(dlg As Form, ParamArray names() As String)
+        For Each n In names
+            Dim b = AllControls(dlg).OfType(Of Button)().FirstOrDefault(Function(x) x.Text.Replace("&", "") = n)
+            If b IsNot Nothing Then Fire(b, "OnClick") : Return
+        Next
+        dlg.Close()
+    End Sub
+
+    Private Function Describe(dlg As Form) As String
+        Dim fld = dlg.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim body = If(fld IsNot Nothing, CStr(fld.GetValue(dlg)), String.Join(" ", AllControls(dlg).OfType(Of Label)().Select(Function(l) l.Text)))
+        Return dlg.Text & ": " & body
+    End Function
+
+    Public Function AllControls(root As Control) As IEnumerable(Of Control)
+        Dim list As New List(Of Control)
+        For Each c As Control In root.Controls
+            list.Add(c) : list.AddRange(AllControls(c))
+        Next
+        Return list
+    End Function
+
+    ' Raises a control's own event (OnClick, OnDoubleClick, ...) so its handler runs as the user's
+    ' action would.
+    Public Sub Fire(c As Control, method As String, Optional args As EventArgs = Nothing)
+        c.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance,
+                              Nothing, {If(args, EventArgs.Empty).GetType()}, Nothing).Invoke(c, {If(args, EventArgs.Empty)})
+    End Sub
+
+    Public Function Said(part As String) As Boolean
+        Return Seen.Any(Function(s) s.Contains(part))
+    End Function
+
+    ' The program's main form, shown (its Load reads Settings.txt from the data folder).
+    Public Function Main() As PL2260B_Plus.frmMainMenu
+        Dim f = PL2260B_Plus.My.MyProject.Forms.frmMainMenu
+        If Not f.Visible Then f.Show() : Application.DoEvents()
+        Return f
+    End Function
+End Module
