@@ -42,8 +42,8 @@ Partial Public Class frmMainMenu
         Dim CRC32FileName As String = "crc32Mame-1st-Half.txt"      'Default search file.
 
         ' Checksum input is normalised here. Spaces are removed, lengths 4 and 10 are kept as
-        ' typed, length 8 gets the 0x prefix, and shorter values are zero-padded to 8 digits
-        ' first, e.g. "2a3" becomes "0x000002A3".
+        ' typed, length 8 gets the 0X prefix, and shorter values are zero-padded to 8 digits
+        ' first, e.g. "2a3" becomes "0X000002A3".
         If chkTitle.Checked = False Then
             SearchString = Replace(SearchString, " ", "")
             'Test for proper checksum length.
@@ -51,10 +51,10 @@ Partial Public Class frmMainMenu
             ElseIf Len(SearchString) = 10 Then
                 'don't change anything, but proceed.
             ElseIf Len(SearchString) = 8 Then
-                SearchString = "0x" & SearchString
+                SearchString = "0X" & SearchString
             ElseIf Len(SearchString) < 8 Then 'pad with leading zeroes.
 
-                SearchString = "0x" & StrDup(number:=8 - Len(SearchString), Character:="0") & SearchString
+                SearchString = "0X" & StrDup(number:=8 - Len(SearchString), Character:="0") & SearchString
             End If
             ' The reference list is split across two files at this checksum; a value at or above
             ' it is looked up in the second file. Title searches always start with the first file

@@ -23,7 +23,7 @@ Public Module UI
         Seen.Clear() : Answers.Clear()
         Dir = Path.Combine(Path.GetTempPath(), "pl2260t-" & Guid.NewGuid().ToString("N").Substring(0, 8))
         Directory.CreateDirectory(Dir)
-        Dim src = Path.GetDirectoryName(GetType(PL2260B_Plus.Crc32a).Assembly.Location)
+        Dim src = AppDomain.CurrentDomain.BaseDirectory ' the test folder; the assembly itself may run from a shadow copy
         For Each f In Directory.GetFiles(src)
             If ".csv.txt.str".Contains(Path.GetExtension(f).ToLower()) Then File.Copy(f, Path.Combine(Dir, Path.GetFileName(f)))
         Next
@@ -51,12 +51,18 @@ Public Module UI
     Private Sub Tick(sender As Object, e As EventArgs)
         Dim dlg = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
         If dlg Is Nothing OrElse dlg Is CurrentForm Then Return
+        Dim outer = CurrentForm ' a dialog opened from inside an answer hands back to the one it came from
         CurrentForm = dlg
         Dim a As Object = If(Answers.Count > 0, Answers.Dequeue(), Nothing)
         Seen.Add(Describe(dlg))
         Try
             If TypeOf a Is Action(Of Form) Then
-                DirectCast(a, Action(Of Form))(dlg)
+                ' Mono fires no timer inside its own Tick, so the dialogs the action opens get one of their own.
+                Using inner As New Windows.Forms.Timer With {.Interval = 150}
+                    AddHandler inner.Tick, AddressOf Tick
+                    inner.Start()
+                    DirectCast(a, Action(Of Form))(dlg)
+                End Using
             ElseIf a IsNot Nothing AndAlso (CStr(a).Contains("/") OrElse CStr(a).StartsWith("=")) Then
                 Dim box = AllControls(dlg).FirstOrDefault(Function(c) TypeOf c Is TextBox OrElse
                     (TypeOf c Is ComboBox AndAlso DirectCast(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown))
@@ -66,7 +72,7 @@ Public Module UI
                 PressButton(dlg, If(a Is Nothing, "Cancel", CStr(a)), "OK", "Cancel")
             End If
         Finally
-            CurrentForm = Nothing
+            CurrentForm = outer
         End Try
     End Sub
 
