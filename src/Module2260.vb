@@ -9,8 +9,8 @@ Module Module2260
     Public DeviceChanged As Boolean
     Public FormatChanged As Boolean
     Public strBusyColor As Color
-    Public strSerPortTimeout As String
-    Public strSerPortTimeoutShort As String
+    Public strSerPortTimeout As String = "45000"
+    Public strSerPortTimeoutShort As String = "2500"
     Public comport As String
     '            These values are used by the MsgBox statement
     Public CriticalOKOnly As Integer = 0
@@ -41,11 +41,11 @@ Module Module2260
     Public strCmdStatus As String
     Public strCRC32PathFile As String
 
-    Public Lf As String
-    Public Cr As String
-    Public Esc As String
-    Public Tab As String
-    Public Null As String
+    Public Lf As String = "lf"
+    Public Cr As String = "cr"
+    Public Esc As String = "es"
+    Public Tab As String = "tb"
+    Public Null As String = "nl"
     Public HT As String = vbTab
     Public strInitialNulls50 As String
     Public strArrowToRubout As String

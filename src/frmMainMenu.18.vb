@@ -84,7 +84,7 @@ Partial Public Class frmMainMenu
                 lblAdapter.Text = "Rail"
                 lblPgmVer.Text = "Min Pgmr Ver"
                 rbtBaud38400.Enabled = True
-            Case "Stage3000"
+            Case "Stag3000"
                 lblICPkg.Text = "Type"
                 btnIllegalBitTest.Enabled = False
                 txtIO_Offset.Text = "0"

@@ -51,8 +51,8 @@ Public Class frmSerMon
         Dim strLine As String
         Dim strDates As String
         Dim X1 As Integer
-        strTempReceiveRep = rtbReceive.Text
-        strTempSend = rtbSend.Text
+        strTempReceiveRep = Replace(rtbReceive.Text, vbCr, "")
+        strTempSend = Replace(rtbSend.Text, vbCr, "")
         X = 0
         astrSendLine = strTempSend.Split(New Char() {Convert.ToChar(10)})
         For Each strLine In astrSendLine
@@ -79,9 +79,9 @@ Public Class frmSerMon
         End If
         ' Tabs split each row into two spreadsheet columns. The header also keeps the text from
         ' ever being empty, which SetText rejects.
-        strDates = Now & CR & LF & "To Pgmr" & HT & "From Pgmr"
+        strDates = Now & vbCrLf & "To Pgmr" & HT & "From Pgmr"
         For X = 0 To X1
-            strDates = strDates & CR & LF & astrTempSendRep(X) & HT & astrTempReceiveRep(X)
+            strDates = strDates & vbCrLf & astrTempSendRep(X) & HT & astrTempReceiveRep(X)
         Next
         My.Computer.Clipboard.SetText(strDates)
     End Sub

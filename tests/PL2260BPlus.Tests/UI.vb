@@ -28,6 +28,7 @@ Public Module UI
             If ".csv.txt.str".Contains(Path.GetExtension(f).ToLower()) Then File.Copy(f, Path.Combine(Dir, Path.GetFileName(f)))
         Next
         Environment.CurrentDirectory = Dir
+        PL2260B_Plus.Module2260.comport = "" ' each start of the program begins with no port in use
         Dim err As Exception = Nothing
         Dim t As New Thread(Sub()
                                 Dim tm As New Windows.Forms.Timer With {.Interval = 150}
@@ -43,6 +44,7 @@ Public Module UI
                                 End Try
                             End Sub)
         t.SetApartmentState(ApartmentState.STA)
+        t.IsBackground = True ' a hung job must not keep the test process alive
         t.Start()
         If Not t.Join(seconds * 1000) Then Throw New TimeoutException("job hung; dialogs: " & String.Join(" | ", Seen))
         If err IsNot Nothing Then Throw New Exception(err.Message & " | dialogs: " & String.Join(" | ", Seen), err)

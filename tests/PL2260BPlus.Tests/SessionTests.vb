@@ -1,0 +1,205 @@
+Imports PL2260B_Plus
+
+' Section A of the jobs: session and connection, through the main window's own handlers.
+Public Class SessionTests
+
+    ' The programmer stand-in on its virtual serial line (stubs/line.sh), started once for these
+    ' tests; the test process needs LD_PRELOAD of stubs/bin/ptymodem.so to open it.
+    Private Shared Port As String
+    Private Shared Function Line() As String
+        If Port Is Nothing Then
+            Dim sh = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/line.sh"))
+            Dim p = Diagnostics.Process.Start("bash", sh & " start 96")
+            p.WaitForExit()
+            Assert.Equal(0, p.ExitCode)
+            Port = "/dev/ttyUSB96"
+        End If
+        Return Port
+    End Function
+
+    ' Establish/Test Connection on the stand-in's port as model 212 (no CL1 logic module).
+    Private Shared Function Connect() As frmMainMenu
+        Dim p = Line(), f = UI.Main()
+        f.lbxCOMMPort.SelectedItem = p
+        UI.Answer("No")
+        UI.Fire(f.btnTestCOMMPort, "OnClick")
+        Assert.True(UI.Said("Programmer connection successful!"), String.Join(" | ", UI.Seen))
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub A1_SelectProgrammer_FillsModelAndConfiguresForIt()
+        UI.Run(Sub()
+                   Dim f = UI.Main()
+                   UI.Answer(New Action(Of Form)(Sub(d)
+                                                     Dim m = DirectCast(d, frmModel)
+                                                     m.lstModels.SelectedItem = "Stag3000"
+                                                     UI.Fire(m.btnOK, "OnClick")
+                                                 End Sub))
+                   UI.Fire(f.btnSelectProg, "OnClick")
+                   Assert.Equal("Stag3000", f.txtProgrammer.Text)
+                   Assert.Equal("Type", f.lblICPkg.Text)
+                   Assert.Equal("0", f.txtIO_Offset.Text)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub A2_ListPorts_ShowsTheStandInsPort()
+        UI.Run(Sub()
+                   Dim p = Line(), f = UI.Main()
+                   Assert.Contains(p, f.lbxCOMMPort.Items.Cast(Of String))
+                   f.lbxCOMMPort.Items.Clear()
+                   UI.Fire(f.btnLstPorts, "OnClick")
+                   Assert.Contains(p, f.lbxCOMMPort.Items.Cast(Of String))
+               End Sub)
+    End Sub
+
+    ' Connected: a baud change is cancelled back; a port deselection is accepted and drops the
+    ' connection, disabling the operation buttons.
+    <Fact>
+    Public Sub A3_PortOrBaudChangeWhileConnected_AsksAndUndoesOrDisconnects()
+        UI.Run(Sub()
+                   Dim f = Connect()
+                   UI.Answer("Cancel")
+                   UI.Fire(f.rbtBaud19200, "OnClick")
+                   Assert.True(UI.Said("Selected Baud Rate has changed."))
+                   Assert.True(f.rbtBaud9600.Checked)
+                   Assert.True(f.btnChkSum.Enabled)
+                   UI.Answer("OK")
+                   f.lbxCOMMPort.SelectedIndex = -1
+                   Assert.True(UI.Said("Selected Serial Port has changed or has been deselected."))
+                   Assert.False(f.btnChkSum.Enabled)
+                   Assert.Equal("", PL2260B_Plus.Module2260.comport)
+               End Sub)
+    End Sub
+
+    ' Saved port, Fam/Pin code and Auto Poll: the start polls the programmer, then connects and
+    ' fills version, RAM size, block size and word size from it.
+    <Fact>
+    Public Sub A4_AutoPollAtStart_ConnectsWithFamPin()
+        UI.Run(Sub()
+                   Dim s = File.ReadAllLines("Settings.txt")
+                   s(4) = "0079/0033~4 Fam/Pin code" : s(38) = Line() & "~38Selected Comm Port" : s(43) = "True~43 Auto Polling at Launch"
+                   File.WriteAllLines("Settings.txt", s)
+                   Dim f = UI.Main()
+                   Assert.True(UI.Said("Programmer connection successful!"), String.Join(" | ", UI.Seen))
+                   Assert.Equal("5.3", f.txtVersion.Text)
+                   Assert.Equal("128kB / 20000Hex", f.txtRAMSize.Text)
+                   Assert.Equal("2000", f.txtBlockSize.Text)
+                   Assert.Equal("8 / Low", f.txtWordSize.Text)
+               End Sub)
+    End Sub
+
+    ' The choice made on the handshake screen is saved on its Settings.txt line and set on the
+    ' port by the next connection.
+    <Fact>
+    Public Sub A5_Handshake_ReachesSettingsAndThePort()
+        UI.Run(Sub()
+                   Line()
+                   Dim f = UI.Main()
+                   UI.Answer(New Action(Of Form)(Sub(d)
+                                                     Dim h = DirectCast(d, frmHandshake)
+                                                     h.rbRtsCtsDtr.Checked = True
+                                                     UI.Fire(h.btnOK, "OnClick")
+                                                 End Sub))
+                   UI.Fire(f.btnHandshake, "OnClick")
+                   UI.Fire(f.btnSaveSettings, "OnClick")
+                   Assert.Equal("True~33 rbRtsCtsDtr Checked", File.ReadAllLines("Settings.txt")(33))
+                   f = Connect()
+                   Assert.Equal(IO.Ports.Handshake.RequestToSend, f.SerialPort1.Handshake)
+                   Assert.True(f.SerialPort1.DtrEnable)
+               End Sub)
+    End Sub
+
+    ' The monitor logs a connection with its control-character markers; Save puts one row a line
+    ' (sent, tab, received) on the clipboard; Clr Msgs empties it.
+    <Fact>
+    Public Sub A6_SerialMonitor_MarkersSaveAndClear()
+        UI.Run(Sub()
+                   Line()
+                   UI.Fire(UI.Main().btnViewCOMM, "OnClick")
+                   Connect()
+                   Dim m = PL2260B_Plus.My.MyProject.Forms.frmSerMon
+                   Assert.Contains("es" & vbCrLf & "Ucr", m.rtbSend.Text)
+                   UI.Fire(m.btnSave, "OnClick")
+                   Dim rows = Clipboard.GetText().Split({vbCrLf}, StringSplitOptions.None)
+                   Assert.Equal("To Pgmr" & vbTab & "From Pgmr", rows(1))
+                   Assert.Contains("Gcr" & vbTab & "5.3>crlf", rows)
+                   UI.Fire(m.btnClearMsgs, "OnClick")
+                   Assert.Equal("", m.rtbSend.Text & m.rtbReceive.Text)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub A7_ClosingAsksToSave_CancelKeepsOpen_YesSavesAndNextStartRestores()
+        UI.Run(Sub()
+                   Dim f = UI.Main()
+                   f.txtPartNumber.Text = "27C256"
+                   UI.Answer("Cancel")
+                   f.Close()
+                   Assert.False(f.IsDisposed)
+                   UI.Answer("Yes")
+                   f.Close()
+                   Assert.True(f.IsDisposed)
+                   Assert.Equal("27C256~2 IC Part Number", File.ReadAllLines("Settings.txt")(2))
+                   Assert.Equal("27C256", UI.Main().txtPartNumber.Text)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub A8_ShowMoreAndExtras_OpenPanelsAndResize()
+        UI.Run(Sub()
+                   Dim f = UI.Main()
+                   Dim w = f.Width, h = f.Height
+                   UI.Fire(f.btnShowExtras, "OnClick")
+                   UI.Fire(f.btnShowMore, "OnClick")
+                   Assert.True(f.grpExtras.Visible AndAlso f.grpMore.Visible)
+                   Assert.True(f.Width > w AndAlso f.Height > h)
+                   UI.Fire(f.btnShowExtras, "OnClick")
+                   Assert.False(f.grpExtras.Visible)
+                   Assert.True(f.grpMore.Visible)
+                   Assert.Equal(w, f.Width)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub A9_EnableButtons_ForcesOperationButtonsOnAndOff()
+        UI.Run(Sub()
+                   Dim f = UI.Main()
+                   Assert.False(f.btnLoadDevice.Enabled)
+                   UI.Fire(f.chkEnable, "OnClick")
+                   Assert.True(f.btnLoadDevice.Enabled AndAlso f.btnVerDev.Enabled)
+                   UI.Fire(f.chkEnable, "OnClick")
+                   Assert.False(f.btnLoadDevice.Enabled)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub A10_RS232HintsAndAbout_Show()
+        UI.Run(Sub()
+                   Dim f = UI.Main()
+                   UI.Fire(f.btnRS232Hints, "OnClick")
+                   Assert.True(PL2260B_Plus.My.MyProject.Forms.frmInterface_Hints.Visible)
+                   Assert.Contains("RS-232", PL2260B_Plus.My.MyProject.Forms.frmInterface_Hints.rtfIntfHints.Text)
+                   UI.Answer("No")
+                   UI.Fire(f.btnAbout, "OnClick")
+                   Assert.True(UI.Said("About PROMLink 2260: Application "))
+               End Sub)
+    End Sub
+
+    ' A raw command the programmer does not know: sent and answered in the monitor, then the
+    ' program's own message.
+    <Fact>
+    Public Sub C13_SendCommand_UnknownGetsNotRecognized()
+        UI.Run(Sub()
+                   Dim f = Connect()
+                   UI.Answer("=zz", "OK")
+                   UI.Fire(f.btnSendCmd, "OnClick")
+                   Assert.True(UI.Said("Command not recognized or unsupported:"), String.Join(" | ", UI.Seen))
+                   Dim m = PL2260B_Plus.My.MyProject.Forms.frmSerMon
+                   Assert.StartsWith("ZZcr", m.rtbSend.Text)
+                   Assert.StartsWith("?crlf", m.rtbReceive.Text)
+               End Sub)
+    End Sub
+
+End Class
