@@ -28,7 +28,7 @@ build() {
     gcc -shared -fPIC -O2 -o "$so" "$here/ptymodem.c" -ldl
   fi
   if [ ! -f "$exe" ] || [ "$here/Programmer/Programmer.vb" -nt "$exe" ]; then
-    flock /tmp/pl2260-stubs-build.lock dotnet build "$here/Programmer" -nologo -v q >&2
+    flock /tmp/pl2260-stubs-build.lock dotnet build "$here/Programmer" -nologo -v q -clp:NoSummary >&2
   fi
 }
 

@@ -4,9 +4,10 @@
 ' worked out from its own state: a 128 KB RAM buffer, the memory parameters, the I/O format, the chip
 ' in the socket (with its contents) and the last error code.
 ' Usage: LD_PRELOAD=ptymodem.so mono Programmer.exe <pty>   (Mono's SerialPort needs ptymodem.so on a pty)
-' Error codes it reports (a line F, then "nn>" for the X that follows): 20 device not blank,
-' 21 illegal bit, 23 verify failed, 24 no device selected, 26 block past the end of the device,
-' 27 address past the end of RAM, 41 transfer checksum wrong, 42 transfer not understood.
+' Error codes it reports (a line F, then "nn>" for the X that follows), as in PLERROR.STR: 20 device
+' not blank, 23 no device (none selected), 24 verify failed, 25 illegal bit, 27 address past the end
+' of RAM, 28 block past the end of the device, 41 device not in its table, 84 transfer checksum or
+' record wrong.
 Imports System.IO.Ports
 Imports System.Text
 
@@ -84,7 +85,7 @@ Module Programmer
                 Inp.Add(b)
                 If InputDone(b) Then EndInput()
             ElseIf b = 27 Then
-                Line.Clear() : Pending = Nothing : Ok()
+                Log("< {esc}") : Line.Clear() : Pending = Nothing : Ok()
             ElseIf b = 13 Then
                 Dim l = Line.ToString()
                 Line.Clear()
@@ -162,7 +163,7 @@ Module Programmer
             Case "0A" : Reply(UniType)
             Case "01" : Reply(String.Format(SysConfig, RamSize \ &H10000))
             Case "33"
-                If Enumerable.Range(0, Table.GetLength(0)).Any(Function(i) Table(i, 0).ToUpperInvariant() = p) Then Company = p : Ok() Else Unknown()
+                If Enumerable.Range(0, Table.GetLength(0)).Any(Function(i) Table(i, 0).ToUpperInvariant() = p) Then Company = p : Ok() Else Fail("41")
             Case "34"
                 Choose(Enumerable.Range(0, Table.GetLength(0)).Where(Function(i) Table(i, 0).ToUpperInvariant() = Company AndAlso
                                                                      Table(i, 1).ToUpperInvariant() = p).DefaultIfEmpty(-1).First(), True)
@@ -248,7 +249,7 @@ Module Programmer
     ' Selects a device. The chip in the socket keeps its contents while the same device is selected
     ' again; another device means another chip, fresh and blank.
     Sub Choose(i As Integer, uni As Boolean)
-        If i < 0 Then Unknown() : Return
+        If i < 0 Then Fail("41") : Return
         If i <> Dev OrElse Chip Is Nothing Then
             Dev = i
             Chip = Enumerable.Repeat(Blank(), DevBytes()).ToArray()
@@ -259,21 +260,21 @@ Module Programmer
 
     ' R: last address / word size (pins for a UniFamily logic device) / 1 when the programmed state is Low.
     Sub Params()
-        If Not Selected Then Fail("24") : Return
+        If Not Selected Then Fail("23") : Return
         Reply(Table(Dev, 3) & "/" & If(ViaUni And IsLogic(), Table(Dev, 7), Table(Dev, 4)) & "/" & Table(Dev, 5))
     End Sub
 
     Sub DevId()
-        If Not Selected Then Fail("24") : Return
+        If Not Selected Then Fail("23") : Return
         Reply(If(Table(Dev, 6) = "", "0000", Table(Dev, 6)))
     End Sub
 
     ' The RAM bytes (fuses, one a byte, for a logic device) and the device bytes a device job covers.
     Function Span(ByRef n As Integer, ByRef d As Integer) As Boolean
-        If Not Selected Then Fail("24") : Return False
+        If Not Selected Then Fail("23") : Return False
         If IsLogic() Then n = DevBytes() : d = 0 Else n = Block : d = DevStart * WordBytes()
         If RamStart + n > RamSize Then Fail("27") : Return False
-        If d + n > DevBytes() Then Fail("26") : Return False
+        If d + n > DevBytes() Then Fail("28") : Return False
         Return True
     End Function
 
@@ -287,9 +288,9 @@ Module Programmer
             Select Case op
                 Case "L" : Ram(RamStart + i) = c
                 Case "B" : If c <> Blank() Then Fail("20") : Return
-                Case "V" : If c <> r Then Fail("23") : Return
+                Case "V" : If c <> r Then Fail("24") : Return
                 Case Else ' a bit already programmed that RAM wants unprogrammed cannot be undone
-                    If Not erasable AndAlso If(low, (r And Not c) <> 0, (c And Not r) <> 0) Then Fail("21") : Return
+                    If Not erasable AndAlso If(low, (r And Not c) <> 0, (c And Not r) <> 0) Then Fail("25") : Return
             End Select
         Next
         If op = "P" Then Array.Copy(Ram, RamStart, Chip, d, n)
@@ -339,7 +340,7 @@ Module Programmer
     ' -------- transfers --------
     Sub Output(jed As Boolean)
         If jed OrElse (Selected AndAlso IsLogic()) Then
-            If Not Selected Then Fail("24", False) : Return
+            If Not Selected Then Fail("23", False) : Return
             If RamStart + DevBytes() > RamSize Then Fail("27", False) : Return
             Send(Jedec() & New String(ChrW(0), 50) & ">" & vbCrLf)
             Return
@@ -413,7 +414,7 @@ Module Programmer
 
     ' EA]: the fuse map in RAM as text, 32 fuses a row, 0/1 or X (intact) / - (blown) as C4] chose.
     Sub FuseMap()
-        If Not Selected Then Fail("24", False) : Return
+        If Not Selected Then Fail("23", False) : Return
         If Not IsLogic() Then Unknown() : Return
         Dim n = DevBytes(), sb As New StringBuilder()
         If RamStart + n > RamSize Then Fail("27", False) : Return
@@ -490,10 +491,10 @@ Module Programmer
                 Case "raw"
                     If RamStart + Inp.Count > RamSize Then Fail("27") : Exit Select
                     Inp.CopyTo(Ram, RamStart) : Ok()
-                Case Else : Fail("42")
+                Case Else : Fail("84")
             End Select
         Catch ex As Exception When TypeOf ex Is FormatException OrElse TypeOf ex Is ArgumentException OrElse TypeOf ex Is OverflowException
-            Fail("42")
+            Fail("84")
         End Try
         Log("transfer of " & Inp.Count & " bytes")
         Inp.Clear()
@@ -501,20 +502,20 @@ Module Programmer
 
     Sub StoreFrame()
         Dim total = FrameLen()
-        If total <= 0 OrElse Inp.Count < total OrElse Inp(If(Inp(2) = &H3E, 14, 10)) <> 255 Then Fail("42") : Return
+        If total <= 0 OrElse Inp.Count < total OrElse Inp(If(Inp(2) = &H3E, 14, 10)) <> 255 Then Fail("84") : Return
         Dim n = total - If(Inp(2) = &H3E, 19, 15), data = Inp.GetRange(total - 4 - n, n)
-        If (data.Sum(Function(x) CInt(x)) And &HFFFF) <> Inp(total - 2) * 256 + Inp(total - 1) Then Fail("41") : Return
+        If (data.Sum(Function(x) CInt(x)) And &HFFFF) <> Inp(total - 2) * 256 + Inp(total - 1) Then Fail("84") : Return
         If RamStart + n > RamSize Then Fail("27") : Return
         data.CopyTo(Ram, RamStart)
         Ok()
     End Sub
 
     Sub StoreJedec()
-        If Not Selected OrElse Not IsLogic() Then Fail("24") : Return
+        If Not Selected OrElse Not IsLogic() Then Fail("23") : Return
         Dim t = L1.GetString(Inp.ToArray()), s = t.IndexOf(ChrW(2)), e = If(s < 0, -1, t.IndexOf(ChrW(3), s))
-        If e < 0 Then Fail("42") : Return
+        If e < 0 Then Fail("84") : Return
         Dim given = If(t.Length >= e + 5, t.Substring(e + 1, 4).ToUpperInvariant(), "0000")
-        If given <> "0000" AndAlso given <> (t.Substring(s, e - s + 1).Sum(Function(ch) AscW(ch)) And &HFFFF).ToString("X4") Then Fail("41") : Return
+        If given <> "0000" AndAlso given <> (t.Substring(s, e - s + 1).Sum(Function(ch) AscW(ch)) And &HFFFF).ToString("X4") Then Fail("84") : Return
         Dim n = DevBytes(), f(n - 1) As Byte, fc = -1
         For Each fld In t.Substring(s + 1, e - s - 1).Split("*"c).Skip(1) ' the first field is the header
             Dim x = fld.Trim()
@@ -529,18 +530,18 @@ Module Programmer
                     End While
                     Dim a = CInt(x.Substring(1, k - 1))
                     For Each ch In x.Substring(k).Where(Function(z) z = "0"c Or z = "1"c)
-                        If a >= n Then Fail("42") : Return
+                        If a >= n Then Fail("84") : Return
                         f(a) = If(ch = "1"c, 1, 0) : a += 1
                     Next
                 Case "Q"c
-                    If x.StartsWith("QF") AndAlso CInt(x.Substring(2).Trim()) <> n Then Fail("42") : Return
+                    If x.StartsWith("QF") AndAlso CInt(x.Substring(2).Trim()) <> n Then Fail("84") : Return
                 Case "C"c
                     fc = Convert.ToInt32(x.Substring(1).Trim(), 16)
                 Case "G"c
                     SecFuse = (x.Substring(1).Trim() = "1")
             End Select
         Next
-        If fc >= 0 AndAlso fc <> FuseSum(f, 0, n) Then Fail("41") : Return
+        If fc >= 0 AndAlso fc <> FuseSum(f, 0, n) Then Fail("84") : Return
         If RamStart + n > RamSize Then Fail("27") : Return
         Array.Copy(f, 0, Ram, RamStart, n)
         Ok()
@@ -556,14 +557,14 @@ Module Programmer
             Dim b = Enumerable.Range(0, hx.Length \ 2).Select(Function(k) Convert.ToByte(hx.Substring(2 * k, 2), 16)).ToArray()
             Dim sum = b.Sum(Function(x) CInt(x)) And 255
             If s(0) = ":"c Then
-                If sum <> 0 Then Fail("41") : Return
+                If sum <> 0 Then Fail("84") : Return
                 Select Case b(3)
                     Case 0 : recs.Add(New KeyValuePair(Of Long, Byte())(upper + b(1) * 256L + b(2), b.Skip(4).Take(b(0)).ToArray()))
                     Case 2 : upper = (b(4) * 256L + b(5)) << 4
                     Case 4 : upper = (b(4) * 256L + b(5)) << 16
                 End Select
             Else
-                If sum <> 255 Then Fail("41") : Return
+                If sum <> 255 Then Fail("84") : Return
                 Dim n = "0123".IndexOf(s(1)) + 1 ' address bytes of S1, S2, S3
                 If n < 2 Then Continue For
                 Dim a = b.Skip(1).Take(n).Aggregate(0L, Function(acc, x) acc * 256 + x)
