@@ -23,13 +23,16 @@ so="$here/bin/ptymodem.so"
 exe="$here/Programmer/bin/Debug/net48/Programmer.exe"
 
 build() {
-  if [ ! -f "$so" ] || [ "$here/ptymodem.c" -nt "$so" ]; then
-    mkdir -p "$here/bin"
-    gcc -shared -fPIC -O2 -o "$so" "$here/ptymodem.c" -ldl
-  fi
-  if [ ! -f "$exe" ] || [ "$here/Programmer/Programmer.vb" -nt "$exe" ]; then
-    flock /tmp/pl2260-stubs-build.lock dotnet build "$here/Programmer" -nologo -v q -clp:NoSummary >&2
-  fi
+  (
+    flock 9
+    if [ ! -f "$so" ] || [ "$here/ptymodem.c" -nt "$so" ]; then
+      mkdir -p "$here/bin"
+      gcc -shared -fPIC -O2 -o "$so.tmp" "$here/ptymodem.c" -ldl && mv "$so.tmp" "$so"
+    fi
+    if [ ! -f "$exe" ] || [ "$here/Programmer/Programmer.vb" -nt "$exe" ]; then
+      dotnet build "$here/Programmer" -nologo -v q -clp:NoSummary >&2
+    fi
+  ) 9>/tmp/pl2260-stubs-build.lock
 }
 
 stop() {

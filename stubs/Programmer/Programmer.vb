@@ -7,7 +7,7 @@
 ' Error codes it reports (a line F, then "nn>" for the X that follows), as in PLERROR.STR: 20 device
 ' not blank, 23 no device (none selected), 24 verify failed, 25 illegal bit, 27 address past the end
 ' of RAM, 28 block past the end of the device, 41 device not in its table, 84 transfer checksum or
-' record wrong.
+' record wrong. The Stag3000 dialect (commands ending in CR LF) is answered too, without transfers.
 Imports System.IO.Ports
 Imports System.Text
 
@@ -37,7 +37,7 @@ Module Programmer
     Dim Ram() As Byte, RamStart, DevStart, Block, Fmt, RecLen, IoWait As Integer, Offset As Long
     Dim Kernel, ZeroOne, SecFuse, IdCheck As Boolean
     Dim Dev As Integer = -1, Chip() As Byte, Selected, ViaUni As Boolean, Company As String
-    Dim LastError As String, SwallowX As Boolean, Pending As String
+    Dim LastError As String, SwallowX As Boolean, Pending As String, Stag As Boolean
     Dim Mode As String = "", Inp As New List(Of Byte), Line As New StringBuilder(), Txt As New StringBuilder()
     Dim EtxAt As Integer, LastRx As Date
 
@@ -73,7 +73,7 @@ Module Programmer
         RamStart = 0 : DevStart = 0 : Block = 0 : Offset = &HFFFFFFFFL : Fmt = 10 : RecLen = 16 : IoWait = 2
         Kernel = False : ZeroOne = True : SecFuse = False : IdCheck = False
         Selected = False : ViaUni = False : Company = "" : LastError = "" : SwallowX = False
-        Mode = "" : Inp.Clear() : Line.Clear() : Pending = Nothing
+        Mode = "" : Inp.Clear() : Line.Clear() : Pending = Nothing : Stag = False
     End Sub
 
     Sub Feed(buf() As Byte, n As Integer)
@@ -89,6 +89,7 @@ Module Programmer
             ElseIf b = 13 Then
                 Dim l = Line.ToString()
                 Line.Clear()
+                If l <> "" Then Stag = i + 1 < n AndAlso buf(i + 1) = 10 ' Stag3000 commands end in CR LF
                 If Pending IsNot Nothing Then
                     Dim first = Pending
                     Pending = Nothing
@@ -114,6 +115,8 @@ Module Programmer
             If u = "X" Then Return ' the program's X after an F: the code went out with the F
         End If
         If u <> "X" Then LastError = ""
+        If Stag Then u = FromStag(u)
+        If u = "" Then Return
         Dim t = u.Substring(u.Length - 1), p = u.Substring(0, u.Length - 1)
         If t = "]" Then
             If p.Length < 2 Then Unknown() : Return
@@ -173,20 +176,47 @@ Module Programmer
         End Select
     End Sub
 
+    ' Stag3000 dialect: its commands in the default set, or "" when answered here. No transfers.
+    Function FromStag(u As String) As String
+        Dim a = If(u.Length > 2, u.Substring(2).Trim(), "")
+        Select Case If(u.Length > 2, u.Substring(0, 2), u)
+            Case "H0" : Return "U"
+            Case "R6" : Return "G"
+            Case "R5" : Reply(CStr(RamSize \ 1024)) : Return ""
+            Case "R9" : Return "R"
+            Case "R7" : Return "S"
+            Case "R4" : Return "CD]"
+            Case "S0" : If a = "66049" Then Ok() : Return "" Else Return a & "@" ' 66049: logic devices
+            Case "SR" : Return a & "<"
+            Case "SD" : Return a & ":"
+            Case "SO" : Return a & "W"
+            Case "SE" : Return Hex(HexOr(a, -2) + 1) & ";" ' the last address, not the size
+            Case "S4" : Return If(Selected, Blank().ToString("X2"), "FF") & "^"
+            Case "S1", "S3", "D " : Ok() : Return "" ' format, security fuse, LCD text
+            Case "P0", "E" : Return If(u = "E", "B", "P")
+            Case "V", "L" : Return u
+            Case "I" : Mode = "junk" : Inp.Clear() : LastRx = Now : Return "" ' fails once the line is quiet
+        End Select
+        Unknown()
+        Return ""
+    End Function
+
     ' -------- replies --------
     Sub Reply(s As String)
-        Send(s & ">" & vbCrLf)
+        Send(If(Stag, s & vbCrLf & "00" & vbCrLf & ">", s & ">" & vbCrLf))
     End Sub
     Sub Ok()
         Reply("")
     End Sub
     Sub Unknown()
-        Send("?" & vbCrLf)
+        If Stag Then Fail("99") Else Send("?" & vbCrLf)
     End Sub
-    ' A failure: the line F, with the code line for the X that follows already behind it.
+    ' A failure: the line F, with the code line for the X that follows already behind it
+    ' (Stag3000: CR LF, the code, CR LF, >).
     Sub Fail(code As String, Optional xFollows As Boolean = True)
-        LastError = code : SwallowX = xFollows
-        Send("F" & vbCrLf & code & ">" & vbCrLf)
+        If Stag AndAlso code = "41" Then code = "31"
+        LastError = code : SwallowX = xFollows And Not Stag
+        Send(If(Stag, vbCrLf & code & vbCrLf & ">", "F" & vbCrLf & code & ">" & vbCrLf))
     End Sub
     Sub Send(s As String)
         SendBytes(L1.GetBytes(s))
