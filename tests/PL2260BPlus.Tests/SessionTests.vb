@@ -4,7 +4,8 @@ Imports PL2260B_Plus
 Public Class SessionTests
 
     ' The programmer stand-in on its virtual serial line (stubs/line.sh), started once for these
-    ' tests; the test process needs LD_PRELOAD of stubs/bin/ptymodem.so to open it.
+    ' tests and stopped when the run ends; the test process needs LD_PRELOAD of
+    ' stubs/bin/ptymodem.so to open it.
     Private Shared Port As String
     Private Shared Function Line() As String
         If Port Is Nothing Then
@@ -12,6 +13,7 @@ Public Class SessionTests
             Dim p = Diagnostics.Process.Start("bash", sh & " start 96")
             p.WaitForExit()
             Assert.Equal(0, p.ExitCode)
+            AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() Diagnostics.Process.Start("bash", sh & " stop 96").WaitForExit()
             Port = "/dev/ttyUSB96"
         End If
         Return Port
