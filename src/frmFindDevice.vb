@@ -76,7 +76,7 @@ Public Class frmFindDevice
                         strModelDevListFileName = "Gangpak"
                         If strModel = "GangPak" Then blnFound = True
                     Case 5
-                        DeviceFileName = "MospakMem.csv"
+                        DeviceFileName = "MOSpakMem.csv"
                         strModelDevListFileName = "MOSPak"
                         If strModel = "MOSPak" Then blnFound = True
                     Case 6
