@@ -1,0 +1,126 @@
+Imports PL2260B_Plus
+
+' Section C of the jobs: programmer operations on model 212 with a memory device (Intel 2764A,
+' 8K x 8, blank = FF), through the main window's own handlers, against a freshly powered
+' programmer stand-in on its virtual serial line (its RAM starts as 00, the chip in its socket blank).
+Public Class OperationTests
+
+    ' A freshly powered stand-in on its own virtual serial line (stubs/line.sh) for each test, the
+    ' line stopped when the run ends; the test process needs LD_PRELOAD of stubs/bin/ptymodem.so.
+    Shared ReadOnly Sh As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/line.sh"))
+    Shared Sub New()
+        AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() Diagnostics.Process.Start("bash", Sh & " stop 98").WaitForExit()
+    End Sub
+
+    ' Connects as a user does: port, Fam/Pin code, Establish/Test Connection, Send Fam/Pin.
+    Private Shared Function Connect() As frmMainMenu
+        Dim p = Diagnostics.Process.Start("bash", Sh & " start 98")
+        p.WaitForExit()
+        Assert.Equal(0, p.ExitCode)
+        Dim f = UI.Main()
+        UI.Fire(f.btnLstPorts, "OnClick")
+        f.lbxCOMMPort.SelectedItem = "/dev/ttyUSB98"
+        f.txtFam_Pin.Text = "0079/0033"
+        UI.Fire(f.btnTestCOMMPort, "OnClick")
+        Assert.True(UI.Said("Programmer connection successful!"), String.Join(" | ", UI.Seen))
+        UI.Fire(f.btnSendFamPin, "OnClick")
+        Assert.Equal("2000", f.txtBlockSize.Text)
+        UI.Seen.Clear()
+        Return f
+    End Function
+
+    ' Fill (00) and Clear (FF) end with the checksum, a 16-bit sum over the block; the checksum
+    ' button alone sums the block the user set.
+    <Fact>
+    Public Sub C10_C2_ClearAndFillRam_ChecksumShowsTheNewSum()
+        UI.Run(Sub()
+                   Dim f = Connect()
+                   UI.Fire(f.btnClrRAM, "OnClick")
+                   Assert.Equal("E000", f.txtRAMCS.Text)
+                   UI.Fire(f.btnFillRAM, "OnClick")
+                   Assert.Equal("0000", f.txtRAMCS.Text)
+                   UI.Fire(f.btnClrRAM, "OnClick")
+                   f.txtBlockSize.Text = "1000"
+                   UI.Answer("Yes")
+                   UI.Fire(f.btnChkSum, "OnClick")
+                   Assert.Equal("F000", f.txtRAMCS.Text)
+               End Sub)
+    End Sub
+
+    ' A blank chip passes blank check and illegal-bit test but does not verify against RAM of 00;
+    ' Error Codes then gives that failure's code and text, and after a passing command no error.
+    <Fact>
+    Public Sub C5_C6_C7_C12_BlankChip_AndTheErrorCode()
+        UI.Run(Sub()
+                   Dim f = Connect()
+                   UI.Fire(f.btnBlankCheck, "OnClick")
+                   Assert.Equal("OK", f.txtBlankCheck.Text)
+                   UI.Fire(f.btnIllegalBitTest, "OnClick")
+                   Assert.Equal("OK", f.txtIllegalBitTest.Text)
+                   UI.Fire(f.btnVerDev, "OnClick")
+                   Assert.Equal("FAIL", f.txtVerifyDev.Text)
+                   Assert.True(UI.Said("Error Definition: Error: 24"), String.Join(" | ", UI.Seen))
+                   UI.Seen.Clear()
+                   UI.Fire(f.btnErrorCodes, "OnClick")
+                   Assert.Equal({"Error Definition: Error: 24" & ChrW(13) & ChrW(10) & "Verify failed."}, UI.Seen.Select(Function(s) s.Substring(0, 43)))
+                   UI.Fire(f.btnBlankCheck, "OnClick")
+                   UI.Fire(f.btnErrorCodes, "OnClick")
+                   Assert.True(UI.Said("NO Errors reported by Programmer."))
+               End Sub)
+    End Sub
+
+    ' Program burns RAM (00) into the chip and verifies; the chip is then no longer blank, RAM of
+    ' FF cannot be burnt over it, and reading the chip back brings its 00s into RAM.
+    <Fact>
+    Public Sub C9_C1_ProgramThenReadTheChipBack()
+        UI.Run(Sub()
+                   Dim f = Connect()
+                   UI.Fire(f.btnProgDev, "OnClick")
+                   Assert.True(UI.Said("Device successfully Programmed and Verified with RAM data!"), String.Join(" | ", UI.Seen))
+                   Assert.Equal("OK", f.txtVerifyDev.Text)
+                   UI.Fire(f.btnBlankCheck, "OnClick")
+                   Assert.Equal("FAIL", f.txtBlankCheck.Text)
+                   UI.Fire(f.btnClrRAM, "OnClick")
+                   UI.Fire(f.btnIllegalBitTest, "OnClick")
+                   Assert.Equal("FAIL", f.txtIllegalBitTest.Text)
+                   UI.Fire(f.btnLoadDevice, "OnClick")
+                   Assert.Equal("0000", f.txtRAMCS.Text)
+                   UI.Fire(f.btnVerDev, "OnClick")
+                   Assert.Equal("OK", f.txtVerifyDev.Text)
+               End Sub)
+    End Sub
+
+    ' Repeat burns and verifies until the chip verifies; while the burn fails (here FF cannot be
+    ' burnt over the chip's 00s) it counts the failed passes until the user clears Repeat.
+    <Fact>
+    Public Sub C9_Repeat_StopsOnVerifyOrCountsFailedBurnsUntilCleared()
+        UI.Run(Sub()
+                   Dim f = Connect()
+                   f.chkRepeat.Checked = True
+                   UI.Fire(f.btnProgDev, "OnClick")
+                   Assert.True(UI.Said("Total time (min)="), String.Join(" | ", UI.Seen))
+                   Assert.Equal("", f.txtRptCnt.Text)
+                   UI.Fire(f.btnClrRAM, "OnClick")
+                   UI.Answer("OK", "OK", "OK", New Action(Of Form)(Sub(d)
+                                                                       f.chkRepeat.Checked = False
+                                                                       d.Close()
+                                                                   End Sub))
+                   UI.Fire(f.btnProgDev, "OnClick")
+                   Assert.Equal("2", f.txtRptCnt.Text)
+                   Assert.Equal("?", f.txtVerifyDev.Text)
+               End Sub)
+    End Sub
+
+    ' The electronic ID read from the chip goes to the ID box and opens the cross-reference.
+    <Fact>
+    Public Sub C8_DeviceID_ThenCrossReference()
+        UI.Run(Sub()
+                   Dim f = Connect()
+                   UI.Fire(f.btnDevID, "OnClick")
+                   Assert.Equal("8908", f.txtDevID.Text)
+                   Assert.Contains(PL2260B_Plus.My.MyProject.Forms.frmDevice_ID_Search.lstChipID.Items.Cast(Of String),
+                                   Function(s) s.StartsWith("8908 - Intel") AndAlso s.Contains("2764A"))
+               End Sub)
+    End Sub
+
+End Class
