@@ -15,8 +15,9 @@ Module Programmer
     Const RamSize As Integer = &H20000
     Const Version As String = "5.3"
     Const UniType As String = "UniSite"
-    ' UniFamily system configuration: ROM/system/algorithm versions, 64 KB banks, pins, PSM, FSM, PPI, adapter.
-    Const SysConfig As String = "1.0/6.8/6.8/{0:00}/040/0203/0101/0101/00"
+    ' UniFamily system configuration: ROM/system/algorithm versions, 64 KB banks, pins, PSM, FSM, PPI,
+    ' adapter (01, the DIP ZIF socket fitted).
+    Const SysConfig As String = "1.0/6.8/6.8/{0:00}/040/0203/0101/0101/01"
 
     ' The firmware's device table: maker, part, Fam/Pin, last address in hex (fuses less one for logic),
     ' word size, programmed state (1 = Low), electronic ID, pins, kind (UV eprom, EE erasable, FUSE once).
@@ -171,7 +172,7 @@ Module Programmer
                 Choose(Enumerable.Range(0, Table.GetLength(0)).Where(Function(i) Table(i, 0).ToUpperInvariant() = Company AndAlso
                                                                      Table(i, 1).ToUpperInvariant() = p).DefaultIfEmpty(-1).First(), True)
             Case "2F" : Checksum()
-            Case "63" : Log("reboot") : Reset() ' says nothing, then starts afresh
+            Case "63" : Log("reboot") : Reset() : Ok() ' starts afresh, then says it is ready
             Case Else : Unknown()
         End Select
     End Sub

@@ -1,0 +1,84 @@
+Imports PL2260B_Plus
+
+' The UniFamily models (UniSite, 2900, 3900, AutoSite; jobs C15, C16 and device use) through the
+' main window's own handlers, against a freshly powered programmer stand-in on its virtual serial
+' line (stubs/line.sh, /dev/ttyUSB88), which answers as one UniSite.
+Public Class UniFamilyTests
+
+    ' Starts the line (the test assembly may run from a shadow copy: the root is found from the
+    ' folder it was loaded from), picks UniSite in frmModel and connects as a user does.
+    Private Function Connect() As frmMainMenu
+        Dim root = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", ".."))
+        Dim p = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("bash", Path.Combine(root, "stubs", "line.sh") & " start 88") With
+                                          {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim port = p.StandardOutput.ReadToEnd().Trim()
+        p.WaitForExit()
+        Dim f = UI.Main()
+        UI.Answer(New Action(Of Form)(Sub(d)
+                                          Dim m = DirectCast(d, frmModel)
+                                          m.lstModels.SelectedItem = "UniSite"
+                                          UI.Fire(m.btnOK, "OnClick")
+                                      End Sub))
+        UI.Fire(f.btnSelectProg, "OnClick")
+        UI.Fire(f.btnLstPorts, "OnClick")
+        f.lbxCOMMPort.SelectedItem = port
+        UI.Fire(f.btnTestCOMMPort, "OnClick")
+        Assert.True(UI.Said("Programmer connection successful!"), String.Join(" | ", UI.Seen))
+        UI.Seen.Clear()
+        Return f
+    End Function
+
+    ' 0A] names the type, 01] gives the modules, the RAM size from its 64 KB banks and the adapter
+    ' code, named from UniFamily-Adapts.csv.
+    <Fact>
+    Public Sub C15_SystemConfig_ShowsTypeModulesRamAndAdapter()
+        UI.Run(Sub()
+                   Dim f = Connect()
+                   UI.Fire(f.btnUSiteSystCfg, "OnClick")
+                   Dim c = PL2260B_Plus.My.MyProject.Forms.frmSysConf
+                   Assert.True(c.Visible, String.Join(" | ", UI.Seen))
+                   Assert.Equal("UniSite", c.txtPrgmType.Text)
+                   Assert.Equal("Site 48 V03", c.txtPSMMod.Text)
+                   Assert.Equal("01: DIP 600-mil ZIF socket", c.txtSocketAdap.Text)
+                   Assert.Equal("128kB / 20000Hex", f.txtRAMSize.Text)
+               End Sub)
+    End Sub
+
+    ' A device chosen by maker and part goes out as 33], 34], R; Clear RAM ends with the 2F]
+    ' checksum and the electronic ID comes by 203].
+    <Fact>
+    Public Sub SelectDevice_ByCompanyAndPart_ChecksumAndId()
+        UI.Run(Sub()
+                   Dim f = Connect()
+                   UI.Answer(New Action(Of Form)(Sub(d)
+                                                     Dim s = DirectCast(d, frmDevSelect)
+                                                     s.lstCompany.SelectedItem = "Intel"
+                                                     s.lstPartNumber.SelectedItem = s.lstPartNumber.Items.Cast(Of String).First(Function(x) x.StartsWith("2764A,"))
+                                                     UI.Fire(s.btnOK, "OnClick")
+                                                 End Sub))
+                   UI.Fire(f.btnSelectDev, "OnClick")
+                   Assert.Equal("28", f.txtFam_Pin.Text)
+                   Assert.Equal("2000", f.txtBlockSize.Text)
+                   Assert.Equal("8 / Low", f.txtWordSize.Text)
+                   UI.Fire(f.btnClrRAM, "OnClick")
+                   Assert.Equal("E000", f.txtRAMCS.Text)
+                   Assert.StartsWith("2F]cr", PL2260B_Plus.My.MyProject.Forms.frmSerMon.rtbSend.Text)
+                   UI.Fire(f.btnDevID, "OnClick")
+                   Assert.Equal("8908", f.txtDevID.Text)
+                   Assert.StartsWith("203]cr", PL2260B_Plus.My.MyProject.Forms.frmSerMon.rtbSend.Text)
+               End Sub)
+    End Sub
+
+    ' 63] restarts the programmer; with Auto Poll ticked the program finds it again and connects.
+    <Fact>
+    Public Sub C16_Reboot_AutoPollConnectsAgain()
+        UI.Run(Sub()
+                   Dim f = Connect()
+                   f.chkAutoPoll.Checked = True
+                   UI.Fire(f.btnUsiteReboot, "OnClick")
+                   Assert.True(UI.Said("Programmer connection successful!"), String.Join(" | ", UI.Seen))
+                   Assert.Contains("63]cr", PL2260B_Plus.My.MyProject.Forms.frmSerMon.rtbSend.Text)
+               End Sub)
+    End Sub
+
+End Class
