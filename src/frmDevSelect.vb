@@ -564,7 +564,7 @@ FoundFootnote:
                 strCPL = Microsoft.VisualBasic.Mid(lstPartNumber.SelectedItem, 1, Line00 - 1)
                 Line02 = InStr(Microsoft.VisualBasic.Mid(lstPartNumber.SelectedItem, Line00 + 2, Len(lstPartNumber.SelectedItem) - (Line00) + 2), ",")
                 strPN = Microsoft.VisualBasic.Mid(lstPartNumber.SelectedItem, Line00 + 2, Line02 - 1)
-                If Device(i, 2) = strCPL And Device(i, 4) = strPN Then
+                If Device(i, 2) = strCPL And Device(i, 4) = strPN And UCase(Device(i, AdapCol)) = UCase(txtModule.Text) Then
                     DevIndex = i
                     GoTo devfound
                 End If
@@ -706,7 +706,7 @@ devfound:
     Private Sub txtModule_click(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtModule.Click
         If lstPartNumber.SelectedItem = Nothing Then Exit Sub
         Dim cnt As String
-        cnt = lstPartNumber.SelectedIndex + Index
+        cnt = indexVOffsetArray(lstPartNumber.SelectedIndex) + lstPartNumber.SelectedIndex + Index
         ' Fills the adapter box only. The list is not redrawn until the box is double-clicked.
         txtModule.Text = Device(cnt, AdapCol)
     End Sub
