@@ -1,0 +1,94 @@
+Imports PL2260B_Plus
+
+' Transfers between the PC and the programmer's RAM (jobs C3, C4, C14) on model 212, through
+' the main window's own handlers, against a freshly powered programmer stand-in on its virtual
+' serial line (stubs/line.sh; the test process needs LD_PRELOAD of stubs/bin/ptymodem.so).
+Public Class TransferTests
+
+    ' Starts the line and connects as a user does: port, Establish/Test Connection (answering the
+    ' CL1 logic-module question), Fam/Pin code, Send Fam/Pin.
+    Private Function Connect(famPin As String, Optional logic As Boolean = False) As frmMainMenu
+        Dim root = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(New Uri(GetType(TransferTests).Assembly.CodeBase).LocalPath), "..", "..", "..", "..", ".."))
+        Dim p = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("bash", Path.Combine(root, "stubs", "line.sh") & " start 89") With
+                                          {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim port = p.StandardOutput.ReadToEnd().Trim()
+        p.WaitForExit()
+        Dim f = UI.Main()
+        UI.Fire(f.btnLstPorts, "OnClick")
+        f.lbxCOMMPort.SelectedItem = port
+        UI.Answer(If(logic, "Yes", "No"))
+        UI.Fire(f.btnTestCOMMPort, "OnClick")
+        Assert.True(UI.Said("Programmer connection successful!"), String.Join(" | ", UI.Seen))
+        f.txtFam_Pin.Text = famPin
+        UI.Fire(f.btnSendFamPin, "OnClick")
+        UI.Seen.Clear()
+        Return f
+    End Function
+
+    ' Best single proof: a binary goes out as a format-10 frame, its sums fill in and the RAM
+    ' checksum that follows agrees; Create File reads RAM back (format 10 for 16) to the same bytes.
+    <Fact>
+    Public Sub C3_C4_BinaryFile_LoadedChecksumAgrees_SavedBackByteForByte()
+        UI.Run(Sub()
+                   Dim f = Connect("0079/0033")
+                   Dim img = Enumerable.Range(0, &H2000).Select(Function(i) CByte((i * 7 + (i >> 8)) And 255)).ToArray()
+                   Dim src = Path.Combine(UI.Dir, "img.bin"), dst = Path.Combine(UI.Dir, "ram.bin")
+                   File.WriteAllBytes(src, img)
+                   UI.Answer(src)
+                   UI.Fire(f.btnLoadFile, "OnClick")
+                   Assert.Equal("8192", f.txtFileBytes.Text)
+                   Assert.Equal(img.Sum(Function(b) CInt(b)).ToString("X8").Insert(4, " "), f.txtFileCS.Text)
+                   Assert.Equal("0x" & Crc32a.ComputeChecksum(img).ToString("X8"), f.txtCRC32.Text)
+                   Assert.NotEqual("", f.txtFlukeSig.Text)
+                   Assert.Equal(f.txtFileCS.Text.Substring(5), f.txtRAMCS.Text)
+                   UI.Answer("=U1", dst)
+                   UI.Fire(f.btnCreateFile, "OnClick")
+                   Assert.Equal(img, File.ReadAllBytes(dst))
+                   Assert.Equal("8257", f.txtBytesFromRam.Text) ' the frame and 50 end nulls, less "> CR LF"
+               End Sub)
+    End Sub
+
+    ' A JEDEC file goes out as it is (212 sends no format command); the programmer's fuse checksum
+    ' agrees with the file's C field; Create File as format 91 gets the same fuse map back as JEDEC.
+    <Fact>
+    Public Sub C3_C4_JedecFile_FuseChecksumAgrees_SavedBackAsJedec()
+        UI.Run(Sub()
+                   Dim f = Connect("0019/0030", logic:=True)
+                   f.txtIOFormat.Text = "91, JEDEC - Full"
+                   Dim jed = Chr(2) & "*" & vbCrLf & "PAL16L8 test" & vbCrLf & "QP20*" & vbCrLf & "QF2048*" & vbCrLf & "F0*" & vbCrLf &
+                             "L0000 11110000111100001111000011110000*" & vbCrLf & "L0032 01010101010101010101010101010101*" & vbCrLf &
+                             "L2016 11111111000000001111111100000000*" & vbCrLf & "C04E2*" & vbCrLf & Chr(3) & "1F8A"
+                   Dim src = Path.Combine(UI.Dir, "pal.jed"), dst = Path.Combine(UI.Dir, "back.jed")
+                   File.WriteAllText(src, jed)
+                   UI.Answer(src)
+                   UI.Fire(f.btnLoadFile, "OnClick")
+                   Assert.Equal("04E2", f.txtFileCS.Text)
+                   Assert.Equal("04E2", f.txtRAMCS.Text)
+                   UI.Answer("=", dst)
+                   UI.Fire(f.btnCreateFile, "OnClick")
+                   Dim back = File.ReadAllText(dst)
+                   Assert.Contains("L00000 11110000111100001111000011110000*", back)
+                   Assert.Contains("L02016 11111111000000001111111100000000*", back)
+                   Assert.Contains("C04E2*", back)
+               End Sub)
+    End Sub
+
+    ' Upload: the command (40] by default) gets the programmer's device list, saved as it came
+    ' (.txt) and then as a CSV of index, maker, part, Fam/Pin and ID.
+    <Fact>
+    Public Sub C14_Upload_DeviceListSavedAsTxtAndCsv()
+        UI.Run(Sub()
+                   Dim f = Connect("0079/0033")
+                   Dim txt = Path.Combine(UI.Dir, "list.txt")
+                   UI.Answer("OK", "=40]", "OK", txt, "Yes")
+                   UI.Fire(f.btnUpload, "OnClick")
+                   Dim lines = File.ReadAllLines(txt)
+                   Assert.Equal(New FileInfo(txt).Length.ToString(), f.txtBytesFromRam.Text)
+                   Dim csv = File.ReadAllLines(Path.ChangeExtension(txt, "csv"))
+                   Assert.Equal("Index, Mfg, PN, Fam/Pin,ID", csv(0))
+                   Assert.Contains("3, Intel,2764A,0079/0033,""8908""", csv)
+                   Assert.Equal(Val(lines(0)), csv.Count(Function(l) l <> "") - 1)
+               End Sub)
+    End Sub
+
+End Class
