@@ -363,9 +363,13 @@ Public Class frmHexEdit
     ''' </summary>
     Private Sub rtbHexTbl_VScroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles rtbHexTbl.VScroll
         Dim originalPoint As System.Drawing.Point
-        SendMessage(rtbHexTbl.Handle, EM_GETSCROLLPOS, 0, originalPoint)
-        SendMessage(rtbAddr.Handle, EM_SETSCROLLPOS, 0, originalPoint)
-        SendMessage(rtbTextTbl.Handle, EM_SETSCROLLPOS, 0, originalPoint)
+        Try
+            SendMessage(rtbHexTbl.Handle, EM_GETSCROLLPOS, 0, originalPoint)
+            SendMessage(rtbAddr.Handle, EM_SETSCROLLPOS, 0, originalPoint)
+            SendMessage(rtbTextTbl.Handle, EM_SETSCROLLPOS, 0, originalPoint)
+        Catch ex As TypeLoadException
+            ' Where user32 has no SendMessageW (Mono), the boxes are left to scroll on their own.
+        End Try
     End Sub
 
     ' Keep text in two columns aligned (vertical scrollbar behavior is funny)

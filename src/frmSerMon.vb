@@ -94,9 +94,13 @@ Public Class frmSerMon
 
         Dim test As New Drawing.Point
 
-        SendMessage(rtbSend.Handle, EM_GETSCROLLPOS, 0, test)
+        Try
+            SendMessage(rtbSend.Handle, EM_GETSCROLLPOS, 0, test)
 
-        SendMessage(rtbReceive.Handle, EM_SETSCROLLPOS, 0, test)
+            SendMessage(rtbReceive.Handle, EM_SETSCROLLPOS, 0, test)
+        Catch ex As TypeLoadException
+            ' Where user32 has no SendMessageW (Mono), the panes are left to scroll on their own.
+        End Try
 
     End Sub
 

@@ -91,4 +91,43 @@ Public Class TransferTests
                End Sub)
     End Sub
 
+
+    ' View/Edit RAM: a page of the RAM is read (format 10), the next page shown; an edit goes back
+    ' with Save Blk and is there when the page is read again; Restore undoes an unsaved edit;
+    ' Copy Hex and Copy ASCII put address-led rows on the clipboard.
+    <Fact>
+    Public Sub C11_HexEdit_PageEditSaveReadBackRestoreCopy()
+        UI.Run(Sub()
+                   Dim f = Connect("0079/0033")
+                   Dim hex As String = "", ascii As String = "", reread As String = "", restored As String = ""
+                   Dim edit As Action(Of Form) = Nothing
+                   edit = Sub(d)
+                                                     Dim h = DirectCast(d, frmHexEdit)
+                                                     Dim t = h.rtbHexTbl
+                                                     ' the form shows while its Load still reads the first page
+                                                     If Not h.rtbAddr.Text.StartsWith("00000x") Then UI.Answer(edit) : Return
+                                                     UI.Fire(h.btnNext, "OnClick")
+                                                     t.Select(0, 5) : t.SelectedText = "41 42"
+                                                     UI.Fire(h.btnSave, "OnClick")
+                                                     UI.Fire(h.btnBack, "OnClick")
+                                                     UI.Fire(h.btnNext, "OnClick")
+                                                     reread = t.Text.Substring(0, 8)
+                                                     t.Select(0, 2) : t.SelectedText = "FF"
+                                                     UI.Fire(h.btnRestore, "OnClick")
+                                                     restored = t.Text.Substring(0, 8)
+                                                     UI.Fire(h.btnCopyHex, "OnClick")
+                                                     hex = Clipboard.GetText()
+                                                     UI.Fire(h.btnCopyASCII, "OnClick")
+                                                     ascii = Clipboard.GetText()
+                                                     h.Close()
+                                                 End Sub
+                   UI.Answer(edit)
+                   UI.Fire(f.btnViewRAM, "OnClick")
+                   Assert.Equal("41 42 00", reread)
+                   Assert.Equal("41 42 00", restored)
+                   Assert.StartsWith("00010x" & vbTab & "41" & vbTab & "42" & vbTab & "00", hex)
+                   Assert.StartsWith("00010x" & vbTab & "AB", ascii)
+               End Sub)
+    End Sub
+
 End Class
