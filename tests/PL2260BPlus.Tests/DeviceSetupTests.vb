@@ -3,21 +3,9 @@ Imports PL2260B_Plus
 ' Section B of the jobs: device and format setup, through the main window's own handlers.
 Public Class DeviceSetupTests
 
-    ' Starts the programmer stand-in on its own virtual serial line (stubs/line.sh; the test process
-    ' needs LD_PRELOAD of stubs/bin/ptymodem.so) and connects as a user does: port, Establish/Test
-    ' Connection (no CL1 logic module).
+    ' Connected to a fresh stand-in as model 212 (no CL1 logic module).
     Private Shared Function Connect() As frmMainMenu
-        Dim sh = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/line.sh"))
-        Dim p = Diagnostics.Process.Start("bash", sh & " start 97")
-        p.WaitForExit()
-        Assert.Equal(0, p.ExitCode)
-        Dim f = UI.Main()
-        UI.Fire(f.btnLstPorts, "OnClick")
-        f.lbxCOMMPort.SelectedItem = "/dev/ttyUSB97"
-        UI.Answer("No")
-        UI.Fire(f.btnTestCOMMPort, "OnClick")
-        Assert.True(UI.Said("Programmer connection successful!"), String.Join(" | ", UI.Seen))
-        Return f
+        Return UI.Connect(UI.Line(97), "No")
     End Function
 
     ' Drives frmDevSelect as a user does: maker, part, a row marked "*" refused, the parts with the

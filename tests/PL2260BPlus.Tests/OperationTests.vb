@@ -5,24 +5,11 @@ Imports PL2260B_Plus
 ' programmer stand-in on its virtual serial line (its RAM starts as 00, the chip in its socket blank).
 Public Class OperationTests
 
-    ' A freshly powered stand-in on its own virtual serial line (stubs/line.sh) for each test, the
-    ' line stopped when the run ends; the test process needs LD_PRELOAD of stubs/bin/ptymodem.so.
-    Shared ReadOnly Sh As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/line.sh"))
-    Shared Sub New()
-        AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() Diagnostics.Process.Start("bash", Sh & " stop 98").WaitForExit()
-    End Sub
-
-    ' Connects as a user does: port, Fam/Pin code, Establish/Test Connection, Send Fam/Pin.
+    ' Connects to a fresh stand-in as a user does: Fam/Pin code, port, Establish/Test Connection,
+    ' Send Fam/Pin.
     Private Shared Function Connect() As frmMainMenu
-        Dim p = Diagnostics.Process.Start("bash", Sh & " start 98")
-        p.WaitForExit()
-        Assert.Equal(0, p.ExitCode)
-        Dim f = UI.Main()
-        UI.Fire(f.btnLstPorts, "OnClick")
-        f.lbxCOMMPort.SelectedItem = "/dev/ttyUSB98"
-        f.txtFam_Pin.Text = "0079/0033"
-        UI.Fire(f.btnTestCOMMPort, "OnClick")
-        Assert.True(UI.Said("Programmer connection successful!"), String.Join(" | ", UI.Seen))
+        UI.Main().txtFam_Pin.Text = "0079/0033"
+        Dim f = UI.Connect(UI.Line(98))
         UI.Fire(f.btnSendFamPin, "OnClick")
         Assert.Equal("2000", f.txtBlockSize.Text)
         UI.Seen.Clear()

@@ -3,30 +3,16 @@ Imports PL2260B_Plus
 ' Section A of the jobs: session and connection, through the main window's own handlers.
 Public Class SessionTests
 
-    ' The programmer stand-in on its virtual serial line (stubs/line.sh), started once for these
-    ' tests and stopped when the run ends; the test process needs LD_PRELOAD of
-    ' stubs/bin/ptymodem.so to open it.
+    ' The programmer stand-in's line, started once for these tests.
     Private Shared Port As String
     Private Shared Function Line() As String
-        If Port Is Nothing Then
-            Dim sh = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/line.sh"))
-            Dim p = Diagnostics.Process.Start("bash", sh & " start 96")
-            p.WaitForExit()
-            Assert.Equal(0, p.ExitCode)
-            AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() Diagnostics.Process.Start("bash", sh & " stop 96").WaitForExit()
-            Port = "/dev/ttyUSB96"
-        End If
+        If Port Is Nothing Then Port = UI.Line(96)
         Return Port
     End Function
 
     ' Establish/Test Connection on the stand-in's port as model 212 (no CL1 logic module).
     Private Shared Function Connect() As frmMainMenu
-        Dim p = Line(), f = UI.Main()
-        f.lbxCOMMPort.SelectedItem = p
-        UI.Answer("No")
-        UI.Fire(f.btnTestCOMMPort, "OnClick")
-        Assert.True(UI.Said("Programmer connection successful!"), String.Join(" | ", UI.Seen))
-        Return f
+        Return UI.Connect(Line(), "No")
     End Function
 
     <Fact>

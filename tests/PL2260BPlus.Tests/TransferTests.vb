@@ -8,17 +8,7 @@ Public Class TransferTests
     ' Starts the line and connects as a user does: port, Establish/Test Connection (answering the
     ' CL1 logic-module question), Fam/Pin code, Send Fam/Pin.
     Private Function Connect(famPin As String, Optional logic As Boolean = False) As frmMainMenu
-        Dim root = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(New Uri(GetType(TransferTests).Assembly.CodeBase).LocalPath), "..", "..", "..", "..", ".."))
-        Dim p = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("bash", Path.Combine(root, "stubs", "line.sh") & " start 89") With
-                                          {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Dim port = p.StandardOutput.ReadToEnd().Trim()
-        p.WaitForExit()
-        Dim f = UI.Main()
-        UI.Fire(f.btnLstPorts, "OnClick")
-        f.lbxCOMMPort.SelectedItem = port
-        UI.Answer(If(logic, "Yes", "No"))
-        UI.Fire(f.btnTestCOMMPort, "OnClick")
-        Assert.True(UI.Said("Programmer connection successful!"), String.Join(" | ", UI.Seen))
+        Dim f = UI.Connect(UI.Line(89), If(logic, "Yes", "No"))
         f.txtFam_Pin.Text = famPin
         UI.Fire(f.btnSendFamPin, "OnClick")
         UI.Seen.Clear()

@@ -111,6 +111,31 @@ Public Module UI
         Return Seen.Any(Function(s) s.Contains(part))
     End Function
 
+    ' A freshly powered programmer stand-in on virtual serial line n (stubs/line.sh), stopped when
+    ' the run ends; the test process needs LD_PRELOAD of stubs/bin/ptymodem.so to open it.
+    Private ReadOnly Lines As New HashSet(Of Integer)
+    Public Function Line(n As Integer) As String
+        Dim sh = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/line.sh"))
+        Dim p = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("bash", sh & " start " & n) With
+                                          {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim port = p.StandardOutput.ReadToEnd().Trim()
+        p.WaitForExit()
+        Assert.Equal(0, p.ExitCode)
+        If Lines.Add(n) Then AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() Diagnostics.Process.Start("bash", sh & " stop " & n).WaitForExit()
+        Return port
+    End Function
+
+    ' Establish/Test Connection on that port as a user does, with the answers its questions need.
+    Public Function Connect(port As String, ParamArray answers() As Object) As PL2260B_Plus.frmMainMenu
+        Dim f = Main()
+        Fire(f.btnLstPorts, "OnClick")
+        f.lbxCOMMPort.SelectedItem = port
+        Answer(answers)
+        Fire(f.btnTestCOMMPort, "OnClick")
+        Assert.True(Said("Programmer connection successful!"), String.Join(" | ", Seen))
+        Return f
+    End Function
+
     ' The program's main form, shown (its Load reads Settings.txt from the data folder).
     Public Function Main() As PL2260B_Plus.frmMainMenu
         Dim f = PL2260B_Plus.My.MyProject.Forms.frmMainMenu

@@ -5,14 +5,9 @@ Imports PL2260B_Plus
 ' line (stubs/line.sh, /dev/ttyUSB88), which answers as one UniSite.
 Public Class UniFamilyTests
 
-    ' Starts the line (the test assembly may run from a shadow copy: the root is found from the
-    ' folder it was loaded from), picks UniSite in frmModel and connects as a user does.
+    ' A fresh stand-in; picks UniSite in frmModel and connects as a user does.
     Private Function Connect() As frmMainMenu
-        Dim root = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", ".."))
-        Dim p = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("bash", Path.Combine(root, "stubs", "line.sh") & " start 88") With
-                                          {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Dim port = p.StandardOutput.ReadToEnd().Trim()
-        p.WaitForExit()
+        Dim port = UI.Line(88)
         Dim f = UI.Main()
         UI.Answer(New Action(Of Form)(Sub(d)
                                           Dim m = DirectCast(d, frmModel)
@@ -20,10 +15,7 @@ Public Class UniFamilyTests
                                           UI.Fire(m.btnOK, "OnClick")
                                       End Sub))
         UI.Fire(f.btnSelectProg, "OnClick")
-        UI.Fire(f.btnLstPorts, "OnClick")
-        f.lbxCOMMPort.SelectedItem = port
-        UI.Fire(f.btnTestCOMMPort, "OnClick")
-        Assert.True(UI.Said("Programmer connection successful!"), String.Join(" | ", UI.Seen))
+        UI.Connect(port)
         UI.Seen.Clear()
         Return f
     End Function
