@@ -8,8 +8,6 @@
 ' not blank, 23 no device (none selected), 24 verify failed, 25 illegal bit, 27 address past the end
 ' of RAM, 28 block past the end of the device, 41 device not in its table, 84 transfer checksum or
 ' record wrong. The Stag3000 dialect (commands ending in CR LF) is answered too, without transfers.
-Imports System.IO.Ports
-Imports System.Text
 
 Module Programmer
     Const RamSize As Integer = &H20000

@@ -1,5 +1,3 @@
-Imports PL2260B_Plus
-
 ' Section B of the jobs: device and format setup, through the main window's own handlers.
 Public Class DeviceSetupTests
 

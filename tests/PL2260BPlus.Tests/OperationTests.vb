@@ -1,5 +1,3 @@
-Imports PL2260B_Plus
-
 ' Section C of the jobs: programmer operations on model 212 with a memory device (Intel 2764A,
 ' 8K x 8, blank = FF), through the main window's own handlers, against a freshly powered
 ' programmer stand-in on its virtual serial line (its RAM starts as 00, the chip in its socket blank).

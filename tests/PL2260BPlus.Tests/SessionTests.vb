@@ -1,5 +1,3 @@
-Imports PL2260B_Plus
-
 ' Section A of the jobs: session and connection, through the main window's own handlers.
 Public Class SessionTests
 

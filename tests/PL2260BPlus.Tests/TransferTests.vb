@@ -1,5 +1,3 @@
-Imports PL2260B_Plus
-
 ' Transfers between the PC and the programmer's RAM (jobs C3, C4, C14) on model 212, through
 ' the main window's own handlers, against a freshly powered programmer stand-in on its virtual
 ' serial line (stubs/line.sh; the test process needs LD_PRELOAD of stubs/bin/ptymodem.so).

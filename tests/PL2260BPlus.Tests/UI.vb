@@ -1,6 +1,3 @@
-Imports System.Collections.Generic
-Imports System.Threading
-
 ' Test harness: runs a job on its own UI thread (the program's default form instances belong to
 ' the thread that makes them), answers the dialogs the job opens and records what they said.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
@@ -111,9 +108,8 @@ Public Module UI
         Return Seen.Any(Function(s) s.Contains(part))
     End Function
 
-    ' A freshly powered programmer stand-in on virtual serial line n (stubs/line.sh), stopped when
-    ' the run ends; the test process needs LD_PRELOAD of stubs/bin/ptymodem.so to open it.
-    Private ReadOnly Lines As New HashSet(Of Integer)
+    ' A freshly powered programmer stand-in on virtual serial line n (stubs/line.sh; tests/run.sh
+    ' stops the lines); the test process needs LD_PRELOAD of stubs/bin/ptymodem.so to open it.
     Public Function Line(n As Integer) As String
         Dim sh = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/line.sh"))
         Dim p = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("bash", sh & " start " & n) With
@@ -121,7 +117,6 @@ Public Module UI
         Dim port = p.StandardOutput.ReadToEnd().Trim()
         p.WaitForExit()
         Assert.Equal(0, p.ExitCode)
-        If Lines.Add(n) Then AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() Diagnostics.Process.Start("bash", sh & " stop " & n).WaitForExit()
         Return port
     End Function
 

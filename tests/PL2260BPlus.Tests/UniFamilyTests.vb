@@ -1,5 +1,3 @@
-Imports PL2260B_Plus
-
 ' The UniFamily models (UniSite, 2900, 3900, AutoSite; jobs C15, C16 and device use) through the
 ' main window's own handlers, against a freshly powered programmer stand-in on its virtual serial
 ' line (stubs/line.sh, /dev/ttyUSB88), which answers as one UniSite.
