@@ -38,13 +38,7 @@ Public Class DeviceSetupTests
     <Fact>
     Public Sub B1_SelectDevice_VersionLimitAndDeviceNotes()
         UI.Run(Sub()
-                   Dim f = UI.Main()
-                   UI.Answer(New Action(Of Form)(Sub(d)
-                                                     Dim m = DirectCast(d, frmModel)
-                                                     m.lstModels.SelectedItem = "PSX500/1000"
-                                                     UI.Fire(m.btnOK, "OnClick")
-                                                 End Sub))
-                   UI.Fire(f.btnSelectProg, "OnClick")
+                   Dim f = UI.PickModel("PSX500/1000")
                    Dim listed As New List(Of String)
                    UI.Answer(New Action(Of Form)(Sub(d)
                                                      Dim s = DirectCast(d, frmDevSelect)

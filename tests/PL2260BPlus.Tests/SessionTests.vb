@@ -16,13 +16,7 @@ Public Class SessionTests
     <Fact>
     Public Sub A1_SelectProgrammer_FillsModelAndConfiguresForIt()
         UI.Run(Sub()
-                   Dim f = UI.Main()
-                   UI.Answer(New Action(Of Form)(Sub(d)
-                                                     Dim m = DirectCast(d, frmModel)
-                                                     m.lstModels.SelectedItem = "Stag3000"
-                                                     UI.Fire(m.btnOK, "OnClick")
-                                                 End Sub))
-                   UI.Fire(f.btnSelectProg, "OnClick")
+                   Dim f = UI.PickModel("Stag3000")
                    Assert.Equal("Stag3000", f.txtProgrammer.Text)
                    Assert.Equal("Type", f.lblICPkg.Text)
                    Assert.Equal("0", f.txtIO_Offset.Text)

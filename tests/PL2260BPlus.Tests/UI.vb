@@ -136,6 +136,18 @@ Public Module UI
         Return f
     End Function
 
+    ' Select Programmer on the main form, choosing model in frmModel as a user does.
+    Public Function PickModel(model As String) As PL2260B_Plus.frmMainMenu
+        Dim f = Main()
+        Answer(New Action(Of Form)(Sub(d)
+                                       Dim m = DirectCast(d, PL2260B_Plus.frmModel)
+                                       m.lstModels.SelectedItem = model
+                                       Fire(m.btnOK, "OnClick")
+                                   End Sub))
+        Fire(f.btnSelectProg, "OnClick")
+        Return f
+    End Function
+
     ' The program's main form, shown (its Load reads Settings.txt from the data folder).
     Public Function Main() As PL2260B_Plus.frmMainMenu
         Dim f = PL2260B_Plus.My.MyProject.Forms.frmMainMenu

@@ -6,13 +6,7 @@ Public Class UniFamilyTests
     ' A fresh stand-in; picks UniSite in frmModel and connects as a user does.
     Private Function Connect() As frmMainMenu
         Dim port = UI.Line(88)
-        Dim f = UI.Main()
-        UI.Answer(New Action(Of Form)(Sub(d)
-                                          Dim m = DirectCast(d, frmModel)
-                                          m.lstModels.SelectedItem = "UniSite"
-                                          UI.Fire(m.btnOK, "OnClick")
-                                      End Sub))
-        UI.Fire(f.btnSelectProg, "OnClick")
+        Dim f = UI.PickModel("UniSite")
         UI.Connect(port)
         UI.Seen.Clear()
         Return f
