@@ -1,7 +1,7 @@
 Public Class frmConversion
 
     Private Sub txtHex_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtHex.TextChanged
-        If txtHex.Focused Or Not txtDec.Focused Then txtDec.Text = CStr(Val("&H" & txtHex.Text & "&"))
+        If Not txtDec.Focused Then txtDec.Text = CStr(Val("&H" & txtHex.Text & "&"))
     End Sub
 
     Private Sub txtDec_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtDec.TextChanged
