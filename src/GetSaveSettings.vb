@@ -86,6 +86,7 @@ Module GetSaveSettings
 
             frmMainMenu.txtPAKConfig.Text = Mid$(arrWorksheet(39), 1, InStr(arrWorksheet(39), "~") - 1)
             bAutoConnect = Mid$(arrWorksheet(40), 1, InStr(arrWorksheet(40), "~") - 1)
+            frmMainMenu.chkQkConnect.Checked = bAutoConnect
             ' Only the saved visibility is kept here; the groups themselves are not shown or
             ' hidden in this method.
             grpExtrasState = Mid$(arrWorksheet(41), 1, InStr(arrWorksheet(41), "~") - 1)
@@ -149,6 +150,7 @@ Module GetSaveSettings
             arrWorksheet(38) = "No Comm~38Selected Comm Port"
         End If
         arrWorksheet(39) = frmMainMenu.txtPAKConfig.Text & "~39 PAK config"
+        bAutoConnect = frmMainMenu.chkQkConnect.Checked
         arrWorksheet(40) = bAutoConnect & "~40 autoconnect"
         arrWorksheet(41) = frmMainMenu.grpExtras.Visible & "~41 Extra Group visible"
         arrWorksheet(42) = frmMainMenu.grpMore.Visible & "~42 More Grup visible"

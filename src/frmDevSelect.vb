@@ -186,7 +186,7 @@ Public Class frmDevSelect
         ' - 1.
         Dim FileLen As Integer = DevIndex
         'devIndex loops starts here 
-        For DevIndex = 2 To FileLen - 2
+        For DevIndex = 2 To FileLen - 1
             Dim Replace2Num As Integer = 1 'default 1 char number >=10
             If Not IsNumeric(Microsoft.VisualBasic.Right(Device(DevIndex, k), 1)) Then
                 Replace2Num = 2
@@ -344,6 +344,7 @@ Public Class frmDevSelect
                             ' Without detail, a part that fills several consecutive rows is listed
                             ' once, from its first row.
                             If Device(j, PNCol) = Device(j - 1, PNCol) Then
+                                IndexVoffset = IndexVoffset + 1
                                 GoTo Nextj
                             End If
                         End If

@@ -409,7 +409,7 @@ Public Class frmHexEdit
             If response = 7 Then Exit Sub       'Don't exit
         End If
 
-        Dispose() :             'Remove this form from memory
+        Close() :               'End the dialog; the main menu then removes it from memory
         frmMainMenu.btnViewRAM.Enabled = True : 'Re-enable for next use
     End Sub
 

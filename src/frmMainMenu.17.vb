@@ -298,6 +298,7 @@ Bailout:
             MsgBox("This feature not available for Logic Device images.", MsgBoxStyle.Information)
         Else
             frmHexEdit.ShowDialog()
+            frmHexEdit.Dispose() : 'Remove it from memory, so the next opening reads RAM anew
         End If
     End Sub
 
@@ -305,6 +306,7 @@ Bailout:
         ' The flag is set before the modal dialog opens and is not cleared in this method.
         bfrmXlateFormOpen = True
         frmXlateFormat.ShowDialog()
+        frmXlateFormat.Dispose()
     End Sub
 
     Private Sub btnEndian_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEndian.Click

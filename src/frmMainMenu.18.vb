@@ -30,6 +30,7 @@ Partial Public Class frmMainMenu
         txtIO_Offset.Text = "FFFFFFFF"
         lblAdapter.Text = "(reserved)"
         lblICPkg.Text = "IC Package"
+        lblFamPin.Text = "*Family/Pinout"
         ' Cleared before the Select Case because bUniFamily is read again further down to choose
         ' the baud, offset and ID-check settings.
         bUniFamily = False

@@ -34,6 +34,8 @@ Public Class frmSerMon
     End Sub
 
     Private Sub mtxtSerReadTimeout_changed(ByVal sender As Object, ByVal e As EventArgs) Handles mtxtSerReadTimeout.TextChanged
+        ' The designer's "045" arrives before the form is created; the saved setting replaces it.
+        If Not Created Then mtxtSerReadTimeout.Text = strSavedTimeOutSetting
         ' Save current masked text box content
         strSavedTimeOutSetting = mtxtSerReadTimeout.Text
     End Sub

@@ -165,7 +165,7 @@ Public Class frmXlateFormat
     Private Sub btnExit_Click(ByVal sender As System.Object, _
                               ByVal e As System.EventArgs) Handles btnExit.Click
         bfrmXlateFormOpen = False
-        Me.Dispose()
+        Me.Close()
     End Sub
 
     Private Sub btnIDSrc_Click(ByVal sender As System.Object, _
