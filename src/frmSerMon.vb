@@ -34,8 +34,8 @@ Public Class frmSerMon
     End Sub
 
     Private Sub mtxtSerReadTimeout_changed(ByVal sender As Object, ByVal e As EventArgs) Handles mtxtSerReadTimeout.TextChanged
-        ' The designer's "045" arrives before the form is created; the saved setting replaces it.
-        If Not Created Then mtxtSerReadTimeout.Text = strSavedTimeOutSetting
+        ' The designer's "045" comes before the box is placed on the form; the saved setting replaces it.
+        If mtxtSerReadTimeout.Parent Is Nothing Then mtxtSerReadTimeout.Text = strSavedTimeOutSetting
         ' Save current masked text box content
         strSavedTimeOutSetting = mtxtSerReadTimeout.Text
     End Sub

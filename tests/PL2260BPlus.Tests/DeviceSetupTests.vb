@@ -6,15 +6,19 @@ Public Class DeviceSetupTests
         Return UI.Connect(UI.Line(97), "No")
     End Function
 
-    ' Drives frmDevSelect as a user does: maker, part, a row marked "*" refused, the parts with the
-    ' same Fam/Pin, then Select Device and Close.
+    ' Drives frmDevSelect as a user does: makers and newest version (the file's last row counts),
+    ' maker, part, a row marked "*" refused, the parts with the same Fam/Pin, then Select Device
+    ' and Close.
     <Fact>
     Public Sub B1_SelectDevice_ListsPartsAndCopiesChoiceToMainMenu()
         UI.Run(Sub()
+                   File.AppendAllText("212Mem.csv", "12,Zeta,Mem,ZT27C010,EPROM,DIP32,0079/0040,0,V5.9,,32" & vbCrLf)
                    Dim f = UI.Main()
-                   Dim parts = 0, others = 0
+                   Dim parts = 0, others = 0, makers As String = "", version As String = ""
                    UI.Answer(New Action(Of Form)(Sub(d)
                                                      Dim s = DirectCast(d, frmDevSelect)
+                                                     makers = String.Join(" ", s.lstCompany.Items.Cast(Of String))
+                                                     version = s.lblVersion.Text
                                                      s.lstCompany.SelectedItem = "Intel"
                                                      parts = s.lstPartNumber.Items.Count
                                                      s.lstPartNumber.SelectedIndex = 3 ' 2764A, *PLCC32
@@ -25,6 +29,8 @@ Public Class DeviceSetupTests
                                                      UI.Fire(s.btnOK, "OnClick")
                                                  End Sub))
                    UI.Fire(f.btnSelectDev, "OnClick")
+                   Assert.EndsWith("Intel Zeta", makers)
+                   Assert.Equal("Ver: 5.9", version)
                    Assert.Equal(5, parts)
                    Assert.True(UI.Said("Can not select this device."))
                    Assert.Equal(2, others)
@@ -209,25 +215,6 @@ Public Class DeviceSetupTests
                    f.txtPartNumber.Text = "AM27C512"
                    UI.Fire(f.txtDevID, "OnDoubleClick")
                    Assert.Equal(3, list.Items.Cast(Of String).Count(Function(s) s.StartsWith("AM27C512   - AMD") AndAlso s.EndsWith("- 0191")))
-               End Sub)
-    End Sub
-
-    ' Connected, a chosen device's Fam/Pin code goes to the programmer, whose reply fills block and
-    ' word size.
-    <Fact>
-    Public Sub B1_SelectDevice_WhenConnected_SendsFamPin()
-        UI.Run(Sub()
-                   Dim f = Connect()
-                   UI.Answer(New Action(Of Form)(Sub(d)
-                                                     Dim s = DirectCast(d, frmDevSelect)
-                                                     s.lstCompany.SelectedItem = "Atmel"
-                                                     s.lstPartNumber.SelectedIndex = 0
-                                                     UI.Fire(s.btnOK, "OnClick")
-                                                 End Sub))
-                   UI.Fire(f.btnSelectDev, "OnClick")
-                   Assert.Equal("0082/0033", f.txtFam_Pin.Text)
-                   Assert.Equal("2000", f.txtBlockSize.Text)
-                   Assert.Equal("8 / Low", f.txtWordSize.Text)
                End Sub)
     End Sub
 

@@ -10,7 +10,7 @@ Public Class FileToolTests
                    UI.Fire(f.btnIOP, "OnClick")
                    Assert.Equal("0x29058C73", f.txtCRC32.Text)
                    Assert.Equal("0000 7F80", f.txtFileCS.Text)
-                   Assert.NotEqual("", f.txtFlukeSig.Text)
+                   Assert.Equal("0596", f.txtFlukeSig.Text)
                End Sub)
     End Sub
 
@@ -55,11 +55,14 @@ Public Class FileToolTests
                End Sub)
     End Sub
 
-    ' Drives the translate screen: the source dropped on it, types picked, Convert, Save Copy.
+    ' Drives the translate screen: the source dropped on it, types picked, Convert, Save Copy; Exit
+    ' hands back a working main window, and each opening starts empty.
     Private Sub Xlate(src As String, srcType As String, copyType As String, dest As String, check As Boolean)
+        Dim before As String = Nothing
         UI.Answer(New Action(Of Form)(
                   Sub(x)
                       Dim c = Function(name As String) UI.AllControls(x).First(Function(k) k.Name = name)
+                      before = c("txtSourceFile").Text
                       UI.Fire(x, "OnDragEnter", New DragEventArgs(New DataObject(DataFormats.FileDrop, {src}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
                       DirectCast(c("rbSrc" & srcType), RadioButton).Checked = True
                       DirectCast(c("rbCopy" & copyType), RadioButton).Checked = True
@@ -69,6 +72,8 @@ Public Class FileToolTests
                       UI.Fire(c("btnExit"), "OnClick")
                   End Sub), dest)
         UI.Fire(UI.Main().btnXlateFile, "OnClick")
+        Assert.Equal("", before)
+        Assert.True(UI.Main().Enabled)
     End Sub
 
     <Fact>

@@ -16,9 +16,11 @@ Public Class SessionTests
     <Fact>
     Public Sub A1_SelectProgrammer_FillsModelAndConfiguresForIt()
         UI.Run(Sub()
+                   UI.PickModel("UniSite")
                    Dim f = UI.PickModel("Stag3000")
                    Assert.Equal("Stag3000", f.txtProgrammer.Text)
                    Assert.Equal("Type", f.lblICPkg.Text)
+                   Assert.Equal("*Family/Pinout", f.lblFamPin.Text) ' not UniSite's "Number of Pins"
                    Assert.Equal("0", f.txtIO_Offset.Text)
                End Sub)
     End Sub
@@ -115,14 +117,21 @@ Public Class SessionTests
         UI.Run(Sub()
                    Dim f = UI.Main()
                    f.txtPartNumber.Text = "27C256"
+                   f.chkQkConnect.Checked = True
+                   Dim m = PL2260B_Plus.My.MyProject.Forms.frmSerMon
+                   m.mtxtSerReadTimeout.Text = "003"
+                   m.Dispose()
                    UI.Answer("Cancel")
                    f.Close()
                    Assert.False(f.IsDisposed)
                    UI.Answer("Yes")
                    f.Close()
                    Assert.True(f.IsDisposed)
-                   Assert.Equal("27C256~2 IC Part Number", File.ReadAllLines("Settings.txt")(2))
+                   Dim s = File.ReadAllLines("Settings.txt")
+                   Assert.Equal({"27C256~2 IC Part Number", "003~24 Serial Time-out", "True~40 autoconnect"}, {s(2), s(24), s(40)})
                    Assert.Equal("27C256", UI.Main().txtPartNumber.Text)
+                   Assert.True(UI.Main().chkQkConnect.Checked)
+                   Assert.Equal("003", PL2260B_Plus.My.MyProject.Forms.frmSerMon.mtxtSerReadTimeout.Text)
                End Sub)
     End Sub
 

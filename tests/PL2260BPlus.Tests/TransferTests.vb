@@ -22,12 +22,14 @@ Public Class TransferTests
                    Dim img = Enumerable.Range(0, &H2000).Select(Function(i) CByte((i * 7 + (i >> 8)) And 255)).ToArray()
                    Dim src = Path.Combine(UI.Dir, "img.bin"), dst = Path.Combine(UI.Dir, "ram.bin")
                    File.WriteAllBytes(src, img)
+                   UI.Answer("Cancel") ' a cancelled file dialog leaves the Data File field at C:\
+                   UI.Fire(f.btnLoadFile, "OnClick")
                    UI.Answer(src)
                    UI.Fire(f.btnLoadFile, "OnClick")
                    Assert.Equal("8192", f.txtFileBytes.Text)
                    Assert.Equal(img.Sum(Function(b) CInt(b)).ToString("X8").Insert(4, " "), f.txtFileCS.Text)
-                   Assert.Equal("0x" & Crc32a.ComputeChecksum(img).ToString("X8"), f.txtCRC32.Text)
-                   Assert.NotEqual("", f.txtFlukeSig.Text)
+                   Assert.Equal("0x6F8AE152", f.txtCRC32.Text)
+                   Assert.Equal("BD38", f.txtFlukeSig.Text)
                    Assert.Equal(f.txtFileCS.Text.Substring(5), f.txtRAMCS.Text)
                    UI.Answer("=U1", dst)
                    UI.Fire(f.btnCreateFile, "OnClick")
@@ -82,7 +84,7 @@ Public Class TransferTests
 
     ' View/Edit RAM: a page of the RAM is read (format 10), the next page shown; an edit goes back
     ' with Save Blk and is there when the page is read again; Restore undoes an unsaved edit;
-    ' Copy Hex and Copy ASCII put address-led rows on the clipboard.
+    ' Copy Hex and Copy ASCII put address-led rows on the clipboard; Exit, and it opens afresh.
     <Fact>
     Public Sub C11_HexEdit_PageEditSaveReadBackRestoreCopy()
         UI.Run(Sub()
@@ -107,10 +109,23 @@ Public Class TransferTests
                                                      hex = Clipboard.GetText()
                                                      UI.Fire(h.btnCopyASCII, "OnClick")
                                                      ascii = Clipboard.GetText()
-                                                     h.Close()
+                                                     UI.Answer("Yes") ' ignore the restored, unsaved page
+                                                     UI.Fire(h.btnExit, "OnClick")
                                                  End Sub
                    UI.Answer(edit)
                    UI.Fire(f.btnViewRAM, "OnClick")
+                   ' Exit hands back a working main window; the next opening starts anew at page 0.
+                   Assert.True(f.Enabled)
+                   Dim again As Action(Of Form) = Nothing, page As String = ""
+                   again = Sub(d)
+                               Dim h = DirectCast(d, frmHexEdit)
+                               If h.rtbAddr.Text = "012345" Then UI.Answer(again) : Return ' the designer's text until Load reads
+                               page = h.rtbAddr.Text.Substring(0, 6) & h.btnSave.Enabled
+                               UI.Fire(h.btnExit, "OnClick")
+                           End Sub
+                   UI.Answer(again)
+                   UI.Fire(f.btnViewRAM, "OnClick")
+                   Assert.Equal("00000xFalse", page)
                    Assert.Equal("41 42 00", reread)
                    Assert.Equal("41 42 00", restored)
                    Assert.StartsWith("00010x" & vbTab & "41" & vbTab & "42" & vbTab & "00", hex)

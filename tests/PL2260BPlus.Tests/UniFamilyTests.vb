@@ -28,11 +28,15 @@ Public Class UniFamilyTests
                End Sub)
     End Sub
 
-    ' A device chosen by maker and part goes out as 33], 34], R; Clear RAM ends with the 2F]
-    ' checksum and the electronic ID comes by 203].
+    ' A device chosen by maker and part (listed after a part that fills two rows, which is listed
+    ' once) goes out as 33], 34], R; Clear RAM ends with the 2F] checksum and the electronic ID
+    ' comes by 203].
     <Fact>
     Public Sub SelectDevice_ByCompanyAndPart_ChecksumAndId()
         UI.Run(Sub()
+                   Dim rows = File.ReadAllLines("UniFamily-Mem.csv").ToList()
+                   rows.Insert(6, "5,Intel,Mem,2716,EPROM,PLCC32,PLCC32 Adap,0079/0023,8.6,1,32,7")
+                   File.WriteAllLines("UniFamily-Mem.csv", rows)
                    Dim f = Connect()
                    UI.Answer(New Action(Of Form)(Sub(d)
                                                      Dim s = DirectCast(d, frmDevSelect)
@@ -41,6 +45,7 @@ Public Class UniFamilyTests
                                                      UI.Fire(s.btnOK, "OnClick")
                                                  End Sub))
                    UI.Fire(f.btnSelectDev, "OnClick")
+                   Assert.Equal("2764A", f.txtPartNumber.Text)
                    Assert.Equal("28", f.txtFam_Pin.Text)
                    Assert.Equal("2000", f.txtBlockSize.Text)
                    Assert.Equal("8 / Low", f.txtWordSize.Text)
