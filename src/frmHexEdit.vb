@@ -192,6 +192,9 @@ Public Class frmHexEdit
             With rtbHexTbl
                 'delete default selected char to replace with new key
                 .SelectionLength = 1
+                ' Red marks digits edited since the block was loaded; set on the char being replaced, since
+                ' Mono fails on an empty selection at a row's first place.
+                .SelectionColor = Color.Red
                 .SelectedText = ""
                 .Focus()
             End With
@@ -200,8 +203,6 @@ Public Class frmHexEdit
                 e.KeyChar = UCase(e.KeyChar)
             End If
             e.Handled = False
-            ' Red marks digits edited since the block was loaded.
-            rtbHexTbl.SelectionColor = Color.Red
             btnRestore.Enabled = True
         Else
             e.Handled = True

@@ -94,7 +94,7 @@ Private Sub btnLoadFile_Click(ByVal sender As System.Object, ByVal e As System.E
         'in temp folder with manual reads of chip.  Use "If" to 
         'bypass Open File dialog.
         If chkSameFile.Checked = False _
-               OrElse Mid(txtDataFile.Text, Len(txtDataFile.Text) - 3, 1) <> "." Then
+               OrElse Len(txtDataFile.Text) < 4 OrElse Mid(txtDataFile.Text, Len(txtDataFile.Text) - 3, 1) <> "." Then
 
             'Use Open File dialog
             If LogicDevice Then

@@ -24,8 +24,10 @@ Public Class TransferTests
                    File.WriteAllBytes(src, img)
                    UI.Answer("Cancel") ' a cancelled file dialog leaves the Data File field at C:\
                    UI.Fire(f.btnLoadFile, "OnClick")
+                   f.chkSameFile.Checked = True ' "Load same file again" with C:\ in Data File: the dialog still comes up
                    UI.Answer(src)
                    UI.Fire(f.btnLoadFile, "OnClick")
+                   Assert.Equal(src, f.txtDataFile.Text)
                    Assert.Equal("8192", f.txtFileBytes.Text)
                    Assert.Equal(img.Sum(Function(b) CInt(b)).ToString("X8").Insert(4, " "), f.txtFileCS.Text)
                    Assert.Equal("0x6F8AE152", f.txtCRC32.Text)
@@ -97,7 +99,13 @@ Public Class TransferTests
                                                      ' the form shows while its Load still reads the first page
                                                      If Not h.rtbAddr.Text.StartsWith("00000x") Then UI.Answer(edit) : Return
                                                      UI.Fire(h.btnNext, "OnClick")
-                                                     t.Select(0, 5) : t.SelectedText = "41 42"
+                                                     ' the first byte of a row typed as the keyboard does (WM_CHAR), the next one pasted
+                                                     t.Select(0, 0)
+                                                     For Each k In "5c"
+                                                         Dim m = Message.Create(t.Handle, &H102, New IntPtr(AscW(k)), IntPtr.Zero)
+                                                         t.GetType().GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(t, {m})
+                                                     Next
+                                                     t.Select(3, 2) : t.SelectedText = "42"
                                                      UI.Fire(h.btnSave, "OnClick")
                                                      UI.Fire(h.btnBack, "OnClick")
                                                      UI.Fire(h.btnNext, "OnClick")
@@ -126,10 +134,10 @@ Public Class TransferTests
                    UI.Answer(again)
                    UI.Fire(f.btnViewRAM, "OnClick")
                    Assert.Equal("00000xFalse", page)
-                   Assert.Equal("41 42 00", reread)
-                   Assert.Equal("41 42 00", restored)
-                   Assert.StartsWith("00010x" & vbTab & "41" & vbTab & "42" & vbTab & "00", hex)
-                   Assert.StartsWith("00010x" & vbTab & "AB", ascii)
+                   Assert.Equal("5C 42 00", reread)
+                   Assert.Equal("5C 42 00", restored)
+                   Assert.StartsWith("00010x" & vbTab & "5C" & vbTab & "42" & vbTab & "00", hex)
+                   Assert.StartsWith("00010x" & vbTab & "\B", ascii)
                End Sub)
     End Sub
 
