@@ -22,6 +22,7 @@ Module GetSaveSettings
             For intRow = 0 To intCount
                 arrWorksheet(intRow) = strReadLine.ReadLine()
             Next intRow
+            strReadLine.Close() 'Close the settings file
 
             ' Each line holds a value, then "~", then a label; only the text before the first "~"
             ' is read back. A line with no "~" makes the length -1 and Mid$ throws, and a value
@@ -69,9 +70,8 @@ Module GetSaveSettings
             frmHandshake.rbRtsCtsDtr.Checked = Mid$(arrWorksheet(33), 1, InStr(arrWorksheet(33), "~") - 1)
             frmHandshake.rbXonXoffRTS.Checked = Mid$(arrWorksheet(34), 1, InStr(arrWorksheet(34), "~") - 1)
             strCRC32PathFile = Mid$(arrWorksheet(35), 1, InStr(arrWorksheet(35), "~") - 1)
-            ' This tests the whole line, not the value before "~", so a line that is only "~35
-            ' ..." keeps an empty path.
-            If arrWorksheet(35) = "" Then strCRC32PathFile = My.Computer.FileSystem.SpecialDirectories.MyDocuments
+            ' An empty saved path falls back to the user's Documents folder.
+            If strCRC32PathFile = "" Then strCRC32PathFile = My.Computer.FileSystem.SpecialDirectories.MyDocuments
             frmIOFormat.mtxtRecLength.Text = Mid$(arrWorksheet(36), 1, InStr(arrWorksheet(36), "~") - 1)
             frmMainMenu.chkDirectFileDialog.Checked = Mid$(arrWorksheet(37), 1, InStr(arrWorksheet(37), "~") - 1)
             strSavedCommPort = Mid$(arrWorksheet(38), 1, InStr(arrWorksheet(38), "~") - 1)
@@ -92,7 +92,6 @@ Module GetSaveSettings
             grpExtrasState = Mid$(arrWorksheet(41), 1, InStr(arrWorksheet(41), "~") - 1)
             grpMoreState = Mid$(arrWorksheet(42), 1, InStr(arrWorksheet(42), "~") - 1)
             frmMainMenu.chkAutoPoll.Checked = Mid$(arrWorksheet(43), 1, InStr(arrWorksheet(43), "~") - 1)
-            strReadLine.Close() 'Close the settings file
         End If
     End Sub
 

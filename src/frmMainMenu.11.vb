@@ -321,7 +321,7 @@ Partial Public Class frmMainMenu
                 EnableDisableButtons(False)
             End If
         Else
-            Select Case SerialPort1.BaudRate
+            Select Case ButtonName.Text
                 Case "9600" : SerialPort1.BaudRate = 9600
                 Case "19200" : SerialPort1.BaudRate = 19200
                 Case "38400" : SerialPort1.BaudRate = 38400

@@ -230,7 +230,7 @@ Partial Public Class frmMainMenu
             Else
 
                 If grpExtras.Visible Then
-                    Me.Size = New Size(Me.Width, MoreHt)
+                    Me.Size = New Size(Me.Width, Extraht)
 
                 End If
             End If

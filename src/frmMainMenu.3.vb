@@ -19,7 +19,7 @@ Partial Public Class frmMainMenu
         MoreHt = dh * 900
 
         ExtraWt = dw * 1000
-        Extraht = MoreHt * dh
+        Extraht = MoreHt
 
         Me.Size = New System.Drawing.Size(MainWt, MainHt)
 

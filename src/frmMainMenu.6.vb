@@ -476,7 +476,7 @@ Partial Public Class frmMainMenu
                                ex.Message, CriticalOKOnly, "Open Serial Port")
                         strCmdStatus = "Fail"
                         comport = ""
-                        Exit Sub
+                        GoTo ExitButton
                     End Try
 
                     strRead = ""

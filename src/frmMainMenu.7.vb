@@ -57,7 +57,7 @@ Partial Public Class frmMainMenu
                     Send_CommPort(strCmd, "Short")             'reset ram space
                 End If
 
-                If strModel = "Series 22" Or strModel = "201" And UCase(strCmdStatus) <> "FAIL" Then
+                If (strModel = "Series 22" Or strModel = "201") And UCase(strCmdStatus) <> "FAIL" Then
                     strCmd = "S"
                     Send_CommPort(strCmd, "Long")                         'program this address
                 End If
@@ -67,7 +67,7 @@ Partial Public Class frmMainMenu
                     txtRAMSize.Text = strBinAddr & "kB"
                 End If
                 ' On the Series 22 the 64k probe (address FFFE) steps one byte past instead of
-                ' doubling, so the next size is 131074 and its probe address is 20000.
+                ' doubling, so the next size is 65537 (probe address FFFF), then 131074 (20000).
                 If strModel = "Series 22" And UCase(strCmdStatus) <> "FAIL" And Hex(iBaAddr - 2) = "FFFE" Then
                     iBaAddr = iBaAddr + 1
                 ElseIf iBaAddr < 1048756 Then
@@ -80,7 +80,7 @@ Partial Public Class frmMainMenu
             ' Drops the last two characters and converts the kB figure back to a byte count in
             ' hex, e.g. "32kB" gives "32kB / 8000Hex". If no probe passed, "4 kBytes" becomes "4
             ' kByt", Val reads 4, and the result is "4 kBytes / 1000Hex".
-            txtRAMSize.Text = txtRAMSize.Text & " / " & Hex(Val(Mid(txtRAMSize.Text, 1, Len(txtRAMSize.Text) - 2) * 1024))
+            txtRAMSize.Text = txtRAMSize.Text & " / " & Hex(Val(Mid(txtRAMSize.Text, 1, Len(txtRAMSize.Text) - 2)) * 1024)
             txtRAMSize.Text = txtRAMSize.Text & "Hex"
             RAMTest = False
 
@@ -192,7 +192,7 @@ Partial Public Class frmMainMenu
                     SerialPort1.ReadTimeout = CInt(Val(answer) * 1000)
 
                     Dim blocksize As UInt32
-                    blocksize = Convert.ToUInt32(txtBlockSize.Text, 16)
+                    If txtBlockSize.Text <> "" Then blocksize = Convert.ToUInt32(txtBlockSize.Text, 16)
                     ' 65535 is 0xFFFF. Only blocks above 64k show the wait window.
                     If blocksize > 65535 Then 'bigger than 64k - display wait msg
                         My.Forms.frmWait.lblMsg.Text = "Awaiting Programmer for up to " & Val(SerialPort1.ReadTimeout) / 1000 & " secs." & vbCrLf
@@ -272,12 +272,16 @@ Partial Public Class frmMainMenu
                 Else
                     strRead = ""
                     ' Stag3000 replies are read as raw characters until the ">" prompt arrives.
-                    ' ReadTimeout only affects the ReadChar calls, not this wait.
+                    ' The wait for the first bytes ends after ReadTimeout, and each wait for more
+                    ' after 5 s, with the timeout message below.
+                    dtTime = Now.AddMilliseconds(SerialPort1.ReadTimeout)
                     Do Until SerialPort1.BytesToRead > 1
+                        If Now > dtTime Then Throw New TimeoutException()
                         Application.DoEvents()
                     Loop
                     SerialPort1.ReadTimeout = 5000
                     Do
+                        strRead = strRead & Chr(SerialPort1.ReadChar())
                         For i = 1 To SerialPort1.BytesToRead
                             strRead = strRead & Chr(SerialPort1.ReadChar())
                         Next
@@ -370,7 +374,11 @@ Partial Public Class frmMainMenu
                     wait(100)
                     My.Forms.frmSerMon.rtbSend.Text = "X" & Cr & vbCrLf & My.Forms.frmSerMon.rtbSend.Text
                     SerialPort1.Write("X" & vbCr)
-                    strRead = SerialPort1.ReadLine()
+                    Try
+                        strRead = SerialPort1.ReadLine()
+                    Catch ex As System.TimeoutException
+                        strRead = "" ' no code came back: reported as an unknown error below
+                    End Try
                     If Strings.Right(strRead, 1) = vbCr Then strRead1 = Strings.Left(strRead, Len(strRead) - 1) & Cr & Lf
                     strRead1 = Replace(strRead1, Chr(13), Cr)
                     strRead1 = Replace(strRead1, Chr(27), Esc)

@@ -48,7 +48,7 @@ Partial Public Class frmMainMenu
     ''' characters. The function writes into the buffer and returns the path length, so the buffer
     ''' must already hold at least nSize characters.
     ''' </summary>
-    Private Declare Ansi Function GetWindowsDirectory Lib "kernel32" Alias "GetWindowsDirectoryA" (ByVal lpBuffer As String, ByVal nSize As Long) As Long
+    Private Declare Ansi Function GetWindowsDirectory Lib "kernel32" Alias "GetWindowsDirectoryA" (ByVal lpBuffer As String, ByVal nSize As Integer) As Integer
 
     ''' <summary>
     ''' Every designer control field is Nothing until InitializeComponent runs, so any setup that

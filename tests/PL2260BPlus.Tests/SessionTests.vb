@@ -36,8 +36,8 @@ Public Class SessionTests
                End Sub)
     End Sub
 
-    ' Connected: a baud change is cancelled back; a port deselection is accepted and drops the
-    ' connection, disabling the operation buttons.
+    ' Connected: a baud change is cancelled back (with Auto Poll ticked it goes to the port); a port
+    ' deselection is accepted and drops the connection, disabling the operation buttons.
     <Fact>
     Public Sub A3_PortOrBaudChangeWhileConnected_AsksAndUndoesOrDisconnects()
         UI.Run(Sub()
@@ -47,6 +47,10 @@ Public Class SessionTests
                    Assert.True(UI.Said("Selected Baud Rate has changed."))
                    Assert.True(f.rbtBaud9600.Checked)
                    Assert.True(f.btnChkSum.Enabled)
+                   f.chkAutoPoll.Checked = True
+                   UI.Fire(f.rbtBaud19200, "OnClick")
+                   Assert.Equal(19200, f.SerialPort1.BaudRate)
+                   f.chkAutoPoll.Checked = False
                    UI.Answer("OK")
                    f.lbxCOMMPort.SelectedIndex = -1
                    Assert.True(UI.Said("Selected Serial Port has changed or has been deselected."))
@@ -56,7 +60,8 @@ Public Class SessionTests
     End Sub
 
     ' Saved port, Fam/Pin code and Auto Poll: the start polls the programmer, then connects and
-    ' fills version, RAM size, block size and word size from it.
+    ' fills version, RAM size, block size and word size from it. A Series 22 connection ends its
+    ' RAM probe at the first address the programmer refuses.
     <Fact>
     Public Sub A4_AutoPollAtStart_ConnectsWithFamPin()
         UI.Run(Sub()
@@ -69,6 +74,9 @@ Public Class SessionTests
                    Assert.Equal("128kB / 20000Hex", f.txtRAMSize.Text)
                    Assert.Equal("2000", f.txtBlockSize.Text)
                    Assert.Equal("8 / Low", f.txtWordSize.Text)
+                   UI.PickModel("Series 22")
+                   UI.Connect(Line())
+                   Assert.StartsWith("64", f.txtRAMSize.Text)
                End Sub)
     End Sub
 
@@ -177,7 +185,8 @@ Public Class SessionTests
     End Sub
 
     ' A raw command the programmer does not know: sent and answered in the monitor, then the
-    ' program's own message.
+    ' program's own message. A long read with no block size; a Stag3000 that does not answer (a
+    ' bare CR) gives the timeout question.
     <Fact>
     Public Sub C13_SendCommand_UnknownGetsNotRecognized()
         UI.Run(Sub()
@@ -188,6 +197,15 @@ Public Class SessionTests
                    Dim m = PL2260B_Plus.My.MyProject.Forms.frmSerMon
                    Assert.StartsWith("ZZcr", m.rtbSend.Text)
                    Assert.StartsWith("?crlf", m.rtbReceive.Text)
+                   f.chkLRead.Checked = True
+                   UI.Answer("=U", "OK")
+                   UI.Fire(f.btnSendCmd, "OnClick")
+                   Assert.StartsWith(">crlf", m.rtbReceive.Text)
+                   UI.PickModel("Stag3000")
+                   UI.Connect(Line())
+                   UI.Answer("=Chr(13)", "OK", "No")
+                   UI.Fire(f.btnSendCmd, "OnClick")
+                   Assert.True(UI.Said("Timeout seconds exceeded!"), String.Join(" | ", UI.Seen))
                End Sub)
     End Sub
 
