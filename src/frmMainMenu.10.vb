@@ -6,7 +6,7 @@ Partial Public Class frmMainMenu
 #Region "LogicPak Functions"
     ''' <summary>
     ''' Runs E1], option 7, the fuse choice, 4 and a carriage return in that order, each step
-    ''' waiting for its prompt. On return strCmdStatus is "Pass", "Fail", "FAIL" or "ERRORCODE".
+    ''' waiting for its prompt. On return strCmdStatus is "Pass", "Fail" or "ERRORCODE".
     ''' </summary>
     Public Sub LPak_TerminalBurn()
         Dim sMsg As String, MsgStr As String = ""
@@ -44,10 +44,10 @@ Partial Public Class frmMainMenu
         strCmd = Replace(strCmd, vbCr, Cr)
         frmSerMon.rtbSend.Text = strCmd & vbCrLf & frmSerMon.rtbSend.Text
         MsgStr = StrDup(15, "-") & vbCrLf & "***E1]{cr}: "
-E1Loop: 'Loop here until "Command" is found in the response
-        ' start_time is reset on every pass, so the check below measures one pass (about two
-        ' seconds), not the total time spent waiting for the prompt.
+        ' start_time is set once before the loop, so the check below measures the whole wait for
+        ' the prompt.
         start_time = VB.DateAndTime.Now
+E1Loop: 'Loop here until "Command" is found in the response
         strRead = "" : strRead1 = ""
         wait(2000) 'Give some time for controller to complete operations 
         For i = 1 To SerialPort1.BytesToRead
@@ -69,7 +69,7 @@ E1Loop: 'Loop here until "Command" is found in the response
             MsgStr = "Timeout seconds exceeded! " & Val(frmSerMon.mtxtSerReadTimeout.Text) & vbCrLf & vbCrLf & vbTab & "Extend timeout wait period for this current operation?" & vbCrLf
             ' Style 4 is Yes/No and 6 is Yes; Yes restarts the pass with a fresh start_time.
             sMsg = CInt(MsgBox(MsgStr, 4, "Extend Wait Period?"))
-            If sMsg = 6 Then GoTo E1Loop
+            If sMsg = 6 Then start_time = VB.DateAndTime.Now : GoTo E1Loop
             strCmdStatus = "Fail"
             GoTo WrapUpGoTo
         End If
@@ -95,7 +95,8 @@ E1Loop: 'Loop here until "Command" is found in the response
         strCmd = "7"
         SerialPort1.Write(strCmd)
         frmSerMon.rtbSend.Text = strCmd & vbCrLf & frmSerMon.rtbSend.Text
-Apos: 'Loop here until "Option:" is found in the response
+        start_time = VB.DateAndTime.Now
+Apos: 'Loop here until "Option:" or an error is found in the response
         strRead = "" : strRead1 = ""
         wait(500)
         For i = 1 To SerialPort1.BytesToRead
@@ -112,10 +113,11 @@ Apos: 'Loop here until "Option:" is found in the response
         frmSerMon.rtbReceive.Text = StrDup(15, "-") & vbCrLf & "***7: " & strRead & vbCrLf & frmSerMon.rtbReceive.Text
         Application.DoEvents()
         wait(500) 'Give some time for controller to complete operations
-        If InStr(UCase(strRead1), "OPTION:") = 0 Then
+        If InStr(UCase(strRead1), "OPTION:") = 0 And InStr(UCase(strRead1), "ERROR") = 0 Then
             MsgStr = StrDup(15, "-") & vbCrLf & "***Loop after '7' (500ms later): "
             frmSerMon.rtbReceive.Text = MsgStr & vbCrLf & frmSerMon.rtbReceive.Text
             Application.DoEvents()
+            If LPak_TimedOut(tmrTimeout) Then strCmdStatus = "Fail" : GoTo WrapUpGoTo
             GoTo Apos
         End If
         If Not InStr(UCase(strRead1), "ERROR") = 0 Then
@@ -132,8 +134,9 @@ Apos: 'Loop here until "Option:" is found in the response
         SerialPort1.Write(strCmd)
         frmSerMon.rtbSend.Text = strCmd & vbCrLf & frmSerMon.rtbSend.Text
         strRead = "" : strRead1 = ""
-        ' No timeout here: this loop ends only when COMMAND appears, and the Apos loop
-        ' likewise only on OPTION:.
+        ' This loop ends when COMMAND appears, or when tmrTimeout passes and the user does not
+        ' extend the wait.
+        start_time = VB.DateAndTime.Now
         Do
             strRead = "" : strRead1 = ""
             wait(500)
@@ -157,6 +160,7 @@ Apos: 'Loop here until "Option:" is found in the response
             MsgStr = StrDup(15, "-") & vbCrLf & "***Loop after " & strCmd & " (500ms later): "
             frmSerMon.rtbReceive.Text = MsgStr & vbCrLf & frmSerMon.rtbReceive.Text
             Application.DoEvents()
+            If LPak_TimedOut(tmrTimeout) Then strCmdStatus = "Fail" : GoTo WrapUpGoTo
         Loop
         If Not InStr(UCase(strRead1), "ERROR") = 0 Then
             Beep()
@@ -225,8 +229,8 @@ CRLoop1: 'Loop here if Command prompt not found
             If Not (InStr(UCase(strRead1), "F")) = 0 Then
                 strCmdStatus = "ERRORCODE"
             ElseIf Not InStr(UCase(strRead1), "NON BLANK") = 0 Then
-                ' MsgStr holds the answer here; 6 is Yes. On No, strCmdStatus keeps the "Pass"
-                ' set earlier and flow drops to WrapUpGoTo.
+                ' MsgStr holds the answer here; 6 is Yes. On No, strCmdStatus becomes "Fail" and
+                ' flow drops to WrapUpGoTo.
                 MsgStr = CInt(MsgBox("Device is non-blank! Continue wth Programming?", MsgBoxStyle.YesNo Or MsgBoxStyle.Critical))
                 If MsgStr = 6 Then 'Yes
                     strCmd = vbCr
@@ -237,6 +241,7 @@ CRLoop1: 'Loop here if Command prompt not found
                     Application.DoEvents()
                     GoTo CRLoop1
                 End If
+                strCmdStatus = "Fail"
             ElseIf InStr(UCase(strRead1), "COMMAND ") = 0 Then
                 MsgStr = StrDup(15, "-") & vbCrLf & "***Loop after {cr} (1000ms later): "
                 frmSerMon.rtbReceive.Text = MsgStr & vbCrLf & frmSerMon.rtbReceive.Text
@@ -245,7 +250,7 @@ CRLoop1: 'Loop here if Command prompt not found
             ElseIf Not InStr(UCase(strRead1), "ERROR") = 0 Then
                 Beep()
                 MsgBox("A problem was encountered - refer to the following message:" & vbCrLf & strRead, MsgBoxStyle.Critical, "Error Encountered")
-                strCmdStatus = "FAIL"
+                strCmdStatus = "Fail"
             End If
         Catch ex1 As TimeoutException
             Beep()
@@ -258,10 +263,11 @@ CRLoop1: 'Loop here if Command prompt not found
             MsgBox(ex.Message & "Unable to read from Programmer!" & vbCrLf & "Check connections, baud rate, Programmer in Remote mode." & vbCrLf & ex.Message, CriticalOKOnly)
             strCmdStatus = "Fail"
             WaitMsg("Off")
+            Exit Sub
         End Try
 
-' Every path after the port is open reaches this label, so Esc is sent whether the burn passed or
-' failed.
+' Every path after the port is open, but for a failed read that closed it, reaches this label, so
+' Esc is sent whether the burn passed or failed.
 WrapUpGoTo:
         strCmd = ChrW(27)
         SerialPort1.Write(strCmd)
@@ -284,6 +290,18 @@ WrapUpGoTo:
         Application.DoEvents()
 
     End Sub
+
+    ''' <summary>
+    ''' True once more than tmrTimeout seconds have passed since start_time and the user does not
+    ''' extend the wait; Yes starts the wait period again.
+    ''' </summary>
+    Private Function LPak_TimedOut(ByVal tmrTimeout As Integer) As Boolean
+        elapsed_time = VB.DateAndTime.Now.Subtract(start_time)
+        If elapsed_time.TotalSeconds <= tmrTimeout Then Return False
+        If MsgBox("Timeout seconds exceeded! " & tmrTimeout & vbCrLf & vbCrLf & vbTab & "Extend timeout wait period for this current operation?" & vbCrLf, 4, "Extend Wait Period?") <> 6 Then Return True
+        start_time = VB.DateAndTime.Now
+        Return False
+    End Function
 #End Region
 
     Private Sub btnDevID_Click(sender As Object, e As EventArgs) Handles btnDevID.Click

@@ -320,8 +320,8 @@ Partial Public Class frmMainMenu
         Try
             strResponse = SerialPort1.ReadExisting
             wait(500)
-            Do While SerialPort1.ReadBufferSize = 0
-                strResponse = strResponse & SerialPort1.ReadExisting
+            Do While strResponse = ""
+                strResponse = strResponse & SerialPort1.ReadLine
             Loop
         Catch ex As Exception
             MsgBox("No response received from Programmer!" + Chr(13) + Chr(10) + _

@@ -175,6 +175,7 @@ TryAgain:
                                 strError = strError & vbCrLf & str2 'next line
                                 str2 = stream.ReadLine() ' read next line
                             End While
+                            stream.Close()
                             Beep()
                             MsgBox(strError, InfoOKOnly, "Error Definition")
                             Exit Sub
@@ -182,6 +183,7 @@ TryAgain:
                     End If
                 End If
             End While
+            stream.Close()
             ' On a miss, programmers with any of the bits &H1A rescan the file once with
             ' DecProgTest = &H100. Since &H100 And &H1A = 0, the second pass cannot loop again.
             ' DecProgTest keeps the value &H100 after this call.

@@ -440,7 +440,8 @@ Partial Public Class frmMainMenu
         If strModel <> "LogicPak" Then
             Call Send_CommPort(strCmd, "Long")
             ' Replies 21 and 22 return quietly with Fail set; the caller stops on 21 and retries
-            ' on 22.
+            ' on 22, so the wait message is turned off on 21.
+            If strCmdStatus = "Fail" And strRead = "21" Then Call WaitMsg("Off")
             If strCmdStatus = "Fail" And (strRead = "22" Or strRead = "21") Then Exit Sub   'Programmer cmd buffer over flow
             If strCmdStatus = "Fail" And strRead <> "22" Then
                 Beep()

@@ -96,6 +96,27 @@ Public Class OperationTests
                End Sub)
     End Sub
 
+    ' LogicPak burns through its terminal menu, starting with E1]; a programmer that never shows
+    ' the COMMAND prompt after it times out after the Serial Monitor's seconds, and No abandons
+    ' the burn.
+    <Fact>
+    Public Sub C9_LogicPak_NoPromptAfterE1_TimesOut()
+        UI.Run(Sub()
+                   Dim port = UI.Line(98)
+                   Dim f = UI.PickModel("LogicPak")
+                   f.txtFam_Pin.Text = "0019/0030"
+                   UI.Connect(port)
+                   UI.Fire(f.btnSendFamPin, "OnClick")
+                   UI.Fire(f.btnViewCOMM, "OnClick")
+                   PL2260B_Plus.My.MyProject.Forms.frmSerMon.mtxtSerReadTimeout.Text = "003"
+                   UI.Seen.Clear()
+                   UI.Answer("No")
+                   UI.Fire(f.btnProgDev, "OnClick")
+                   Assert.Equal({"Extend Wait Period?", "Program IC Device"}, UI.Seen.Select(Function(s) s.Substring(0, s.IndexOf(":"c))))
+                   Assert.True(UI.Said("Did not successfully program Device!"), String.Join(" | ", UI.Seen))
+               End Sub, 60)
+    End Sub
+
     ' The electronic ID read from the chip goes to the ID box and opens the cross-reference.
     <Fact>
     Public Sub C8_DeviceID_ThenCrossReference()
