@@ -335,6 +335,8 @@ Public Class frmDevSelect
         ADDV = ""
         IndexVoffset = 0
         ReDim indexVOffsetArray(FileLength)
+        ' The list built below holds adapter items whenever the adapter box has text.
+        bDevListedByMdl = Not (txtModule.Text = "" Or txtModule.Text = "#N/A")
         For j = 2 To FileLength
             ' "#N/A" in the adapter box counts as empty, so the maker listing is used.
             If txtModule.Text = "" Or String.IsNullOrEmpty(txtModule.Text) Or txtModule.Text = "#N/A" Then
@@ -668,6 +670,14 @@ devfound:
         Dim Line02 As Integer
         Dim j As Integer
         dummyText = lstPartNumber.SelectedItem
+        ' UniFamily items listed by maker read "PN, Pkg, Pin, Ver" and hold no F/P, so it is read
+        ' from the part's row, found as btnOK_Click finds it.
+        If bUniFamily = True And chkUSiteDetail.Checked = False And bDevListedByMdl = False Then
+            dummyText = Device(indexVOffsetArray(lstPartNumber.SelectedIndex) + lstPartNumber.SelectedIndex + Index, FPCol)
+            GoTo FPfound
+        End If
+        ' Adapter items start with the maker, which is dropped first.
+        If bDevListedByMdl = True Then dummyText = Microsoft.VisualBasic.Mid(dummyText, InStr(dummyText, ",") + 2)
         ' Walks to the fourth comma field of "PN, Pkg, Adapter, F/P, Ver". Each Mid drops the last
         ' character, which does no harm because the last step cuts at a comma. Example: "X1,
         ' DIP28, A5, 12, V3" yields "12".
@@ -679,6 +689,7 @@ devfound:
         dummyText = Microsoft.VisualBasic.Mid(dummyText, Line02, Len(dummyText) - Line02)
         Line02 = InStr(dummyText, ",")
         dummyText = Microsoft.VisualBasic.Mid(dummyText, 1, Line02 - 1)
+FPfound:
         txtFPQty.Text = ""
         lstOthers.Items.Clear()
         For j = 2 To FileLength

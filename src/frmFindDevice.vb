@@ -148,6 +148,8 @@ Public Class frmFindDevice
                     FindPNMatches(DeviceFileName, strModelDevListFileName, "P/N", txtICPN.Text)
                     ' Reset so the next slot is searched only if it matches too.
                     blnFound = False
+                    ' FindPNMatches has refused the version, so no other list is searched.
+                    If Not txtVer.Text = "" And Val(txtVer.Text) = 0 Then Exit For
                 End If
             Next i
         ElseIf rbWallChart.Checked Then
@@ -213,6 +215,8 @@ Public Class frmFindDevice
         End If
 
         Beep()
+        ' Counted before the not-found line is added.
+        txtQty.Text = lstDevices.Items.Count
         If lstDevices.Items.Count = 0 Then
             lstDevices.Items.Add("***P/N not found!")
             txtICPN.SelectAll()
@@ -220,7 +224,6 @@ Public Class frmFindDevice
         ' Decides which box Save List offers as the file name.
         strLastUsed = "ICPN"
 
-        txtQty.Text = lstDevices.Items.Count
         Me.Cursor = Cursors.Default
     End Sub
     ''' <summary>
@@ -800,16 +803,17 @@ lb:
             End Select
 
             FindPNMatches(strDeviceFileName, strModelDevListFileName, "Module", txtModule.Text)
+            If Not txtVer.Text = "" And Val(txtVer.Text) = 0 Then Exit For
         Next i
         Beep()
 
+        txtQty.Text = lstDevices.Items.Count
         If lstDevices.Items.Count = 0 Then
             lstDevices.Items.Add("***Module not found!")
             txtModule.SelectAll()
         End If
         strLastUsed = "Module"
 
-        txtQty.Text = lstDevices.Items.Count
         Me.Cursor = Cursors.Default
     End Sub
 

@@ -164,15 +164,15 @@ Partial Public Class frmMainMenu
             MfgEndInfo = 5
         End If
         '
-        'lines() will be an array containing each row of the input file.
-        lines = System.IO.File.ReadAllLines(strFePart)
-        ' Sizes words() from the raw line count; blank lines are skipped by the parser, so spare
-        ' rows stay empty.
-        nRowsPPL_PPrt = lines.Length
-        ' Write elements into the array.
-        ReDim words(nRowsPPL_PPrt, MfgEndInfo)
-        '
         Try
+            'lines() will be an array containing each row of the input file.
+            lines = System.IO.File.ReadAllLines(strFePart)
+            ' Sizes words() from the raw line count; blank lines are skipped by the parser, so spare
+            ' rows stay empty.
+            nRowsPPL_PPrt = lines.Length
+            ' Write elements into the array.
+            ReDim words(nRowsPPL_PPrt, MfgEndInfo)
+            '
 
             Using MyReader As New Microsoft.VisualBasic.FileIO.TextFieldParser(strFePart)
                 MyReader.TextFieldType = FileIO.FieldType.Delimited

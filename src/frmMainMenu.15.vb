@@ -55,14 +55,14 @@ Partial Public Class frmMainMenu
             End If
         End If
 
-        ' This read only sizes the array: one row per physical line, with row 0 left unused
-        ' because parsing starts at row 1. The array's width is IC_ID, so a line with more fields
-        ' than IC_ID goes past the array and ends up in the outer Catch, which aborts.
-        Arr = IO.File.ReadAllLines(strPN)
-        wD = Arr.Length
-        ReDim ArrFile(wD, IC_ID)
-
         Try
+            ' This read only sizes the array: one row per physical line, with row 0 left unused
+            ' because parsing starts at row 1. The array's width is IC_ID, so a line with more
+            ' fields than IC_ID goes past the array and ends up in the outer Catch, which aborts.
+            Arr = IO.File.ReadAllLines(strPN)
+            wD = Arr.Length
+            ReDim ArrFile(wD, IC_ID)
+
             ' Construct TextFieldParser Object
             Using MyReader = New Microsoft.VisualBasic.FileIO.TextFieldParser(strPN)
 
@@ -122,7 +122,7 @@ Partial Public Class frmMainMenu
                 If ArrFile(iX, Manufacturer) <> "0000" And ArrFile(iX, Manufacturer) <> "XXXX" Then
                     ' Pads to 10- and 15-character columns so the rows line up under the heading
                     ' added above.
-                    strOutput = strICPartNumber & Space(10 - Len(strICPartNumber)) & " - " & ArrFile(iX, 2) & Space(15 - Len(ArrFile(iX, 2))) & " - "
+                    strOutput = strICPartNumber & Space(Math.Max(10 - Len(strICPartNumber), 0)) & " - " & ArrFile(iX, 2) & Space(Math.Max(15 - Len(ArrFile(iX, 2)), 0)) & " - "
                     ' Longer part numbers are cut to 10 characters to keep the ID column aligned.
                     If Len(ArrFile(iX, Part_Num)) > 10 Then
                         strOutput &= Mid(ArrFile(iX, Part_Num), 1, 10) & " - " & ArrFile(iX, Manufacturer)

@@ -243,7 +243,7 @@ Partial Public Class frmMainMenu
 
         If bUniFamily Then
             If txtCompany.Text = "" Or txtPartNumber.Text = "" Then
-                Beep() : MsgBox("Company or P/N not found!. Will Abort.", vbCritical)
+                Beep() : MsgBox("Company or P/N not found!. Will Abort.", vbCritical) : strCmdStatus = "Fail"
                 Exit Sub
             End If
             strCmd = txtCompany.Text & "33]"

@@ -66,11 +66,13 @@ Public Class DeviceSetupTests
 
     ' Clicking the adapter box takes the selected part's adapter (past the rows the version limit
     ' hides); a double-click lists that adapter's parts of every maker, and the chosen row is copied.
+    ' Reopened: the box cleared and filled by a click, picking another maker lists the adapter's
+    ' parts too; the parts with the chosen one's Fam/Pin are shown and the chosen row is copied.
     <Fact>
     Public Sub B1_SelectDevice_ByAdapter()
         UI.Run(Sub()
                    Dim f = UI.Main()
-                   Dim listed = 0
+                   Dim listed = 0, others = 0
                    UI.Answer(New Action(Of Form)(Sub(d)
                                                      Dim s = DirectCast(d, frmDevSelect)
                                                      s.txtVer.Text = "4.9"
@@ -82,11 +84,27 @@ Public Class DeviceSetupTests
                                                      listed = s.lstPartNumber.Items.Count
                                                      s.lstPartNumber.SelectedIndex = 1 ' Atmel, AT28C64, PLCC32
                                                      UI.Fire(s.btnOK, "OnClick")
+                                                 End Sub), New Action(Of Form)(Sub(d)
+                                                     Dim s = DirectCast(d, frmDevSelect)
+                                                     UI.Fire(s.btnClrTxtModule, "OnClick")
+                                                     s.lstCompany.SelectedItem = "AMD"
+                                                     s.lstPartNumber.SelectedIndex = 0
+                                                     UI.Fire(s.txtModule, "OnClick")
+                                                     s.lstCompany.SelectedItem = "Atmel"
+                                                     s.lstPartNumber.SelectedIndex = 1 ' Atmel, AT28C64, PLCC32
+                                                     UI.Fire(s.btnShowOthers, "OnClick")
+                                                     others = s.lstOthers.Items.Count ' DIP28 and PLCC32
+                                                     UI.Fire(s.btnOK, "OnClick")
                                                  End Sub))
                    UI.Fire(f.btnSelectDev, "OnClick")
                    Assert.Equal(2, listed)
                    Assert.Equal({"Atmel", "AT28C64", "PLCC32", "ADP-PLCC32"},
                                 {f.txtCompany.Text, f.txtPartNumber.Text, f.txtPackage.Text, f.txtAdapter.Text})
+                   f.txtCompany.Text = ""
+                   UI.Fire(f.btnSelectDev, "OnClick")
+                   Assert.Equal({"Atmel", "AT28C64", "PLCC32", "ADP-PLCC32"},
+                                {f.txtCompany.Text, f.txtPartNumber.Text, f.txtPackage.Text, f.txtAdapter.Text})
+                   Assert.Equal(2, others)
                End Sub)
     End Sub
 
@@ -115,7 +133,7 @@ Public Class DeviceSetupTests
     End Sub
 
     ' A module search reads every programmer's list; the wall chart's size search and Save List
-    ' write the found rows under their heading.
+    ' write the found rows under their heading; a version that is no number is refused once.
     <Fact>
     Public Sub B2_FindDevice_ModuleAllListsAndWallChartSizeSaved()
         UI.Run(Sub()
@@ -129,9 +147,12 @@ Public Class DeviceSetupTests
                                                      s.txtSizeArray.Text = "8192*8"
                                                      UI.Fire(s.btnFindArray, "OnClick")
                                                      UI.Fire(s.btnSaveList, "OnClick")
+                                                     s.txtVer.Text = "x"
+                                                     UI.Fire(s.btnFindModule, "OnClick")
                                                      s.Close()
                                                  End Sub), saved, "OK")
                    UI.Fire(f.btnFindDevice, "OnClick")
+                   Assert.Equal(1, UI.Seen.Where(Function(s) s.Contains("Version must be numeric only!")).Count())
                    Assert.True(modules > 20)
                    Dim lines = File.ReadAllLines(saved)
                    Assert.StartsWith("Mfg,", lines(0))
@@ -215,6 +236,15 @@ Public Class DeviceSetupTests
                    f.txtPartNumber.Text = "AM27C512"
                    UI.Fire(f.txtDevID, "OnDoubleClick")
                    Assert.Equal(3, list.Items.Cast(Of String).Count(Function(s) s.StartsWith("AM27C512   - AMD") AndAlso s.EndsWith("- 0191")))
+                   ' A missing ID file is reported and skipped; a long P/N and maker are listed.
+                   File.Delete("GQ-4X-Ver6_38_ChipID.csv")
+                   File.AppendAllText("212-V5.3-Mem-upload.csv", "9,Advanced Micro Devices,AM27C512-150DC,0079/0036,0191" & vbCrLf)
+                   f.txtPartNumber.Text = "AM27C512-150DC"
+                   UI.Fire(f.txtDevID, "OnDoubleClick")
+                   Assert.Contains("AM27C512-150DC - Advanced Micro Devices - AM27C512-1 - 0191", list.Items.Cast(Of String))
+                   f.txtDevID.Text = "8908"
+                   UI.Fire(f.txtDevID, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+                   Assert.Equal(2, UI.Seen.Where(Function(s) s.Contains("Error reading IC part numbers File: GQ-4X-Ver6_38_ChipID.csv")).Count())
                End Sub)
     End Sub
 

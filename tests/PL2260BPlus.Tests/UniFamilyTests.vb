@@ -29,8 +29,8 @@ Public Class UniFamilyTests
     End Sub
 
     ' A device chosen by maker and part (listed after a part that fills two rows, which is listed
-    ' once) goes out as 33], 34], R; Clear RAM ends with the 2F] checksum and the electronic ID
-    ' comes by 203].
+    ' once; the parts with its Fam/Pin shown) goes out as 33], 34], R; Clear RAM ends with the 2F]
+    ' checksum and the electronic ID comes by 203]; with no company, Copy Device to RAM aborts.
     <Fact>
     Public Sub SelectDevice_ByCompanyAndPart_ChecksumAndId()
         UI.Run(Sub()
@@ -38,13 +38,18 @@ Public Class UniFamilyTests
                    rows.Insert(6, "5,Intel,Mem,2716,EPROM,PLCC32,PLCC32 Adap,0079/0023,8.6,1,32,7")
                    File.WriteAllLines("UniFamily-Mem.csv", rows)
                    Dim f = Connect()
+                   Dim others As New List(Of String)
                    UI.Answer(New Action(Of Form)(Sub(d)
                                                      Dim s = DirectCast(d, frmDevSelect)
                                                      s.lstCompany.SelectedItem = "Intel"
                                                      s.lstPartNumber.SelectedItem = s.lstPartNumber.Items.Cast(Of String).First(Function(x) x.StartsWith("2764A,"))
+                                                     UI.Fire(s.btnShowOthers, "OnClick")
+                                                     others.AddRange(s.lstOthers.Items.Cast(Of String))
                                                      UI.Fire(s.btnOK, "OnClick")
                                                  End Sub))
                    UI.Fire(f.btnSelectDev, "OnClick")
+                   Assert.Equal({"Intel"}, others.Select(Function(x) x.Split(","c)(0)))
+                   Assert.Contains("0079/0033", others(0))
                    Assert.Equal("2764A", f.txtPartNumber.Text)
                    Assert.Equal("28", f.txtFam_Pin.Text)
                    Assert.Equal("2000", f.txtBlockSize.Text)
@@ -55,6 +60,11 @@ Public Class UniFamilyTests
                    UI.Fire(f.btnDevID, "OnClick")
                    Assert.Equal("8908", f.txtDevID.Text)
                    Assert.StartsWith("203]cr", PL2260B_Plus.My.MyProject.Forms.frmSerMon.rtbSend.Text)
+                   f.txtCompany.Text = ""
+                   UI.Answer("Yes")
+                   UI.Fire(f.btnLoadDevice, "OnClick")
+                   Assert.True(UI.Said("Company or P/N not found!"))
+                   Assert.Equal("8908", f.txtDevID.Text) ' not read: the copy resets it to "DevID"
                End Sub)
     End Sub
 
