@@ -100,6 +100,8 @@ Public Class frmHexEdit
         ' buttons.
         bFirstEnabled = False : bNextEnabled = True : bBackEnabled = False : bLastEnabled = True : bExitEnabled = True
         GetDataBlock()
+        ' A failed first fetch leaves nothing to show (a failed first command has closed the form).
+        If bytes Is Nothing Then Exit Sub
         Populate_Tables()
 
     End Sub
@@ -153,6 +155,8 @@ Public Class frmHexEdit
             intCopySelLen = rtbHexTbl.SelectionLength
         End If
         If e.KeyCode = Keys.V AndAlso e.Modifiers = Keys.Control Then
+            ' Only hex digits and spaces may go into the table, which is parsed as hex.
+            If Clipboard.GetText Like "*[!0-9A-Fa-f ]*" Then e.Handled = True : Beep() : Exit Sub
             intPasteSelLen = rtbHexTbl.SelectionLength
             ' Widens or narrows the target selection to the copied length before the default paste
             ' runs.
@@ -325,11 +329,11 @@ Public Class frmHexEdit
             ' Adds rows until there is one per 48 characters of hex text, e.g. 16 rows for 256
             ' bytes.
             Do
+                'Do until at the last line
+                If rtbAddr.Lines.Length = Math.Ceiling(Len(rtbHexTbl.Text) / 48) Then Exit Do
                 intAddr += 16
                 sByteValue = intAddr.ToString("X6")
                 rtbAddr.AppendText(vbCrLf & Mid(sByteValue, 1, 5) & "x")
-                'Do until at the last line
-                If rtbAddr.Lines.Length = Math.Ceiling(Len(rtbHexTbl.Text) / 48) Then Exit Do
             Loop
             'Center text on lines
             rtbAddr.SelectAll()
@@ -426,12 +430,12 @@ Public Class frmHexEdit
     End Sub
 
     Private Sub btnFirst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFirst.Click
-        SetButtonStates()
         If btnSave.Enabled Then
             Dim response As String = CStr(MsgBox("There are unsaved changes!" & vbNewLine & vbNewLine & _
                                                   " Proceed to different block without saving", MsgBoxStyle.Question + vbYesNo))
             If response = 7 Then Exit Sub
         End If
+        SetButtonStates()
         bFirstEnabled = False : bNextEnabled = False : bBackEnabled = False : bLastEnabled = False
         bExitEnabled = False : bSaveEnabled = False
         SetButtonStates()
@@ -618,21 +622,24 @@ Public Class frmHexEdit
             ' 200 ms gap between the command and the data.
             frmMainMenu.wait(200)
             frmMainMenu.SerialPort1.Write(bytesData, 0, bytesData.Length)
+            'See if load was successful
+            strResult = frmMainMenu.SerialPort1.ReadLine
+            ' A reply containing "F" is a failure. "X" then fetches the error, and its first two
+            ' characters go to ErrorFind.
+            If InStr(strResult, "F") Then  'Command had an error
+                strSendData = "X" & vbCr
+                frmMainMenu.SerialPort1.Write(strSendData)
+                strResult = frmMainMenu.SerialPort1.ReadLine
+                strResult = Mid(strResult, 1, 2)
+                frmMainMenu.ErrorFind(strResult)
+            End If
         Catch ex As Exception
+            ' No answer (ReadLine times out) lands here too; Save stays enabled, as nothing was saved.
+            frmMainMenu.SerialPort1.Close()
             Beep()
             MsgBox("Failed sending data to Programmer. Check connections, baud rate, programmer Remote Mode.", CriticalOKOnly, "Data Save")
+            Exit Sub
         End Try 'End error handling
-        'See if load was successful
-        strResult = frmMainMenu.SerialPort1.ReadLine
-        ' A reply containing "F" is a failure. "X" then fetches the error, and its first two
-        ' characters go to ErrorFind.
-        If InStr(strResult, "F") Then  'Command had an error
-            strSendData = "X" & vbCr
-            frmMainMenu.SerialPort1.Write(strSendData)
-            strResult = frmMainMenu.SerialPort1.ReadLine
-            strResult = Mid(strResult, 1, 2)
-            frmMainMenu.ErrorFind(strResult)
-        End If
         frmMainMenu.SerialPort1.Close()
         btnSave.Enabled = False
         If bBeep Then Beep()
@@ -662,14 +669,14 @@ Public Class frmHexEdit
         intEndBlk = 0
         'Set Block Size
         intBlockSize = System.Convert.ToInt32(strBlockSize, 16)
-        'changed for the Last block which may be less than the default size.
-        If intLastBlockSize <> intBlockSize Then intBlockSize = intLastBlockSize
+        'changed for the Last block which may be less than the default size; used for that fetch only.
+        If intLastBlockSize <> intBlockSize Then intBlockSize = intLastBlockSize : intLastBlockSize = intBlockSizeDefault
 
         strTempOut = strOutput 'Read this Entire Buff from the start.
         frmMainMenu.Send_CommPort(strTempOut, "Short")
         ' Only a failure of this first command closes the form. Later failures just return,
         ' leaving bytes from the previous block.
-        If strCmdStatus = "Fail" Then btnExit_Click(Nothing, Nothing)
+        If strCmdStatus = "Fail" Then btnExit_Click(Nothing, Nothing) : Exit Sub
 
         ' Set Starting/end Addr
         Dim intTempAddr As Integer = intStartAddr
@@ -689,7 +696,7 @@ Public Class frmHexEdit
         If strCmdStatus = "Fail" Then Exit Sub
 
         'Set Block Size
-        strTempOut = strBlockSize & ";"
+        strTempOut = Hex(intBlockSize) & ";"
         frmMainMenu.Send_CommPort(strTempOut, "Short")
         If strCmdStatus = "Fail" Then Exit Sub
         'Send Output Data, Put into the Receive Buffer
@@ -727,7 +734,7 @@ Public Class frmHexEdit
                 While frmMainMenu.SerialPort1.BytesToRead > 0
                     lngByteRead = frmMainMenu.SerialPort1.BytesToRead
                     sendbytes = frmMainMenu.SerialPort1.Read(bytesTemp, lngByteCnt, lngByteRead)
-                    lngByteCnt = lngByteCnt + lngByteRead
+                    lngByteCnt = lngByteCnt + sendbytes
                     ' Waits 500 ms after each chunk. The loop ends at the first pause with no new
                     ' bytes, which is the only end-of-reply test.
                     frmMainMenu.wait(500) 'Allow more characters
@@ -779,6 +786,8 @@ Public Class frmHexEdit
     End Sub
 
     Private Sub PasteToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PasteToolStripMenuItem.Click
+        ' Only hex digits and spaces may go into the table, which is parsed as hex.
+        If Clipboard.GetText Like "*[!0-9A-Fa-f ]*" Then Beep() : Exit Sub
         intPasteSelLen = rtbHexTbl.SelectionLength
         Dim EndLoc As Integer = rtbHexTbl.SelectionStart
         ' Without a copy from this table, the clipboard text length is used.
@@ -789,7 +798,7 @@ Public Class frmHexEdit
             rtbHexTbl.SelectionLength = 1
             EndLoc = rtbHexTbl.SelectionStart
         End If
-        If Mid(rtbHexTbl.SelectedText, 1, 1) <> " " And Chr(rtbHexTbl.SelectionStart - 1) <> " " And rtbHexTbl.SelectionStart <> 0 Then
+        If Mid(rtbHexTbl.SelectedText, 1, 1) <> " " AndAlso rtbHexTbl.SelectionStart <> 0 AndAlso Mid(rtbHexTbl.Text, rtbHexTbl.SelectionStart, 1) <> " " Then
             rtbHexTbl.SelectionStart = rtbHexTbl.SelectionStart - 1
             EndLoc = rtbHexTbl.SelectionStart
         End If
@@ -825,8 +834,8 @@ Public Class frmHexEdit
         intRowCount = intRowCount + 1
         For i = 1 To rtbHexTbl.TextLength
             If Mid(rtbHexTbl.Text, i, 1) = " " Then
-                ' After 16 rows no further breaks are made.
-                If intWordCount = 15 And intRowCount < 16 Then
+                ' After the last row no further breaks are made.
+                If intWordCount = 15 And intRowCount < rtbAddr.Lines.Length Then
                     strClipData = strClipData & vbCrLf & rtbAddr.Lines(intRowCount) & vbTab
                     intRowCount = intRowCount + 1
                     intWordCount = 0

@@ -91,7 +91,7 @@ Public Class TransferTests
     Public Sub C11_HexEdit_PageEditSaveReadBackRestoreCopy()
         UI.Run(Sub()
                    Dim f = Connect("0079/0033")
-                   Dim hex As String = "", ascii As String = "", reread As String = "", restored As String = ""
+                   Dim hex As String = "", ascii As String = "", reread As String = "", restored As String = "", stayed As String = "", pasted As String = ""
                    Dim edit As Action(Of Form) = Nothing
                    edit = Sub(d)
                                                      Dim h = DirectCast(d, frmHexEdit)
@@ -106,6 +106,9 @@ Public Class TransferTests
                                                          t.GetType().GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(t, {m})
                                                      Next
                                                      t.Select(3, 2) : t.SelectedText = "42"
+                                                     UI.Answer("No") ' First asks about the unsaved edits; No stays on the page
+                                                     UI.Fire(h.btnFirst, "OnClick")
+                                                     stayed = h.rtbAddr.Text.Substring(0, 6) & t.Text.Substring(0, 5) & h.btnSave.Enabled
                                                      UI.Fire(h.btnSave, "OnClick")
                                                      UI.Fire(h.btnBack, "OnClick")
                                                      UI.Fire(h.btnNext, "OnClick")
@@ -117,6 +120,10 @@ Public Class TransferTests
                                                      hex = Clipboard.GetText()
                                                      UI.Fire(h.btnCopyASCII, "OnClick")
                                                      ascii = Clipboard.GetText()
+                                                     ' Paste from the menu at the table's start; text that is not hex is refused
+                                                     Clipboard.SetText("A5") : t.Select(0, 0) : h.PasteToolStripMenuItem.PerformClick()
+                                                     Clipboard.SetText("ZZ") : t.Select(3, 0) : h.PasteToolStripMenuItem.PerformClick()
+                                                     pasted = t.Text.Substring(0, 8)
                                                      UI.Answer("Yes") ' ignore the restored, unsaved page
                                                      UI.Fire(h.btnExit, "OnClick")
                                                  End Sub
@@ -134,10 +141,92 @@ Public Class TransferTests
                    UI.Answer(again)
                    UI.Fire(f.btnViewRAM, "OnClick")
                    Assert.Equal("00000xFalse", page)
+                   Assert.True(UI.Said("Proceed to different block without saving"))
+                   Assert.Equal("00010x5C 42True", stayed)
+                   Assert.Equal("A5 42 00", pasted)
                    Assert.Equal("5C 42 00", reread)
                    Assert.Equal("5C 42 00", restored)
                    Assert.StartsWith("00010x" & vbTab & "5C" & vbTab & "42" & vbTab & "00", hex)
                    Assert.StartsWith("00010x" & vbTab & "\B", ascii)
+               End Sub)
+    End Sub
+
+    ' Block sizes that are not 256 bytes: a device of 0x980 bytes ends in a 384-byte block that is
+    ' read whole, and First then shows 256 bytes again; the 512-byte view copies 32 rows; a
+    ' 16-byte device is one row. A programmer that stops answering: Save says so, keeps the edit
+    ' unsaved and frees the port; View RAM closes after the first command's time-out.
+    <Fact>
+    Public Sub C11_HexEdit_OtherBlockSizes_ProgrammerNotAnswering()
+        UI.Run(Sub()
+                   Dim f = Connect("0079/0033")
+                   ' opens View RAM, waits for the first page, does the steps and exits
+                   Dim view As Action(Of Action(Of frmHexEdit)) =
+                       Sub(steps)
+                           Dim a As Action(Of Form) = Nothing
+                           a = Sub(d)
+                                   Dim h = DirectCast(d, frmHexEdit)
+                                   If Not h.rtbAddr.Text.StartsWith("00000x") Then UI.Answer(a) : Return
+                                   steps(h)
+                                   UI.Fire(h.btnExit, "OnClick")
+                               End Sub
+                           UI.Answer(a)
+                           UI.Fire(f.btnViewRAM, "OnClick")
+                       End Sub
+                   Dim rows As New List(Of Integer), kept As String = "", hex As String() = Nothing, one As String = ""
+                   f.txtBlockSize.Text = "980"
+                   view(Sub(h)
+                            UI.Fire(h.btnLast, "OnClick")
+                            rows.Add(h.rtbAddr.Lines.Length)
+                            h.rtbHexTbl.Select(&H170 * 3, 2) : h.rtbHexTbl.SelectedText = "A5" ' byte 0x970, in the last 128
+                            UI.Fire(h.btnSave, "OnClick")
+                            UI.Fire(h.btnFirst, "OnClick")
+                            rows.Add(h.rtbAddr.Lines.Length)
+                            UI.Fire(h.btnLast, "OnClick")
+                            kept = h.rtbHexTbl.Text.Substring(&H170 * 3, 2)
+                        End Sub)
+                   Assert.Equal({24, 16}, rows)
+                   Assert.Equal("A5", kept)
+                   f.txtBlockSize.Text = "2000" : f.rb512.Checked = True
+                   view(Sub(h)
+                            UI.Fire(h.btnCopyHex, "OnClick")
+                            hex = Clipboard.GetText().Split({vbCrLf}, StringSplitOptions.None)
+                        End Sub)
+                   Assert.Equal(32, hex.Length)
+                   Assert.StartsWith("0001Fx" & vbTab, hex(31))
+                   f.txtBlockSize.Text = "10"
+                   view(Sub(h) one = h.rtbAddr.Text & " " & h.rtbHexTbl.TextLength)
+                   Assert.Equal("00000x 48", one)
+                   Dim pid = File.ReadAllText("/tmp/pl2260-line89/programmer.pid").Trim(), saved = ""
+                   Dim pause As Action(Of String) = Sub(sig) Diagnostics.Process.Start("kill", sig & " " & pid).WaitForExit()
+                   UI.Fire(f.btnViewCOMM, "OnClick") : PL2260B_Plus.My.MyProject.Forms.frmSerMon.mtxtSerReadTimeout.Text = "002"
+                   view(Sub(h)
+                            h.rtbHexTbl.Select(0, 2) : h.rtbHexTbl.SelectedText = "A5"
+                            pause("-STOP")
+                            Try
+                                UI.Fire(h.btnSave, "OnClick")
+                            Finally
+                                pause("-CONT")
+                            End Try
+                            saved = h.btnSave.Enabled & " " & f.SerialPort1.IsOpen
+                            UI.Answer("Yes") ' leave the unsaved page
+                        End Sub)
+                   Assert.True(UI.Said("Failed sending data to Programmer"))
+                   Assert.Equal("True False", saved)
+                   Dim no As Action(Of Form) = Nothing
+                   no = Sub(d)
+                            If TypeOf d Is frmHexEdit Then UI.Answer(no) : Return ' the editor shows while its Load waits
+                            UI.Fire(UI.AllControls(d).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "No"), "OnClick")
+                        End Sub
+                   UI.Seen.Clear()
+                   pause("-STOP")
+                   Try
+                       UI.Answer(no) ' do not extend the wait
+                       UI.Fire(f.btnViewRAM, "OnClick")
+                   Finally
+                       pause("-CONT")
+                   End Try
+                   Assert.Equal(1, UI.Seen.Where(Function(x) Not x.StartsWith("View / Edit RAM")).Count())
+                   Assert.True(UI.Said("Timeout seconds exceeded"))
                End Sub)
     End Sub
 
