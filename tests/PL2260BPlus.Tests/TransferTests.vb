@@ -153,8 +153,9 @@ Public Class TransferTests
 
     ' Block sizes that are not 256 bytes: a device of 0x980 bytes ends in a 384-byte block that is
     ' read whole, and First then shows 256 bytes again; the 512-byte view copies 32 rows; a
-    ' 16-byte device is one row. A programmer that stops answering: Save says so, keeps the edit
-    ' unsaved and frees the port; View RAM closes after the first command's time-out.
+    ' 16-byte device is one row. A programmer that stops answering, then a line that is gone: Save
+    ' says so, keeps the edit unsaved and frees the port; View RAM closes after the first command's
+    ' time-out.
     <Fact>
     Public Sub C11_HexEdit_OtherBlockSizes_ProgrammerNotAnswering()
         UI.Run(Sub()
@@ -196,8 +197,8 @@ Public Class TransferTests
                    f.txtBlockSize.Text = "10"
                    view(Sub(h) one = h.rtbAddr.Text & " " & h.rtbHexTbl.TextLength)
                    Assert.Equal("00000x 48", one)
-                   Dim pid = File.ReadAllText("/tmp/pl2260-line89/programmer.pid").Trim(), saved = ""
-                   Dim pause As Action(Of String) = Sub(sig) Diagnostics.Process.Start("kill", sig & " " & pid).WaitForExit()
+                   Dim saved = "", sh = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/line.sh"))
+                   Dim pause As Action(Of String) = Sub(sig) Diagnostics.Process.Start("kill", sig & " " & File.ReadAllText("/tmp/pl2260-line89/programmer.pid").Trim()).WaitForExit()
                    UI.Fire(f.btnViewCOMM, "OnClick") : PL2260B_Plus.My.MyProject.Forms.frmSerMon.mtxtSerReadTimeout.Text = "002"
                    view(Sub(h)
                             h.rtbHexTbl.Select(0, 2) : h.rtbHexTbl.SelectedText = "A5"
@@ -208,10 +209,14 @@ Public Class TransferTests
                                 pause("-CONT")
                             End Try
                             saved = h.btnSave.Enabled & " " & f.SerialPort1.IsOpen
+                            Diagnostics.Process.Start("bash", sh & " stop 89").WaitForExit()
+                            UI.Fire(h.btnSave, "OnClick") ' the line is gone: the port does not open
+                            saved &= " " & h.btnSave.Enabled
                             UI.Answer("Yes") ' leave the unsaved page
                         End Sub)
-                   Assert.True(UI.Said("Failed sending data to Programmer"))
-                   Assert.Equal("True False", saved)
+                   Assert.Equal(2, UI.Seen.Where(Function(x) x.Contains("Failed sending data to Programmer")).Count())
+                   Assert.Equal("True False True", saved)
+                   UI.Line(89)
                    Dim no As Action(Of Form) = Nothing
                    no = Sub(d)
                             If TypeOf d Is frmHexEdit Then UI.Answer(no) : Return ' the editor shows while its Load waits
