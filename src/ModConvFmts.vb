@@ -253,8 +253,8 @@ Module ModConvFmts
         Dim scs87 As String = "S00B00004441544120492F4FF3" & vbCrLf
 
         srchEnd_16 = "S9030000FC" & vbCrLf
-        srchEnd_S8 = "S8030000FC" & vbCrLf
-        srchEnd_24 = "S705000000FA" & vbCrLf
+        srchEnd_S8 = "S804000000FB" & vbCrLf
+        srchEnd_24 = "S70500000000FA" & vbCrLf
         sdatlenz = sdata.Length
         ' Each output byte uses two input characters, so the input length bounds the output.
         ReDim stuffi8(sdatlenz)
@@ -277,7 +277,7 @@ Module ModConvFmts
                 If Chr(sdata(imi_11)) & Chr(sdata(imi_11 + 1)) = "S0" Then
                     foundSt87 = True
                     scs87 = "S0"
-                    s0Pos = 2
+                    s0Pos = imi_11 + 2
                     Do
                         scs87 = scs87 & Chr(sdata(s0Pos))
                         s0Pos = s0Pos + 1
@@ -300,7 +300,7 @@ Module ModConvFmts
             imi_3a = InStr(strx, srchEnd_16) - 1 + sdatlenz - 112
         ElseIf InStr(strx, srchEnd_S8) <> 0 Then
             imi_3a = InStr(strx, srchEnd_S8) - 1 + sdatlenz - 112
-        ElseIf InStr(strx, srchEnd_24) = 0 Then
+        ElseIf InStr(strx, srchEnd_24) <> 0 Then
             imi_3a = InStr(strx, srchEnd_24) - 1 + sdatlenz - 112
         Else
             Beep()
@@ -568,6 +568,7 @@ Module ModConvFmts
         'converts binary data to ascii hex lines with <cr><lf>
 
         Dim l16byt As Integer = returnValue.Length
+        If l16byt < packetsize Then packetsize = l16byt
 
         Dim bytenum As String = Hex(l16byt - 1)
         Byte2 = Len(bytenum)
@@ -575,7 +576,7 @@ Module ModConvFmts
         ' address-length digit, the address and the data. Example: 1000 bytes give Hex(999) =
         ' "3E7", so 3 address digits and 6 + 3 + 52 = 61 = "3D".
         Dim rnum As Integer = 6 + Byte2 + (2 * packetsize)
-        Dim hexnum As String = Hex(rnum)
+        Dim hexnum As String = Hex(rnum).PadLeft(2, "0"c)
         Dim Byte0 As String = Mid(hexnum, 1, 1)
         Dim Byte87z As String = Mid(hexnum, 2, 1)
         Dim rc77(l16byt * 10) As Byte
@@ -663,7 +664,7 @@ Module ModConvFmts
             returnValue(ctz) = rc77(ctz)
         Next ctz
 
-        My.Computer.FileSystem.WriteAllBytes("C:\Garnelia\test.bin", returnValue, False)
+        My.Computer.FileSystem.WriteAllBytes(IO.Path.Combine(IO.Path.GetTempPath(), "test.bin"), returnValue, False)
         ' Two extra bytes at ctz and ctz + 1 take the final CR LF. The file copy above is written
         ' without them.
         ReDim Preserve returnValue(ctz + 1)
@@ -1027,7 +1028,7 @@ Module ModConvFmts
         If partlyFilld > 0 Then  'adds in remaining data length
             rsltData53 = rsltData53 + (4 + pl2260BAddyByte + (2 * partlyFilld) + 2 + 2)
         End If
-        rsltData53 = rsltData53 + 12
+        rsltData53 = rsltData53 + Len(asciiEndSeq)
 
         ReDim all87Records(rsltData53 - 1)
         For imi_2 = 0 To seqHead - 1
@@ -1085,7 +1086,7 @@ Module ModConvFmts
         ' rsTopcnt5 still includes seqHead and the address width, so this lands just past the last
         ' record.
         rdata5 = rdata5 + rsTopcnt5 + 4 + Len(addyHex) + (hexLast3Bytes * 2)
-        For par5 = 0 To 11 'moves the termination record to the end
+        For par5 = 0 To Len(asciiEndSeq) - 1 'moves the termination record to the end
             all87Records(rdata5 + par5) = asciiToHex(par5)
         Next par5
 

@@ -230,6 +230,7 @@ Module Mod_FileFmt
             Next intCnt
             If strCmdStatus = "Found" Then Exit For
         Next k
+        If strCmdStatus <> "Found" Then strCmdStatus = "Not Found" : Exit Sub
 
         endCharCnt = 0
         ' This counts separators from two past the start character up to the first '$', giving the
@@ -332,7 +333,7 @@ Module Mod_FileFmt
         strBlockSize = ""
         ' The Else exits on the first position that fails, so only index 0 is ever tested.
         For intCnt = 0 To intFileLength - 1
-            If returnvalue(intCnt) = 83 And (returnvalue(intCnt + 5) = 88 Or returnvalue(intCnt + 6) = 88 Or returnvalue(intCnt + 7)) = 88 Then
+            If returnvalue(intCnt) = 83 And (returnvalue(intCnt + 5) = 88 Or returnvalue(intCnt + 6) = 88 Or returnvalue(intCnt + 7) = 88) Then
                 strFileFormat = "Found"
                 intTmp1 = intCnt + 5
                 Exit For
@@ -695,9 +696,9 @@ Module Mod_FileFmt
             strCmdStatus = "Not Found"
             Exit Sub
         Else
-            ' Example: 1030 bytes with the pair at 4 and 5 gives i = 6 and a size of 1025. The
+            ' Example: 1030 bytes with the pair at 4 and 5 gives i = 6 and a size of 1024. The
             ' [16] line uses the whole length instead.
-            intBlockSize = intFileLength - i + 1
+            intBlockSize = intFileLength - i
             strBlockSize = Hex(intBlockSize)
             strFileFormat = strFileFormat & vbCrLf & "[11]: " & EPROM_Type(strBlockSize) & vbCrLf
             strFileFormat = strFileFormat & vbCrLf & "[16]: " & EPROM_Type(Hex(intFileLength))
@@ -793,10 +794,10 @@ Module Mod_FileFmt
             End Try
             intphyPartB = "&H" & strLastRec
             intphyPartA = "&H" & strNextByte
-            ' The record length (the characters after '%') less a fixed 9, halved, gives the data
-            ' bytes. Example: length "49" = 73 gives 64, then 32 bytes. With address 3E0 (992) the
-            ' block is 1024.
-            intphyPartA = (intphyPartA - 2 - 1 - 2 - 3 - 1) / 2
+            ' The record length (the characters after '%') less 6 and the address width, halved,
+            ' gives the data bytes. Example: length "49" = 73 with 3 address digits gives 64, then
+            ' 32 bytes. With address 3E0 (992) the block is 1024.
+            intphyPartA = (intphyPartA - 2 - 1 - 2 - gapintGapSize - 1) / 2
             intBlockSize = intphyPartB + intphyPartA
             strBlockSize = Hex(intBlockSize)
             strFileFormat = strFileFormat & vbCrLf & "Block Size is [Dec]" & intBlockSize & " [Hex]" & strBlockSize
@@ -1214,11 +1215,12 @@ Module Mod_FileFmt
             Exit Sub
         End If
 
-        ' With no Exit For, the match at the lowest index within this window is kept.
+        ' The first match from the end, the last record, is kept.
         For intCnt = intFileLength - 14 To intFileLength - 30 Step -1
             If returnvalue(intCnt + 4) = &H20 AndAlso returnvalue(intCnt + 13) = &HD Then
                 Debug.Print(returnvalue(intCnt))
                 strLastRec = Chr(returnvalue(intCnt)) & Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2)) & Chr(returnvalue(intCnt + 3))
+                Exit For
             End If
         Next intCnt
         Try

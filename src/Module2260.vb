@@ -134,7 +134,7 @@ Module Module2260
         Next
 
         '  Stag 3000 and b64 programmers
-        If (Mid(frmMainMenu.txtIOFormat.Text, 1, 2)) = "D" Then Sum = Sum - 127
+        If (Mid(frmMainMenu.txtIOFormat.Text, 1, 1)) = "D" Then Sum = Sum - 127
 
         ' The sum is cut to its low 8 hex digits, padded, then split 4+4. For example, 0x1A2B
         ' gives "0000 1A2B", and a sum of 0 less 127 gives Hex "FFFFFFFFFFFFFF81", which becomes
@@ -507,14 +507,15 @@ Module Module2260
 
         ' n counts every line, including any that are skipped as malformed. It bounds the search
         ' loop.
-        strLines = IO.File.ReadAllLines(strIOListFile)
-        Dim n As Integer = strLines.Length
+        Dim n As Integer
         ' The first two characters of the I/O format are matched against column 2, the
         ' abbreviation.
         strIOFmtAb = Microsoft.VisualBasic.Left(frmMainMenu.txtIOFormat.Text, 2)      ' Locate I/O Format extension   
         strFmtAbDesc = ""
 
         Try
+            strLines = IO.File.ReadAllLines(strIOListFile)
+            n = strLines.Length
             Using MyReader As New Microsoft.VisualBasic.FileIO.TextFieldParser(strIOListFile)
                 MyReader.TextFieldType = FileIO.FieldType.Delimited
                 MyReader.SetDelimiters(",")

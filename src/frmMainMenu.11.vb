@@ -406,59 +406,59 @@ Partial Public Class frmMainMenu
             UserResponse = MsgBox(strNotEqual & "Continue?", QuestionYN)
             ' MsgBox returns 6 for Yes.
             If UserResponse <> 6 Then Exit Sub
+            If len < leny Then leny = len
         End If
         ' The full path and file name are compared, so the same name in two different folders
         ' counts as different files.
         If strFileName1 = strFileName Then
             Beep()
-            MsgBox("Same files were selected!" & vbCrLf & "Continue?", QuestionYN)
+            UserResponse = MsgBox("Same files were selected!" & vbCrLf & "Continue?", QuestionYN)
             If UserResponse <> 6 Then Exit Sub
-        Else
-            If chkShowInfo.Checked Then
-                Beep()
-                Dim strInfo As String = "Will now save merged files using concatenation of file names," & vbCrLf
-                strInfo += " with directory and file extension from first selected file," & vbCrLf & "and checksum appended." & vbCrLf
-                UserResponse = MsgBox(strInfo & vbCrLf & _
-                                     "Or Cancel to abort.", _
-                                     InfoOKCancel, "File + File")
-                If UserResponse = 2 Then Exit Sub
-            End If
-            Dim DataNew() As Byte
-            ' The output is twice the first file's length, and both loops take their count from
-            ' the first file.
-            ReDim DataNew(0 To 2 * leny - 1)
-            Dim strInfo1 As String = "Path: " & strPath & vbCrLf
-            ChkSum = 0
-            For i As Integer = 0 To 2 * leny - 1 Step 2
-                ' Bytes alternate with the first file at even positions, e.g. Data1 {A0,A1} and
-                ' Data2 {B0,B1} give {A0,B0,A1,B1}; i is always even, so i / 2 is a whole index.
-                DataNew(i) = Data1(i / 2)
-                DataNew(i + 1) = Data2(i / 2)
-                ChkSum = ChkSum + DataNew(i) + DataNew(i + 1)
-            Next i
-            strFileName = strNameOnly1 & "+" & strNameOnly2 & "--"
-            ' Only the last 4 hex digits of the byte sum go in the name, e.g. a sum of &H1A2B3
-            ' gives "A2B3"; a sum under &H1000 gives fewer digits, e.g. &HFF gives "FF".
-            strFileName += Microsoft.VisualBasic.Right(Hex(ChkSum), 4) & strExtension
-            ' Both merged files go to strPath, and an existing file of the same name is
-            ' overwritten (append is False).
-            My.Computer.FileSystem.WriteAllBytes(strPath & strFileName, DataNew, False)
-            strInfo1 += strFileName + vbCrLf
-            ChkSum = 0
-            ' Same bytes in the other order, so this sum equals the first one and both names carry
-            ' the same checksum suffix.
-            For i As Integer = 0 To 2 * leny - 1 Step 2
-                DataNew(i) = Data2(i / 2)
-                DataNew(i + 1) = Data1(i / 2)
-                ChkSum = ChkSum + DataNew(i) + DataNew(i + 1)
-            Next i
-            strFileName = strNameOnly2 & "+" & strNameOnly1 & "--"
-            strFileName += Microsoft.VisualBasic.Right(Hex(ChkSum), 4) & strExtension
-            My.Computer.FileSystem.WriteAllBytes(strPath & strFileName, DataNew, False)
-            strInfo1 += strFileName
-            Beep()
-            MsgBox("Files Saved:" & vbCrLf & strInfo1, vbOKOnly, "Saved Merge Files")
         End If
+        If chkShowInfo.Checked Then
+            Beep()
+            Dim strInfo As String = "Will now save merged files using concatenation of file names," & vbCrLf
+            strInfo += " with directory and file extension from first selected file," & vbCrLf & "and checksum appended." & vbCrLf
+            UserResponse = MsgBox(strInfo & vbCrLf & _
+                                 "Or Cancel to abort.", _
+                                 InfoOKCancel, "File + File")
+            If UserResponse = 2 Then Exit Sub
+        End If
+        Dim DataNew() As Byte
+        ' The output is twice the shorter file's length (leny), and both loops take their count
+        ' from it.
+        ReDim DataNew(0 To 2 * leny - 1)
+        Dim strInfo1 As String = "Path: " & strPath & vbCrLf
+        ChkSum = 0
+        For i As Integer = 0 To 2 * leny - 1 Step 2
+            ' Bytes alternate with the first file at even positions, e.g. Data1 {A0,A1} and
+            ' Data2 {B0,B1} give {A0,B0,A1,B1}; i is always even, so i / 2 is a whole index.
+            DataNew(i) = Data1(i / 2)
+            DataNew(i + 1) = Data2(i / 2)
+            ChkSum = ChkSum + DataNew(i) + DataNew(i + 1)
+        Next i
+        strFileName = strNameOnly1 & "+" & strNameOnly2 & "--"
+        ' Only the last 4 hex digits of the byte sum go in the name, e.g. a sum of &H1A2B3
+        ' gives "A2B3"; a sum under &H1000 gives fewer digits, e.g. &HFF gives "FF".
+        strFileName += Microsoft.VisualBasic.Right(Hex(ChkSum), 4) & strExtension
+        ' Both merged files go to strPath, and an existing file of the same name is
+        ' overwritten (append is False).
+        My.Computer.FileSystem.WriteAllBytes(strPath & strFileName, DataNew, False)
+        strInfo1 += strFileName + vbCrLf
+        ChkSum = 0
+        ' Same bytes in the other order, so this sum equals the first one and both names carry
+        ' the same checksum suffix.
+        For i As Integer = 0 To 2 * leny - 1 Step 2
+            DataNew(i) = Data2(i / 2)
+            DataNew(i + 1) = Data1(i / 2)
+            ChkSum = ChkSum + DataNew(i) + DataNew(i + 1)
+        Next i
+        strFileName = strNameOnly2 & "+" & strNameOnly1 & "--"
+        strFileName += Microsoft.VisualBasic.Right(Hex(ChkSum), 4) & strExtension
+        My.Computer.FileSystem.WriteAllBytes(strPath & strFileName, DataNew, False)
+        strInfo1 += strFileName
+        Beep()
+        MsgBox("Files Saved:" & vbCrLf & strInfo1, vbOKOnly, "Saved Merge Files")
     End Sub
 #End Region
 

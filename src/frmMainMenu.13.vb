@@ -19,8 +19,8 @@ Partial Public Class frmMainMenu
                 If InStr(txtWordSize.Text, "Low") Then
                     ' Worked number for 20: low = 2, extra = 4, high = 2*255 + (1+2+4+8) = 525,
                     ' shown as "20D".
-                    low = CLng(txtBlockSize.Text) \ 8
-                    extra = txtBlockSize.Text Mod 8
+                    low = Val(txtBlockSize.Text) \ 8
+                    extra = Val(txtBlockSize.Text) Mod 8
                     high = low * 255
                     If extra Then
                         ' Adds the low "extra" bits, i.e. 2^extra - 1 in total.

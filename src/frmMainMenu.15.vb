@@ -219,7 +219,7 @@ Partial Public Class frmMainMenu
             Beep()
             MsgBox(strCheck, , "File: " & strNameOnly & strExtension)
         Else
-            If wNull <> 0 Then
+            If wNull + wOffset <> 0 Then
                 strCheck = "Leading Nulls: " & wNull
                 ' A CR/LF right after the nulls is stripped with them. It is added to wNull after
                 ' the count has already been put in strCheck.
@@ -348,12 +348,12 @@ Partial Public Class frmMainMenu
                                                                         If strCmdStatus = "Found" Then
                                                                             GoTo DoneSearch
                                                                         Else
-                                                                            ' Adds the stripped leading and ending nulls back,
-                                                                            ' since absolute binary is checked on the untrimmed
+                                                                            ' Adds the stripped leading LF, leading and ending nulls
+                                                                            ' back, since absolute binary is checked on the untrimmed
                                                                             ' xBytes. Example: 100 bytes with no offset, 4
                                                                             ' leading and 6 ending nulls give 90 here, then 100
                                                                             ' again.
-                                                                            wSize += wNull + wEnding
+                                                                            wSize += wNull + wOffset + wEnding
                                                                             Call Check_AbsoluteBinary(wSize, xBytes)
                                                                             If strCmdStatus = "Found" Then
                                                                                 txtFlukeSig.Text = FlukeCkSum(xBytes)

@@ -40,7 +40,7 @@ Public Class frmSplitImage
         ' with lengths 8, 16 and 4, characters 9 to 12 are kept.
         Dim extLessFN As String = Mid(strFileName, intPathLen + 1, intFLen - intPathLen - intExtlen)
 
-        Dim newData(intMyLen / 2 - 1) As Byte            ' array 1/2 size of original
+        Dim newData(intMyLen \ 2 - 1) As Byte            ' array 1/2 size of original
         strResult = "Path: " + strPath + ControlChars.NewLine
 
         '-----------------------------------------------------------------------
@@ -48,7 +48,7 @@ Public Class frmSplitImage
         '  original file.
         '-----------------------------------------------------------------------
         total = 0
-        For i = 0 To intMyLen / 2 - 1
+        For i = 0 To intMyLen \ 2 - 1
             newData(i) = myBytes(i)
             total += newData(i)              ' used to calc unique number for file
         Next i
@@ -77,10 +77,12 @@ Public Class frmSplitImage
         '  1/2 the original file.
         '-----------------------------------------------------------------------
         total = 0
-        For i = 0 To intMyLen / 2 - 1
+        ' An odd last byte goes to this second part, so the buffer is sized for the rest.
+        ReDim newData(intMyLen - intMyLen \ 2 - 1)
+        For i = 0 To intMyLen - intMyLen \ 2 - 1
             ' Offset by half the length, so for an 8-byte image this pass copies indexes 4 to 7
-            ' into the reused buffer.
-            newData(i) = myBytes(i + intMyLen / 2)
+            ' into the resized buffer.
+            newData(i) = myBytes(i + intMyLen \ 2)
             total += newData(i)              ' used to calc unique number for file
         Next i
 

@@ -384,10 +384,11 @@ Public Class frmXlateFormat
 
 
     Private Sub frmXlateFormat_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragEnter
-        ' Only the first dropped path is used. The file is loaded as soon as the drag enters the
-        ' form, before any drop.
+        ' Only the first dropped path is used, and data that is not a file list is ignored. The file
+        ' is loaded as soon as the drag enters the form, before any drop.
         Dim filepaths() As String = CType(e.Data.GetData(DataFormats.FileDrop), String())
         Dim filename As String
+        If filepaths Is Nothing Then Exit Sub
         For Each filename In filepaths
             txtSourceFile.Text = filename
             Exit For

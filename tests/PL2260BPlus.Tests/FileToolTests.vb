@@ -11,6 +11,37 @@ Public Class FileToolTests
                    Assert.Equal("0x29058C73", f.txtCRC32.Text)
                    Assert.Equal("0000 7F80", f.txtFileCS.Text)
                    Assert.Equal("0596", f.txtFlukeSig.Text)
+                   ' Text formats, each sized as a 2708 (1024 bytes): what the format check says.
+                   Dim said = Function(text As String) As String
+                                  Dim p = Path.Combine(UI.Dir, "fmt.txt")
+                                  File.WriteAllText(p, text)
+                                  UI.Seen.Clear() : UI.Answer(p)
+                                  UI.Fire(f.btnIOP, "OnClick")
+                                  Return String.Join(" | ", UI.Seen)
+                              End Function
+                   Dim times = Function(s As String, n As Integer) String.Concat(Enumerable.Repeat(s, n))
+                   Dim fairbug = "S0000" & times("X01020304050607080", 128) & "*"
+                   For Each fb In {fairbug, vbLf & fairbug}
+                       Assert.Contains("Likely Fairchild Fairbug [80]", said(fb))
+                   Next
+                   Dim hexRows = times(times("55 ", 16) & vbCrLf, 16)
+                   Dim t = said(ChrW(2) & "$A0000," & vbCrLf & hexRows & "$A0100," & vbCrLf & hexRows & ChrW(3))
+                   Assert.Contains("Likely ASCII-Hex Space [50]", t)
+                   Assert.DoesNotContain("ASCII-Octal", t)
+                   t = said(String.Concat(Enumerable.Range(0, 1024).Select(Function(a) a.ToString("0000") & " 01010101" & vbCrLf)))
+                   Assert.Contains("SPECT-NOSTX [13]" & vbCrLf & "Block Size is [Dec]1024", t)
+                   t = said(String.Concat(Enumerable.Range(0, 32).Select(Function(r) "%4E600800000" & (r * 32).ToString("X3") & times("55", 32) & vbCrLf)) & "%0E800800000000" & vbCrLf)
+                   Assert.Contains("Extended Tektronix Hex [94]" & vbCrLf & "Block Size is [Dec]1024", t)
+                   File.WriteAllBytes(bin, {CByte(255), CByte(0)}.Concat(Enumerable.Repeat(CByte(&HAA), 1024)).ToArray())
+                   UI.Seen.Clear() : UI.Answer(bin)
+                   UI.Fire(f.btnIOP, "OnClick")
+                   Assert.True(UI.Said("[11]: Size of a 2708"), String.Join(" | ", UI.Seen))
+                   ' The Stag3000 Binary Rubout sum is 127 less.
+                   File.WriteAllBytes(bin, Enumerable.Range(0, 256).Select(Function(i) CByte(i)).ToArray())
+                   f.txtIOFormat.Text = "D, Binary Rubout"
+                   UI.Answer(bin)
+                   UI.Fire(f.btnIOP, "OnClick")
+                   Assert.Equal("0000 7F01", f.txtFileCS.Text)
                End Sub)
     End Sub
 
@@ -52,6 +83,22 @@ Public Class FileToolTests
                        Assert.Equal(data, File.ReadAllBytes(back))
                    Next
                    Assert.True(UI.Said("Intel Intellec 8/MDS [83]"), String.Join(" | ", UI.Seen))
+                   ' Motorola sources: the copy after a leading CR LF, and 32-bit records ending in S7.
+                   Dim src = Path.Combine(UI.Dir, "crlf.87"), s3 = Path.Combine(UI.Dir, "s3.87")
+                   File.WriteAllBytes(src, {CByte(13), CByte(10)}.Concat(File.ReadAllBytes(Path.Combine(UI.Dir, "img.87"))).ToArray())
+                   Xlate(src, "82", "16", src & ".bin", False)
+                   Assert.Equal(data, File.ReadAllBytes(src & ".bin"))
+                   Dim rec = Function(kind As String, b As Byte()) kind & (b.Length + 1).ToString("X2") & String.Concat(b.Select(Function(x) x.ToString("X2"))) &
+                                 ((Not (b.Length + 1 + b.Sum(Function(x) CInt(x)))) And 255).ToString("X2") & vbCrLf
+                   File.WriteAllText(s3, rec("S0", {0, 0, &H48, &H44, &H52}) &
+                                     String.Concat(Enumerable.Range(0, 10).Select(Function(r) rec("S3", New Byte() {0, 0, r * 30 \ 256, r * 30 Mod 256}.Concat(data.Skip(r * 30).Take(30)).ToArray()))) &
+                                     rec("S7", {0, 0, 0, 0}))
+                   Xlate(s3, "82", "16", s3 & ".bin", False)
+                   Assert.Equal(data, File.ReadAllBytes(s3 & ".bin"))
+                   ' Binary to Extended Tektronix for a Stag3000 load: an image shorter than one line.
+                   Dim tek = New String(CType(PL2260B_Plus.ModConvFmts.ConvertD_TO_7({1, 2, 3, 4, 5}), Byte()).Select(Function(x) ChrW(x)).ToArray())
+                   Assert.StartsWith("%11618100102030405", tek)
+                   Assert.EndsWith("%0A81640000" & vbCrLf, tek)
                End Sub)
     End Sub
 
@@ -63,6 +110,7 @@ Public Class FileToolTests
                   Sub(x)
                       Dim c = Function(name As String) UI.AllControls(x).First(Function(k) k.Name = name)
                       before = c("txtSourceFile").Text
+                      UI.Fire(x, "OnDragEnter", New DragEventArgs(New DataObject(DataFormats.Text, "text"), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
                       UI.Fire(x, "OnDragEnter", New DragEventArgs(New DataObject(DataFormats.FileDrop, {src}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
                       DirectCast(c("rbSrc" & srcType), RadioButton).Checked = True
                       DirectCast(c("rbCopy" & copyType), RadioButton).Checked = True
@@ -93,6 +141,16 @@ Public Class FileToolTests
                    UI.Answer(a, b, "OK")
                    UI.Fire(s.btnCombineFiles, "OnClick")
                    Assert.Equal(data, File.ReadAllBytes(Path.Combine(UI.Dir, "CombinedFile_7E0.bin")))
+                   ' An odd length, with the I/O extensions list missing: the error is said, then
+                   ' the dialog opens.
+                   File.Delete(Path.Combine(UI.Dir, "IOExtensions.csv"))
+                   Dim odd = Path.Combine(UI.Dir, "odd.bin")
+                   File.WriteAllBytes(odd, {1, 2, 3, 4, 5})
+                   UI.Answer("OK", odd, "OK")
+                   UI.Fire(s.btnSplitFile, "OnClick")
+                   Assert.True(UI.Said("Error reading IO Format File"))
+                   Assert.Equal({1, 2}, File.ReadAllBytes(Path.Combine(UI.Dir, "odd_a_3.bin")).Select(Function(x) CInt(x)))
+                   Assert.Equal({3, 4, 5}, File.ReadAllBytes(Path.Combine(UI.Dir, "odd_b_C.bin")).Select(Function(x) CInt(x)))
                End Sub)
     End Sub
 
@@ -106,6 +164,12 @@ Public Class FileToolTests
                    UI.Fire(f.btnMergeFiles, "OnClick")
                    Assert.Equal({1, &H10, 2, &H20}, File.ReadAllBytes(Path.Combine(UI.Dir, "ev+od--33.bin")).Select(Function(x) CInt(x)))
                    Assert.Equal({&H10, 1, &H20, 2}, File.ReadAllBytes(Path.Combine(UI.Dir, "od+ev--33.bin")).Select(Function(x) CInt(x)))
+                   ' A shorter second file, continued at the length warning: the shorter length is merged.
+                   Dim c = Path.Combine(UI.Dir, "sh.bin")
+                   File.WriteAllBytes(c, {&H30})
+                   UI.Answer("OK", a, c, "Yes", "OK")
+                   UI.Fire(f.btnMergeFiles, "OnClick")
+                   Assert.Equal({1, &H30}, File.ReadAllBytes(Path.Combine(UI.Dir, "ev+sh--31.bin")).Select(Function(x) CInt(x)))
                End Sub)
     End Sub
 
@@ -145,6 +209,12 @@ Public Class FileToolTests
                    UI.Fire(f.txtBlockSize, "OnDoubleClick")
                    Dim c = PL2260B_Plus.My.MyProject.Forms.frmConversion
                    Assert.Equal({"2000", "8192", "E000"}, {c.txtHex.Text, c.txtDec.Text, c.txtChkSm.Text})
+                   ' A logic device's fuse count is decimal; a typed hex letter ends the number.
+                   PL2260B_Plus.Module2260.LogicDevice = True
+                   f.txtBlockSize.Text = "2A"
+                   UI.Fire(f.txtBlockSize, "OnDoubleClick")
+                   Assert.Equal("3", c.txtHex.Text)
+                   PL2260B_Plus.Module2260.LogicDevice = False
                    f.txtFileBytes.Text = "4096" : f.txtBytesFromRam.Text = "0xFF"
                    UI.Fire(f.txtFileBytes, "OnDoubleClick") : UI.Fire(f.txtBytesFromRam, "OnDoubleClick")
                    Assert.Equal({"0x1000", "255"}, {f.txtFileBytes.Text, f.txtBytesFromRam.Text})
