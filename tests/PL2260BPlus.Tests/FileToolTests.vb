@@ -99,6 +99,9 @@ Public Class FileToolTests
                    Dim tek = New String(CType(PL2260B_Plus.ModConvFmts.ConvertD_TO_7({1, 2, 3, 4, 5}), Byte()).Select(Function(x) ChrW(x)).ToArray())
                    Assert.StartsWith("%11618100102030405", tek)
                    Assert.EndsWith("%0A81640000" & vbCrLf, tek)
+                   ' Binary to Motorola over 16 MB: S3 records, ended by the whole S7 record.
+                   Dim big = CType(PL2260B_Plus.ModConvFmts.Convert16_TO_87(New Byte(16777216) {}), Byte())
+                   Assert.Equal("S70500000000FA" & vbCrLf, Text.Encoding.ASCII.GetString(big, big.Length - 16, 16))
                End Sub)
     End Sub
 
