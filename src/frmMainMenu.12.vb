@@ -860,7 +860,7 @@ Dim X2 As Integer
                         SerialPort1.ReadTimeout = 15000 '15 sec timeout for Transmit'
                         strRead = SerialPort1.ReadLine
 
-                    Catch ex As System.IO.IOException
+                    Catch ex As System.Exception
 
                         Beep()
                         MsgBox("Failed sending file to Programmer." & _
@@ -960,6 +960,7 @@ Dim X2 As Integer
                     strInfo = "CAUTION: File and RAM Checksums do not agree!" _
                                 & vbCrLf & vbCrLf
                     iMsgStyle = CriticalOKOnly
+                    MsgBox(strInfo & "File: " & txtFileCS.Text & vbCrLf & "RAM: " & txtRAMCS.Text, iMsgStyle, "Load File")
                 End If
 
 

@@ -135,17 +135,18 @@ Partial Public Class frmMainMenu
                     intReadIndex = SerialPort1.BytesToRead
                     If intReadIndex > 0 Then
 
-                        intSuccess = SerialPort1.Read(bytFromRam, intIndex, intReadIndex)
-                        intIndex += intReadIndex
-                        txtBytesFromRam.Text = intIndex - 1
-                        Application.DoEvents()
-                        ' Grows the buffer once it is within 1000 bytes of its end, e.g. reaching
-                        ' index 4100 in the 5001-byte start buffer extends it to 6101 bytes.
-                        If intIndex > intLoop - 1000 Then
-                            intLoop = intIndex + 2000
+                        ' Grows the buffer before a read that would end within 1000 bytes of its
+                        ' end, e.g. 4100 bytes waiting at the start of the 5001-byte start buffer
+                        ' extend it to 6101 bytes.
+                        If intIndex + intReadIndex > intLoop - 1000 Then
+                            intLoop = intIndex + intReadIndex + 2000
                             ReDim Preserve bytFromRam(intLoop)
                         End If
-                        sw.Start()
+                        intSuccess = SerialPort1.Read(bytFromRam, intIndex, intReadIndex)
+                        intIndex += intSuccess
+                        txtBytesFromRam.Text = intIndex - 1
+                        Application.DoEvents()
+                        sw.Restart()
                     End If
                     intStart = sw.ElapsedMilliseconds
                     wait(500)
@@ -156,6 +157,7 @@ Partial Public Class frmMainMenu
             Catch exTimeout As Exception
                 MsgBox("Serial Port has timed out with no characters received!" & vbCrLf &
                         exTimeout.Message, vbCritical, "Upload to Computer")
+                SerialPort1.Close()
                 Exit Sub
             End Try
 

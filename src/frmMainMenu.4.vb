@@ -90,6 +90,7 @@ Partial Public Class frmMainMenu
             If strModel = "Stag3000" Then strCmd = "R7"
             Send_CommPort(strCmd, "Long")
             If strCmdStatus = "Fail" Then
+                strFileStatus = "Cancel"
                 WaitMsg("Off")
                 Exit Sub
             End If
@@ -229,7 +230,7 @@ Partial Public Class frmMainMenu
                 ' A pause in the reply longer than this 500 ms wait ends the loop and cuts the
                 ' file short.
                 wait(500)
-                bytesRead = bytesRead + index
+                bytesRead = bytesRead + bytesOfData
                 txtBytesFromRam.Text = String.Format(bytesRead + 1, "#,0.")
                 Application.DoEvents()
                 If chkShowInfo.Checked Then Beep()

@@ -88,7 +88,11 @@ Partial Public Class frmMainMenu
         If txtRAMCS.Text = "0000" Or txtBlankCheck.Text = "OK" Then
             Beep()
             StatMsg = MsgBox("Device may be blank. Continue?", vbQuestion + vbOKCancel, "Create File from RAM")
-            If StatMsg <> vbOK Then Exit Sub
+            If StatMsg <> vbOK Then
+                ' A block enlarged for a set goes back to the one MemoryParameters sent.
+                If SetBlockSize > 0 Then SendBlockSize(False)
+                Exit Sub
+            End If
         End If
 
         frmStrtEndNulls.txtEndNulls.Text = "End Nulls:"
@@ -109,6 +113,7 @@ Partial Public Class frmMainMenu
             If ioformat <> "16" And ioformat <> "x" And ioformat <> "Z" Then
                 Beep()
                 MsgBox("With 'No file' checked, format must be set to Absolute Binary! will abort.", vbCritical)
+                If SetBlockSize > 0 Then SendBlockSize(False)
                 Exit Sub
             End If
         Else
@@ -188,7 +193,10 @@ Partial Public Class frmMainMenu
                 SaveFile(1)
 
             End If
-            If strFileStatus = "Cancel" Then Exit Sub
+            If strFileStatus = "Cancel" Then
+                If SetBlockSize > 0 Then SendBlockSize(False)
+                Exit Sub
+            End If
             WaitMsg("On")
             start_time = Now
         End If  'If chkNoFile.Checked=True Then
@@ -214,7 +222,10 @@ Partial Public Class frmMainMenu
                     strInput &= vbCrLf & vbCrLf & "OK to proceed, or Cancel?"
                     Beep()
                     UserResponse = MsgBox(strInput, vbOKCancel + vbInformation, "I/O Format Conversion")
-                    If UserResponse = vbCancel Then Exit Sub
+                    If UserResponse = vbCancel Then
+                        If SetBlockSize > 0 Then SendBlockSize(False)
+                        Exit Sub
+                    End If
                 End If
                 ' The timer restarts after the confirmation box, so user wait time is not counted.
                 start_time = Now
@@ -319,7 +330,7 @@ Partial Public Class frmMainMenu
                     ' CkSum is the running byte count and write offset, not a checksum. If more
                     ' arrives than Bytar holds, Read throws and the Catch aborts.
                     nReadBytes = SerialPort1.Read(Bytar, CkSum, arrBuffer)
-                    CkSum += arrBuffer
+                    CkSum += nReadBytes
                     ' The loop ends the first time no bytes are waiting after this pause, so the
                     ' programmer must not stall longer than that mid-transfer.
                     wait(500)
@@ -329,13 +340,17 @@ Partial Public Class frmMainMenu
                 Loop
             Catch ex As Exception
                 Beep()
+                SerialPort1.Close()
                 MsgBox("Unable to read data from Serial Port. Check Connection." & vbCrLf & ex.Message, _
                                         CriticalOKOnly, "Create File from RAM")
+                If SetBlockSize > 0 Then SendBlockSize(False)
                 WaitMsg("Off")
                 Exit Sub
             End Try
 
         End If
+        ' The port is needed only for the read, with or without a file.
+        SerialPort1.Close()
 
         ' If nothing arrived, CkSum is 0 and ReDim Preserve to -1 yields an empty array, which the
         ' Length check below catches.
@@ -348,6 +363,7 @@ Partial Public Class frmMainMenu
         If Bytar.Length = 0 Then
             strInput = strModel & "-" & txtCompany.Text & "-" & txtPartNumber.Text
             MsgBox("Data was not received when expected by Programmer. Perhaps programmer needs more delay. Operation will abort. Suggest reestablishing connection to flush buffers." & vbCrLf & "Please provide author a copy of this message. " & vbCrLf & strInput, vbCritical)
+            If SetBlockSize > 0 Then SendBlockSize(False)
             WaitMsg("Off")
 
             Exit Sub

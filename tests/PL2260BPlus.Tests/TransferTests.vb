@@ -37,6 +37,11 @@ Public Class TransferTests
                    UI.Fire(f.btnCreateFile, "OnClick")
                    Assert.Equal(img, File.ReadAllBytes(dst))
                    Assert.Equal("8257", f.txtBytesFromRam.Text) ' the frame and 50 end nulls, less "> CR LF"
+                   ' The saved file (now the Data File) cut to its first half: RAM's sum over the block still
+                   ' counts the second half, and the warning says so
+                   File.WriteAllBytes(dst, img.Take(&H1000).ToArray())
+                   UI.Fire(f.btnLoadFile, "OnClick")
+                   Assert.True(UI.Said("CAUTION: File and RAM Checksums do not agree!"), String.Join(" | ", UI.Seen))
                End Sub)
     End Sub
 
@@ -66,11 +71,14 @@ Public Class TransferTests
     End Sub
 
     ' Upload: the command (40] by default) gets the programmer's device list, saved as it came
-    ' (.txt) and then as a CSV of index, maker, part, Fam/Pin and ID.
+    ' (.txt) and then as a CSV of index, maker, part, Fam/Pin and ID; another command gets RAM.
     <Fact>
     Public Sub C14_Upload_DeviceListSavedAsTxtAndCsv()
         UI.Run(Sub()
                    Dim f = Connect("0079/0033")
+                   f.chkNoFile.Checked = True ' Create File for the sums of RAM (8 KB of nulls) only hands the port back
+                   UI.Fire(f.btnCreateFile, "OnClick")
+                   Assert.Equal("0000 0000", f.txtFileCS.Text)
                    Dim txt = Path.Combine(UI.Dir, "list.txt")
                    UI.Answer("OK", "=40]", "OK", txt, "Yes")
                    UI.Fire(f.btnUpload, "OnClick")
@@ -80,6 +88,16 @@ Public Class TransferTests
                    Assert.Equal("Index, Mfg, PN, Fam/Pin,ID", csv(0))
                    Assert.Contains("3, Intel,2764A,0079/0033,""8908""", csv)
                    Assert.Equal(Val(lines(0)), csv.Count(Function(l) l <> "") - 1)
+                   ' RAM as S-records of one byte each (087A, 1M, 4000; say only ">"), O: over 200 KB in
+                   ' 4 KB reads for over 20 s, all saved
+                   Dim srec = Path.Combine(UI.Dir, "ram.txt")
+                   For Each c In {"087A", "1M", "4000;"}
+                       UI.Answer("OK", "=" & c, "OK")
+                       UI.Fire(f.btnUpload, "OnClick")
+                   Next
+                   UI.Answer("OK", "=O", "OK", srec, "No")
+                   UI.Fire(f.btnUpload, "OnClick")
+                   Assert.Equal({"S1043FFF00BD", "S9030000FC", ">"}, File.ReadAllLines(srec).Skip(&H4000))
                End Sub)
     End Sub
 
