@@ -436,7 +436,7 @@ Private Sub btnLoadFile_Click(ByVal sender As System.Object, ByVal e As System.E
                 If strInfo = MsgBoxResult.Yes Then
                     Call SaveFile(2)
                     ' Append is False, so the corrected bytes replace the content of strFileName.
-                    My.Computer.FileSystem.WriteAllBytes(strFileName, fil, False)
+                    If strFileStatus <> "Cancel" Then My.Computer.FileSystem.WriteAllBytes(strFileName, fil, False)
                 End If
             End If
 

@@ -67,6 +67,12 @@ Public Class TransferTests
                    Assert.Contains("L00000 11110000111100001111000011110000*", back)
                    Assert.Contains("L02016 11111111000000001111111100000000*", back)
                    Assert.Contains("C04E2*", back)
+                   ' The same with LF line ends: CRs go in before sending; a cancelled save leaves the file as it was
+                   File.WriteAllText(src, jed.Replace(vbCrLf, vbLf))
+                   UI.Answer(src, "Yes", "Yes", "Cancel", "Cancel") ' correct the transmission checksum, save, no IC name, cancel
+                   UI.Fire(f.btnLoadFile, "OnClick")
+                   Assert.Equal("04E2", f.txtRAMCS.Text)
+                   Assert.Equal(jed.Replace(vbCrLf, vbLf), File.ReadAllText(src))
                End Sub)
     End Sub
 
