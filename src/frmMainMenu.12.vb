@@ -436,7 +436,7 @@ Private Sub btnLoadFile_Click(ByVal sender As System.Object, ByVal e As System.E
                 If strInfo = MsgBoxResult.Yes Then
                     Call SaveFile(2)
                     ' Append is False, so the corrected bytes replace the content of strFileName.
-                    My.Computer.FileSystem.WriteAllBytes(strFileName, fil, False)
+                    If strFileStatus <> "Cancel" Then My.Computer.FileSystem.WriteAllBytes(strFileName, fil, False)
                 End If
             End If
 
@@ -860,7 +860,7 @@ Dim X2 As Integer
                         SerialPort1.ReadTimeout = 15000 '15 sec timeout for Transmit'
                         strRead = SerialPort1.ReadLine
 
-                    Catch ex As System.IO.IOException
+                    Catch ex As System.Exception
 
                         Beep()
                         MsgBox("Failed sending file to Programmer." & _
@@ -960,6 +960,7 @@ Dim X2 As Integer
                     strInfo = "CAUTION: File and RAM Checksums do not agree!" _
                                 & vbCrLf & vbCrLf
                     iMsgStyle = CriticalOKOnly
+                    MsgBox(strInfo & "File: " & txtFileCS.Text & vbCrLf & "RAM: " & txtRAMCS.Text, iMsgStyle, "Load File")
                 End If
 
 
