@@ -579,7 +579,7 @@ Module ModConvFmts
         Dim hexnum As String = Hex(rnum).PadLeft(2, "0"c)
         Dim Byte0 As String = Mid(hexnum, 1, 1)
         Dim Byte87z As String = Mid(hexnum, 2, 1)
-        Dim rc77(l16byt * 10) As Byte
+        Dim rc77(l16byt * 10 + 11) As Byte 'room for the 11 end-record characters after an image of one or two bytes
         For ctz = 0 To l16byt - 1
             ' &H25 is '%' and &H36 is '6'. The two zero bytes hold the place of the checksum
             ' filled in below.
@@ -633,7 +633,7 @@ Module ModConvFmts
             rc77(locPointer + 4) = Asc(Mid(hexz, Len(hexz) - 1, 1))
             rc77(locPointer + 5) = Asc(Mid(hexz, Len(hexz), 1))
 
-            locPointer = locPointer + 11 + (2 * packetsize)
+            locPointer = locPointer + 7 + Byte2 + (2 * packetsize) 'the next line starts right after this one
             ' The next line's address counts data bytes, not characters.
             timeLine = timeLine + packetsize
             rLb = timeLine
