@@ -96,11 +96,11 @@ Public Class FileToolTests
                    Xlate(s3, "82", "16", s3 & ".bin", False)
                    Assert.Equal(data, File.ReadAllBytes(s3 & ".bin"))
                    ' Binary to Extended Tektronix for a Stag3000 load: an image shorter than one line.
-                   Dim tek = New String(CType(PL2260B_Plus.ModConvFmts.ConvertD_TO_7({1, 2, 3, 4, 5}), Byte()).Select(Function(x) ChrW(x)).ToArray())
+                   Dim tek7 = Function(b As Byte()) Text.Encoding.ASCII.GetString(CType(PL2260B_Plus.ModConvFmts.ConvertD_TO_7(b), Byte()))
+                   Dim tek = tek7({1, 2, 3, 4, 5})
                    Assert.StartsWith("%11618100102030405", tek)
                    Assert.EndsWith("%0A81640000" & vbCrLf, tek)
                    ' A one-byte image, and lines of over 64 KB with 5-digit addresses, each line whole before the next.
-                   Dim tek7 = Function(b As Byte()) Text.Encoding.ASCII.GetString(CType(PL2260B_Plus.ModConvFmts.ConvertD_TO_7(b), Byte()))
                    Assert.Equal("%096111001%0A81640000" & vbCrLf, tek7({1}))
                    Assert.StartsWith("%3F61D500000" & New String("0"c, 52) & "%3F6", tek7(New Byte(65536) {}))
                    ' Binary to Motorola over 16 MB: S3 records, ended by the whole S7 record.
