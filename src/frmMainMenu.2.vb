@@ -1,3 +1,0 @@
-Partial Public Class frmMainMenu
-    Inherits System.Windows.Forms.Form
-End Class
