@@ -135,28 +135,28 @@ Public Class frmDevSelect
                             ' Keeps the line only when bit 1 of the hex flag in column 12 is set.
                             ' 3900 tests bit 2 and AutoSite tests bit 4. Example: flag "6" is
                             ' dropped for 2900 (6 And 1 = 0) but kept for 3900 and AutoSite.
-                            Dim bF As String = CStr(CLng("&H" & CStr(Device(DevIndex, 12))) And 1)
-                            If bF <> "1" Then
+                            Dim strFlagBit As String = CStr(CLng("&H" & CStr(Device(DevIndex, 12))) And 1)
+                            If strFlagBit <> "1" Then
                                 DevIndex = DevIndex
                             End If
-                            If bF = "1" Then
+                            If strFlagBit = "1" Then
                                 DevIndex += 1
                             End If
                             '****************************************Flash Value Checks Below this
                         ElseIf strModel = "3900" And DevIndex > 1 Then
-                            Dim bF As String = CStr(CLng("&H" & CStr(Device(DevIndex, 12))) And 2)
-                            If bF <> "2" Then
+                            Dim strFlagBit As String = CStr(CLng("&H" & CStr(Device(DevIndex, 12))) And 2)
+                            If strFlagBit <> "2" Then
                                 DevIndex = DevIndex
                             End If
-                            If bF = "2" Then
+                            If strFlagBit = "2" Then
                                 DevIndex += 1
                             End If
                         ElseIf strModel = "AutoSite" And DevIndex > 1 Then
-                            Dim bF As String = CStr(CLng("&H" & CStr(Device(DevIndex, 12))) And 4)
-                            If bF <> "4" Then
+                            Dim strFlagBit As String = CStr(CLng("&H" & CStr(Device(DevIndex, 12))) And 4)
+                            If strFlagBit <> "4" Then
                                 DevIndex = DevIndex
                             End If
-                            If bF = "4" Then
+                            If strFlagBit = "4" Then
                                 DevIndex += 1
                             End If
                         Else
@@ -178,7 +178,7 @@ Public Class frmDevSelect
             Exit Sub
         End Try
         Dim SVers As Single = 0.0 'Selected PN Highest Version for Model
-        Dim StrNum As Single = 0.0
+        Dim sngRowVer As Single = 0.0
         Dim strMfg As String = ""
         l = 2
         k = 9 'VerCol=9
@@ -196,21 +196,21 @@ Public Class frmDevSelect
                     ' Strips the leading V, and also the trailing character when it is not a
                     ' digit. Example: "V12.3a" gives Mid(..., 2, 4) = "12.3", and "V12.3" gives
                     ' "12.3" as well. A V with only one character after it counts as 0.
-                    StrNum = CSng(Microsoft.VisualBasic.Mid(Device(DevIndex, k), 2, Len(Device(DevIndex, k)) - Replace2Num))
-                Else : StrNum = 0.0 'no version # after V
+                    sngRowVer = CSng(Microsoft.VisualBasic.Mid(Device(DevIndex, k), 2, Len(Device(DevIndex, k)) - Replace2Num))
+                Else : sngRowVer = 0.0 'no version # after V
                 End If
             ElseIf Device(DevIndex, k) = "#N/A" Then
-                StrNum = 0.0
+                sngRowVer = 0.0
             ElseIf IsNumeric(Device(DevIndex, k)) Then
-                StrNum = CSng(Device(DevIndex, k))
+                sngRowVer = CSng(Device(DevIndex, k))
             End If
             If DevIndex = 2 Then 'first part
                 lstCompany.Items.Add(Device(DevIndex, l))
-                SVers = StrNum
+                SVers = sngRowVer
             ElseIf Device(DevIndex, l) <> Device(DevIndex - 1, l) Then
                 lstCompany.Items.Add(Device(DevIndex, l))
             End If
-            If StrNum > SVers Then SVers = StrNum 'Find Highest version for model
+            If sngRowVer > SVers Then SVers = sngRowVer 'Find Highest version for model
         Next
         ' A single maker is selected at once, which lists its parts.
         If lstCompany.Items.Count = 1 Then lstCompany.SelectedIndex = 0 'if only one company, select it.
@@ -300,8 +300,8 @@ Public Class frmDevSelect
         Dim curText As String = ""
         Dim selPN As String = ""
         cnt = 0
-        Dim ADD As String
-        Dim ADDV As String
+        Dim strItem As String
+        Dim strItemVer As String
         Dim j As Integer
         If lstPartNumber.SelectedItem <> "" Then
             For j = 2 To FileLength
@@ -331,8 +331,8 @@ Public Class frmDevSelect
             FNCol = 10
             PinCol = 11
         End If
-        ADD = ""
-        ADDV = ""
+        strItem = ""
+        strItemVer = ""
         IndexVoffset = 0
         ReDim indexVOffsetArray(FileLength)
         ' The list built below holds adapter items whenever the adapter box has text.
@@ -350,13 +350,13 @@ Public Class frmDevSelect
                                 GoTo Nextj
                             End If
                         End If
-                        ADD = Device(j, PNCol) & ", " & Device(j, PkgCol) & ", " & Device(j, PinCol) & ", " & Device(j, VerCol)
+                        strItem = Device(j, PNCol) & ", " & Device(j, PkgCol) & ", " & Device(j, PinCol) & ", " & Device(j, VerCol)
                     Else
-                        ADD = Device(j, PNCol) & ", " & Device(j, PkgCol) & ", " & Device(j, AdapCol) & ", " & Device(j, FPCol) & ", " & Device(j, VerCol)
+                        strItem = Device(j, PNCol) & ", " & Device(j, PkgCol) & ", " & Device(j, AdapCol) & ", " & Device(j, FPCol) & ", " & Device(j, VerCol)
                     End If
 
                     If Index = 0 Then Index = j
-                    ADDV = Device(j, VerCol)
+                    strItemVer = Device(j, VerCol)
                     If chkVer.Checked = True Then
                         ' Val gives 0 for empty or non-numeric text, so a limit of 0 is refused
                         ' too. The check comes before the first Add, so the part list is left
@@ -371,19 +371,19 @@ Public Class frmDevSelect
                         End If
                         ' Drops one leading non-digit such as "V" so Val can read the number.
                         ' Val("12.3a") still gives 12.3.
-                        If Not IsNumeric(Microsoft.VisualBasic.Left(ADDV, 1)) Then
-                            ADDV = Microsoft.VisualBasic.Right(ADDV, Len(ADDV) - 1)
+                        If Not IsNumeric(Microsoft.VisualBasic.Left(strItemVer, 1)) Then
+                            strItemVer = Microsoft.VisualBasic.Right(strItemVer, Len(strItemVer) - 1)
                         End If
-                        If Val(ADDV) > Val(txtVer.Text) Then
+                        If Val(strItemVer) > Val(txtVer.Text) Then
                             IndexVoffset = IndexVoffset + 1
                             GoTo Nextj
                         End If
                     End If
                     ' Shows "#N/A" and a lone 0 field as "-". Example: "X1, DIP28, 0, 12, V5"
                     ' becomes "X1, DIP28, -, 12, V5".
-                    ADD = Replace(ADD, "#N/A", "-")
-                    ADD = Replace(ADD, ", 0,", ", -,")
-                    lstPartNumber.Items.Add(ADD)
+                    strItem = Replace(strItem, "#N/A", "-")
+                    strItem = Replace(strItem, ", 0,", ", -,")
+                    lstPartNumber.Items.Add(strItem)
                     ' Stores how many of this maker's rows were skipped before each listed item,
                     ' and btnOK_Click adds it back to rebuild the row number. This holds only
                     ' while a maker's rows are contiguous in the file and every skipped row raises
@@ -401,11 +401,11 @@ Public Class frmDevSelect
                 ' to case. Each item starts with the maker so btnOK_Click can parse maker and part
                 ' back out.
                 If UCase(txtModule.Text) = UCase(Device(j, AdapCol)) And UCase(txtModule.Text) <> "" Then
-                    ADD = Device(j, MfgCol) & ", " & Device(j, PNCol) & ", " & Device(j, PkgCol) & ", " & Device(j, AdapCol) & ", " & Device(j, FPCol) & ", " & Device(j, VerCol)
+                    strItem = Device(j, MfgCol) & ", " & Device(j, PNCol) & ", " & Device(j, PkgCol) & ", " & Device(j, AdapCol) & ", " & Device(j, FPCol) & ", " & Device(j, VerCol)
                     If Index = 0 Then Index = j
-                    ADD = Replace(ADD, "#N/A", "-")
-                    ADD = Replace(ADD, ", 0,", ", -,")
-                    lstPartNumber.Items.Add(ADD)
+                    strItem = Replace(strItem, "#N/A", "-")
+                    strItem = Replace(strItem, ", 0,", ", -,")
+                    lstPartNumber.Items.Add(strItem)
                 End If
                 If j = DevIndex Then lstPartNumber.SelectedIndex = lstPartNumber.Items.Count - 1
             End If
@@ -442,7 +442,7 @@ Nextj:
         Dim strFNNumb As String
         Dim FNLength As Object
         Dim FnNotesFile As String = ""
-        Dim Line08 As Integer
+        Dim intComma As Integer
         frmDeviceNotes.txtNotes.Text = ""
         '************************  Set file 'FnNotesFile to appropriate file name used for
         'footnote display
@@ -468,9 +468,9 @@ Nextj:
             Else
                 Dim i As Integer
                 For i = 1 To NumbFNotes - 1
-                    Line08 = InStr(strFootnote, ",")
-                    strFN(i) = Microsoft.VisualBasic.Left(strFootnote, Line08 - 1)
-                    strFootnote = Microsoft.VisualBasic.Mid(strFootnote, Line08 + 1, Len(strFootnote) - Line08)
+                    intComma = InStr(strFootnote, ",")
+                    strFN(i) = Microsoft.VisualBasic.Left(strFootnote, intComma - 1)
+                    strFootnote = Microsoft.VisualBasic.Mid(strFootnote, intComma + 1, Len(strFootnote) - intComma)
                 Next
                 strFN(NumbFNotes) = strFootnote
             End If
@@ -528,11 +528,11 @@ FoundFootnote:
     ''' </summary>
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Dim bFNOTE As Boolean 'checks for Unisite Pin Adapter
-        Dim spacesdevString As String = ""
+        Dim strFootnotes As String = ""
         Dim DevIndex As Integer
-        Dim Line00 As Integer
-        Dim Line02 As Integer
-        Dim strCPL As Object
+        Dim intComma1 As Integer
+        Dim intComma2 As Integer
+        Dim strMfg As Object
         Dim strPN As String
         Dim i As Integer
         ' Cleared first so any early exit leaves DeviceChanged False. It is set True only after
@@ -555,19 +555,19 @@ FoundFootnote:
         Else
             LogicDevice = False
         End If
-        Line00 = 0
-        Line02 = 0
+        intComma1 = 0
+        intComma2 = 0
         ' txtModule_click can fill the box without relisting. So bDevListedByMdl, not the box
         ' text, tells whether the list holds adapter items.
         If txtModule.Text <> "" And bDevListedByMdl = True Then 'current listing device selection by Adapter
             For i = 2 To FileLength
-                Line00 = InStr(lstPartNumber.SelectedItem, ",")
+                intComma1 = InStr(lstPartNumber.SelectedItem, ",")
                 ' Adapter items read "Mfg, PN, ...". Example: "MFG1, X123, DIP, A1, 7, V2" gives
-                ' Line00 = 5, strCPL = "MFG1", Line02 = 5 and strPN = Mid(item, 7, 4) = "X123".
-                strCPL = Microsoft.VisualBasic.Mid(lstPartNumber.SelectedItem, 1, Line00 - 1)
-                Line02 = InStr(Microsoft.VisualBasic.Mid(lstPartNumber.SelectedItem, Line00 + 2, Len(lstPartNumber.SelectedItem) - (Line00) + 2), ",")
-                strPN = Microsoft.VisualBasic.Mid(lstPartNumber.SelectedItem, Line00 + 2, Line02 - 1)
-                If Device(i, 2) = strCPL And Device(i, 4) = strPN And UCase(Device(i, AdapCol)) = UCase(txtModule.Text) Then
+                ' intComma1 = 5, strMfg = "MFG1", intComma2 = 5 and strPN = Mid(item, 7, 4) = "X123".
+                strMfg = Microsoft.VisualBasic.Mid(lstPartNumber.SelectedItem, 1, intComma1 - 1)
+                intComma2 = InStr(Microsoft.VisualBasic.Mid(lstPartNumber.SelectedItem, intComma1 + 2, Len(lstPartNumber.SelectedItem) - (intComma1) + 2), ",")
+                strPN = Microsoft.VisualBasic.Mid(lstPartNumber.SelectedItem, intComma1 + 2, intComma2 - 1)
+                If Device(i, 2) = strMfg And Device(i, 4) = strPN And UCase(Device(i, AdapCol)) = UCase(txtModule.Text) Then
                     DevIndex = i
                     GoTo devfound
                 End If
@@ -603,16 +603,16 @@ devfound:
             strDeviceFootnote = ""
             ' The footnote column is read only when Show Device Notes is checked, so notes are
             ' looked up and appended to the version only then.
-            spacesdevString = Device(DevIndex, FNCol)
+            strFootnotes = Device(DevIndex, FNCol)
             frmDeviceNotes.Close()
         End If
         ' "A" and "C" are not looked up as footnotes except on PSX500/1000. On UniFamily an empty
         ' or "0" value is skipped too.
-        If (spacesdevString = "A" Or spacesdevString = "C") And strModel <> "PSX500/1000" Then bFNOTE = True
-        If (spacesdevString = "" Or spacesdevString = "0") And bUniFamily = True Then bFNOTE = True
-        If spacesdevString <> "" And bFNOTE <> True Then
-            strDeviceFootnote = " Notes:" & spacesdevString
-            FootnoteFind(spacesdevString)
+        If (strFootnotes = "A" Or strFootnotes = "C") And strModel <> "PSX500/1000" Then bFNOTE = True
+        If (strFootnotes = "" Or strFootnotes = "0") And bUniFamily = True Then bFNOTE = True
+        If strFootnotes <> "" And bFNOTE <> True Then
+            strDeviceFootnote = " Notes:" & strFootnotes
+            FootnoteFind(strFootnotes)
             frmMainMenu.txtVer.Text = frmMainMenu.txtVer.Text & strDeviceFootnote
         End If
         If strModel = "Stag3000" Then
@@ -665,35 +665,35 @@ devfound:
     ''' </summary>
     Private Sub btnShowOthers_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShowOthers.Click
         If lstPartNumber.SelectedItem = "" Then Exit Sub
-        Dim dummyText As String
+        Dim strFP As String
         Dim strMfg As String
-        Dim Line02 As Integer
+        Dim intPos As Integer
         Dim j As Integer
-        dummyText = lstPartNumber.SelectedItem
+        strFP = lstPartNumber.SelectedItem
         ' UniFamily items listed by maker read "PN, Pkg, Pin, Ver" and hold no F/P, so it is read
         ' from the part's row, found as btnOK_Click finds it.
         If bUniFamily = True And chkUSiteDetail.Checked = False And bDevListedByMdl = False Then
-            dummyText = Device(indexVOffsetArray(lstPartNumber.SelectedIndex) + lstPartNumber.SelectedIndex + Index, FPCol)
+            strFP = Device(indexVOffsetArray(lstPartNumber.SelectedIndex) + lstPartNumber.SelectedIndex + Index, FPCol)
             GoTo FPfound
         End If
         ' Adapter items start with the maker, which is dropped first.
-        If bDevListedByMdl = True Then dummyText = Microsoft.VisualBasic.Mid(dummyText, InStr(dummyText, ",") + 2)
+        If bDevListedByMdl = True Then strFP = Microsoft.VisualBasic.Mid(strFP, InStr(strFP, ",") + 2)
         ' Walks to the fourth comma field of "PN, Pkg, Adapter, F/P, Ver". Each Mid drops the last
         ' character, which does no harm because the last step cuts at a comma. Example: "X1,
         ' DIP28, A5, 12, V3" yields "12".
-        Line02 = InStr(dummyText, ",") + 2
-        dummyText = Microsoft.VisualBasic.Mid(dummyText, Line02, Len(dummyText) - Line02)
-        Line02 = InStr(dummyText, ",") + 2
-        dummyText = Microsoft.VisualBasic.Mid(dummyText, Line02, Len(dummyText) - Line02)
-        Line02 = InStr(dummyText, ", ") + 2
-        dummyText = Microsoft.VisualBasic.Mid(dummyText, Line02, Len(dummyText) - Line02)
-        Line02 = InStr(dummyText, ",")
-        dummyText = Microsoft.VisualBasic.Mid(dummyText, 1, Line02 - 1)
+        intPos = InStr(strFP, ",") + 2
+        strFP = Microsoft.VisualBasic.Mid(strFP, intPos, Len(strFP) - intPos)
+        intPos = InStr(strFP, ",") + 2
+        strFP = Microsoft.VisualBasic.Mid(strFP, intPos, Len(strFP) - intPos)
+        intPos = InStr(strFP, ", ") + 2
+        strFP = Microsoft.VisualBasic.Mid(strFP, intPos, Len(strFP) - intPos)
+        intPos = InStr(strFP, ",")
+        strFP = Microsoft.VisualBasic.Mid(strFP, 1, intPos - 1)
 FPfound:
         txtFPQty.Text = ""
         lstOthers.Items.Clear()
         For j = 2 To FileLength
-            If Device(j, FPCol) = dummyText Then
+            If Device(j, FPCol) = strFP Then
                 ' Cuts the maker name to FPCol characters: 7, or 8 on UniFamily.
                 strMfg = Microsoft.VisualBasic.Left(Device(j, 2), FPCol)
                 lstOthers.Items.Add(strMfg & ", " & Device(j, PNCol) & ", " & _
@@ -742,8 +742,8 @@ FPfound:
     Private Sub btnCopyPNs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCopyPNs.Click
         Dim strClip As String = ""
         Dim strLstCpy As String = ""
-        Dim line00 As Integer = 0
-        Dim line02 As Integer = 0
+        Dim intComma1 As Integer = 0
+        Dim intComma2 As Integer = 0
         If Not bDevListedByMdl Then
             ' The maker listing copies the maker, a blank line, then one P/N per line. The adapter
             ' listing starts with the adapter text and copies maker and P/N separated by a tab.
@@ -753,13 +753,13 @@ FPfound:
         End If
         For i As Integer = 0 To lstPartNumber.Items.Count - 1 Step 1
             strLstCpy = lstPartNumber.Items.Item(i)
-            line00 = InStr(strLstCpy, ",")
-            line02 = InStr(Microsoft.VisualBasic.Mid(strLstCpy, line00 + 2, Len(strLstCpy) - line00 + 2), ",")
+            intComma1 = InStr(strLstCpy, ",")
+            intComma2 = InStr(Microsoft.VisualBasic.Mid(strLstCpy, intComma1 + 2, Len(strLstCpy) - intComma1 + 2), ",")
             If Not bDevListedByMdl Then
-                strClip = strClip & vbNewLine & Microsoft.VisualBasic.Mid(strLstCpy, 1, line00 - 1)
+                strClip = strClip & vbNewLine & Microsoft.VisualBasic.Mid(strLstCpy, 1, intComma1 - 1)
                 strLstCpy = ""
             Else
-                strClip = strClip & vbNewLine & Microsoft.VisualBasic.Mid(strLstCpy, 1, line00 - 1) & vbTab & Microsoft.VisualBasic.Mid(strLstCpy, line00 + 2, line02 - 1)
+                strClip = strClip & vbNewLine & Microsoft.VisualBasic.Mid(strLstCpy, 1, intComma1 - 1) & vbTab & Microsoft.VisualBasic.Mid(strLstCpy, intComma1 + 2, intComma2 - 1)
             End If
         Next
         My.Computer.Clipboard.SetText(strClip)
