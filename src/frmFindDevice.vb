@@ -170,16 +170,16 @@ Public Class frmFindDevice
             Using objReader As New StreamReader(strFileName)
                 ' Set before the scan so it remains when no line matches.
                 txtArraySize.Text = "Not Found in Wall Chart"
-                Dim lineECO, strArraybyte, strPart As String
+                Dim strLine, strArraybyte, strPart As String
                 Do While objReader.EndOfStream = False
                     'Read a line of the file
-                    lineECO = objReader.ReadLine
-                    strPart = lineECO
+                    strLine = objReader.ReadLine
+                    strPart = strLine
                     Dim CharLocation As Integer = 0
                     Dim SecCharLocation As Integer = 0
                     Dim LastChar As Integer = 0
                     'Search string for incoming IC
-                    If Mid(lineECO, 3, (Len(lineECO) - 3)).Contains(txtICPN.Text) = True Then
+                    If Mid(strLine, 3, (Len(strLine) - 3)).Contains(txtICPN.Text) = True Then
                         Try
                             ' The loop leaves CharLocation at the 3rd comma, SecCharLocation at
                             ' the 4th, and LastChar at the length of field 5 plus one. So field 5
@@ -196,8 +196,8 @@ Public Class frmFindDevice
                                 LastChar = InStr(strPart, ",")
                                 strPart = Microsoft.VisualBasic.Right(strPart, Len(strPart) - LastChar)
                             Next
-                            txtArraySize.Text = Trim(Mid(lineECO, SecCharLocation + 1, LastChar - 1))
-                            Dim strICPN As String = Trim(Mid(lineECO, CharLocation + 1, SecCharLocation - 1 - CharLocation))
+                            txtArraySize.Text = Trim(Mid(strLine, SecCharLocation + 1, LastChar - 1))
+                            Dim strICPN As String = Trim(Mid(strLine, CharLocation + 1, SecCharLocation - 1 - CharLocation))
                             Dim CharLoc As Integer = InStr(txtArraySize.Text, "x")
                             ' The text before the "x" must be an integer. With no "x", Left gets
                             ' -1 and throws, and the Catch leaves the box as it stood at that
@@ -463,7 +463,7 @@ Public Class frmFindDevice
 
 ' Both retries below jump back here, so the file is reread and the header label reset with the
 ' changed search string.
-lb:
+ReadDevFile:
         Try
             Using MyMZReader As New Microsoft.VisualBasic.FileIO.TextFieldParser(strDeviceFileName)
                 MyMZReader.TextFieldType = FileIO.FieldType.Delimited
@@ -660,7 +660,7 @@ lb:
                     If blnMem And ((iField = 9) Or (iField = 11) Or (iField = 13) Or (iField = 15)) Then strDEVFound &= "/"
                 Next iField
                 lstDevices.Items.Add(strDEVFound)
-                ' Device list rows rebuild strDEVFound at 1067. Wall chart rows have no programmer
+                ' Device list rows rebuild strDEVFound above. Wall chart rows have no programmer
                 ' prefix, so it is emptied here instead.
                 If blnAll86files Then strDEVFound = "" 'Clears out model so space isn't added to accomodate the model name
             End If
@@ -671,7 +671,7 @@ lb:
         If [Type] = "Module" Then
             If InStr(strSearchString, "-") Then
                 strSearchString = Replace(strSearchString, "-", "")
-                GoTo lb
+                GoTo ReadDevFile
             End If
         End If
         If [Type] = "P/N" Then
@@ -680,7 +680,7 @@ lb:
             ' Matches from both passes stay in the list.
             If Mid(strSearchString, 1, 2) = "27" And Not Mid(strSearchString, 1, 3) = "27C" Then
                 strSearchString = Mid(strSearchString, 1, 2) & "C" & Mid(strSearchString, 3, Len(strSearchString) - 2)
-                GoTo lb
+                GoTo ReadDevFile
             End If
         End If
     End Sub
