@@ -7,7 +7,7 @@ Public Class frmUniFamICDetails
     Private Sub frmUniFamICDetails_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim strSrcFile As String
         Dim liCount As Integer   'Used to track the row
-        Dim liCnt2 As Integer    'Used to track the column
+        Dim liCol As Integer     'Used to track the column
 
         ' strSrcFile is a bare file name, so it is resolved against the current working directory.
         Select Case strModel
@@ -31,14 +31,14 @@ Public Class frmUniFamICDetails
         lblFileName.Text = "Source File: " & strSrcFile
 
         liCount = 0
-        liCnt2 = 0
+        liCol = 0
 
         'Determine the total number of rows to be loaded in the array
-        Dim si As Integer = System.IO.File.ReadAllLines(strSrcFile).Length()
-        ' VB array bounds are inclusive, so this gives si + 1 rows by 9 columns. Since si counts
-        ' the header line too, rows left over stay Nothing. Each data line is expected to hold at
-        ' most 9 fields.
-        Dim array1(si, 8) As String
+        Dim liLineCount As Integer = System.IO.File.ReadAllLines(strSrcFile).Length()
+        ' VB array bounds are inclusive, so this gives liLineCount + 1 rows by 9 columns. Since
+        ' liLineCount counts the header line too, rows left over stay Nothing. Each data line is
+        ' expected to hold at most 9 fields.
+        Dim strRows(liLineCount, 8) As String
         'Open the UniFamily Adapter file for reading
         Using MyReader As New Microsoft.VisualBasic.FileIO.TextFieldParser(strSrcFile)
             MyReader.TextFieldType = FileIO.FieldType.Delimited
@@ -56,21 +56,21 @@ Public Class frmUniFamICDetails
                     currentRow = MyReader.ReadFields()
                     For Each currentField In currentRow
 
-                        array1(liCount, liCnt2) = currentField
+                        strRows(liCount, liCol) = currentField
 
-                        If liCnt2 = 0 Then
+                        If liCol = 0 Then
                             ' Pads the index to five digits, so "42" becomes "00042" and sorting
                             ' the text column puts it before "00100" instead of after it.
-                            Dim indexLen = (5 - Len(array1(liCount, liCnt2)))
-                            array1(liCount, liCnt2) = StrDup(indexLen, "0") & array1(liCount, liCnt2)
+                            Dim indexLen = (5 - Len(strRows(liCount, liCol)))
+                            strRows(liCount, liCol) = StrDup(indexLen, "0") & strRows(liCount, liCol)
                         End If
 
-                        liCnt2 += 1
+                        liCol += 1
                     Next
-                    DataGridView1.Rows.Add(array1(liCount, 0), array1(liCount, 1), array1(liCount, 2), array1(liCount, 3), array1(liCount, 4), array1(liCount, 5), array1(liCount, 6), array1(liCount, 7), array1(liCount, 8))
+                    DataGridView1.Rows.Add(strRows(liCount, 0), strRows(liCount, 1), strRows(liCount, 2), strRows(liCount, 3), strRows(liCount, 4), strRows(liCount, 5), strRows(liCount, 6), strRows(liCount, 7), strRows(liCount, 8))
                     ' Reset for the next line. The exception path never reaches the field loop, so
                     ' the column counter is already 0 there.
-                    liCnt2 = 0
+                    liCol = 0
                     liCount += 1
 
                 Catch ex As Microsoft.VisualBasic.FileIO.MalformedLineException
@@ -260,7 +260,7 @@ Public Class frmUniFamICDetails
     Private Sub DataGridView2_CellDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView2.CellDoubleClick
         ' The row comes from the current selection, not from e.RowIndex. Columns 1, 2 and 5 are
         ' MFG, Part Number and Footnotes.
-        Dim ix As Integer = CType(DataGridView2.SelectedCells(0).RowIndex.ToString(), Integer)
+        Dim ix As Integer = DataGridView2.SelectedCells(0).RowIndex
         Dim strMfgName As String = DataGridView2.Rows(ix).Cells(1).Value.ToString
         Dim strDevNum As String = DataGridView2.Rows(ix).Cells(2).Value.ToString
         Dim strDevNote As String = DataGridView2.Rows(ix).Cells(5).Value.ToString
@@ -282,7 +282,7 @@ Public Class frmUniFamICDetails
     Private Sub DataGridView1_CellDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellDoubleClick
         ' Same flow as DataGridView2_CellDoubleClick, reading the complete list instead of the
         ' matches.
-        Dim ix As Integer = CType(DataGridView1.SelectedCells(0).RowIndex.ToString(), Integer)
+        Dim ix As Integer = DataGridView1.SelectedCells(0).RowIndex
         Dim strDevNote As String = DataGridView1.Rows(ix).Cells(5).Value.ToString
         Dim strMfgName As String = DataGridView1.Rows(ix).Cells(1).Value.ToString
         Dim strDevNum As String = DataGridView1.Rows(ix).Cells(2).Value.ToString
