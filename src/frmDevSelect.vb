@@ -28,7 +28,6 @@ Public Class frmDevSelect
 
     Private Sub frmDevice_load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim DeviceType As String = ""
-        Dim OneDevType As String
         'check to see if only one device type available
         If rbtlogic.Enabled = True Then DeviceType = "L"
         ' Builds one letter per enabled type. With exactly one letter that type is checked, which
@@ -39,8 +38,7 @@ Public Class frmDevSelect
         chkUSiteDetail.Visible = False
         chkUSiteDetail.Checked = False
         If Len(DeviceType) = 1 Then
-            OneDevType = DeviceType
-            Select Case OneDevType
+            Select Case DeviceType
                 Case "A"
                     rbtLogicAs.Checked = True
                 Case "L"
@@ -135,7 +133,7 @@ Public Class frmDevSelect
                             ' Keeps the line only when bit 1 of the hex flag in column 12 is set.
                             ' 3900 tests bit 2 and AutoSite tests bit 4. Example: flag "6" is
                             ' dropped for 2900 (6 And 1 = 0) but kept for 3900 and AutoSite.
-                            Dim strFlagBit As String = CStr(CLng("&H" & CStr(Device(DevIndex, 12))) And 1)
+                            Dim strFlagBit As String = CStr(CLng("&H" & Device(DevIndex, 12)) And 1)
                             If strFlagBit <> "1" Then
                                 DevIndex = DevIndex
                             End If
@@ -144,7 +142,7 @@ Public Class frmDevSelect
                             End If
                             '****************************************Flash Value Checks Below this
                         ElseIf strModel = "3900" And DevIndex > 1 Then
-                            Dim strFlagBit As String = CStr(CLng("&H" & CStr(Device(DevIndex, 12))) And 2)
+                            Dim strFlagBit As String = CStr(CLng("&H" & Device(DevIndex, 12)) And 2)
                             If strFlagBit <> "2" Then
                                 DevIndex = DevIndex
                             End If
@@ -152,7 +150,7 @@ Public Class frmDevSelect
                                 DevIndex += 1
                             End If
                         ElseIf strModel = "AutoSite" And DevIndex > 1 Then
-                            Dim strFlagBit As String = CStr(CLng("&H" & CStr(Device(DevIndex, 12))) And 4)
+                            Dim strFlagBit As String = CStr(CLng("&H" & Device(DevIndex, 12)) And 4)
                             If strFlagBit <> "4" Then
                                 DevIndex = DevIndex
                             End If
