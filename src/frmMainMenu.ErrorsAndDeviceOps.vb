@@ -80,17 +80,17 @@ Partial Public Class frmMainMenu
                 MessageBox.Show(strFootnote & " footnote not find the error definition file: PSX-FN.STR." & vbCrLf & "Will abort.")
                 Exit Sub
             End Try
-            Dim strFoundFootnote As String, strError As String, sLQpos As Integer
+            Dim strFoundFootnote As String, strError As String, sLineLen As Integer
             Dim sline As String
             strError = "Error: " & strFootnote 'built-up footnote- a string could have multiple lines
             While Not stream.EndOfStream
                 sline = stream.ReadLine() 'get next line
                 If sline.Contains("|-F") Then
                     'these 2 lines of code find the cell in follow line
-                    sLQpos = Len(sline)
+                    sLineLen = Len(sline)
                     ' The footnote key is the text from the fourth character of the "|-F" line to
                     ' the end of the line.
-                    strFoundFootnote = Mid(sline, 4, sLQpos - 3)
+                    strFoundFootnote = Mid(sline, 4, sLineLen - 3)
 
                     If strFoundFootnote = strFootnote Then
                         sline = stream.ReadLine() 'get next line
@@ -136,8 +136,8 @@ Partial Public Class frmMainMenu
                 MsgBox("Error defintion file not found!", CriticalOKOnly, "Get '" & FilePath2 & "', Error Definition File")
                 Exit Sub
             End If
-            Dim testresult As Integer, stream As StreamReader, strError As String, sLQpos, sDotPos, DecAlgoMode_Bin As Integer, strFoundFailCode, strDigiAlgo As String
-            Dim str2 As String
+            Dim testresult As Integer, stream As StreamReader, strError As String, sLineLen, sDotPos, DecAlgoMode_Bin As Integer, strFoundFailCode, strDigiAlgo As String
+            Dim sline As String
 
 TryAgain:
             Try
@@ -148,21 +148,21 @@ TryAgain:
             End Try
             strError = "Error: " & strFailCode 'built-up error
             While Not stream.EndOfStream
-                str2 = stream.ReadLine() 'get next line
-                If str2.Contains("|-") Then
-                    If Not InStr(str2, "~") = 0 Then
-                        str2 = Strings.Left(str2, (InStr(str2, "~") - 1))
-                        str2 = Trim(str2)
+                sline = stream.ReadLine() 'get next line
+                If sline.Contains("|-") Then
+                    If Not InStr(sline, "~") = 0 Then
+                        sline = Strings.Left(sline, (InStr(sline, "~") - 1))
+                        sline = Trim(sline)
                     End If
                     'these 2 lines of code find the cell in follow line
-                    sLQpos = Len(str2)
-                    sDotPos = InStr(str2, ".")
+                    sLineLen = Len(sline)
+                    sDotPos = InStr(sline, ".")
                     ' The fail code is taken from the fourth character up to the dot, and the hex
                     ' after the dot is a mask of programmer codes. For example, "|- 42.1A ~ text"
                     ' is cut to "|- 42.1A", giving code "42" and mask &H1A = 26. A header with no
                     ' dot, or with non-hex text after the dot, throws here.
-                    strFoundFailCode = Mid$(str2, 4, (sDotPos - 4))
-                    strDigiAlgo = Strings.Right(str2, sLQpos - sDotPos)
+                    strFoundFailCode = Mid$(sline, 4, (sDotPos - 4))
+                    strDigiAlgo = Strings.Right(sline, sLineLen - sDotPos)
                     DecAlgoMode_Bin = Convert.ToInt32(strDigiAlgo, 16)
                     testresult = DecAlgoMode_Bin And DecProgTest  'make sure the test program code matches selected program code
                     ' The header only matches when every bit of DecProgTest is in its mask. With
@@ -170,10 +170,10 @@ TryAgain:
                     If testresult = DecProgTest Then 'make sure the test program code matches selected program code
                         'this line of code look for the failcode of error found in pl_error.STR file that was sent by programmer
                         If strFoundFailCode = Strings.Left(strFailCode, 2) Then
-                            str2 = stream.ReadLine() 'get next line
-                            While str2.Contains("|-") = False And Not stream.EndOfStream
-                                strError = strError & vbCrLf & str2 'next line
-                                str2 = stream.ReadLine() ' read next line
+                            sline = stream.ReadLine() 'get next line
+                            While sline.Contains("|-") = False And Not stream.EndOfStream
+                                strError = strError & vbCrLf & sline 'next line
+                                sline = stream.ReadLine() ' read next line
                             End While
                             stream.Close()
                             Beep()
