@@ -12,8 +12,8 @@ Partial Public Class frmMainMenu
     ''' is shown as kB plus the size in hex.
     ''' </summary>
     Private Sub GetRAMSize()
-        Dim strBinAddr As String
-        Dim iBaAddr As Integer
+        Dim strSizeKB As String
+        Dim iSize As Integer
         Dim strRAMAddr As String
         If strModel = "Stag3000" Then
             strCmd = "R5"
@@ -41,14 +41,14 @@ Partial Public Class frmMainMenu
             Send_CommPort(strCmd, "Short")
             If strCmdStatus = "Fail" Then Exit Sub
 
-            iBaAddr = &H2000 '8192
+            iSize = &H2000 '8192
             strCmdStatus = "PASS"
             txtRAMSize.Text = "4 kBytes"
 
             ' Probes larger sizes until one does not answer Pass. The label keeps the last size
             ' that passed. Send_CommPort sets "Pass", so the comparisons use UCase.
             While UCase(strCmdStatus) = "PASS"
-                strRAMAddr = Hex(iBaAddr - 2)
+                strRAMAddr = Hex(iSize - 2)
                 strCmd = strRAMAddr & "<"
                 Send_CommPort(strCmd, "Short")
 
@@ -63,17 +63,17 @@ Partial Public Class frmMainMenu
                 End If
 
                 If UCase(strCmdStatus) = "PASS" Then
-                    strBinAddr = iBaAddr / 1024
-                    txtRAMSize.Text = strBinAddr & "kB"
+                    strSizeKB = iSize / 1024
+                    txtRAMSize.Text = strSizeKB & "kB"
                 End If
                 ' On the Series 22 the 64k probe (address FFFE) steps one byte past instead of
                 ' doubling, so the next size is 65537 (probe address FFFF), then 131074 (20000).
-                If strModel = "Series 22" And UCase(strCmdStatus) <> "FAIL" And Hex(iBaAddr - 2) = "FFFE" Then
-                    iBaAddr = iBaAddr + 1
-                ElseIf iBaAddr < 1048756 Then
-                    iBaAddr = iBaAddr * 2 '(ex. 8192 & 16384 & 32768 & 65536 ... )
+                If strModel = "Series 22" And UCase(strCmdStatus) <> "FAIL" And Hex(iSize - 2) = "FFFE" Then
+                    iSize = iSize + 1
+                ElseIf iSize < 1048756 Then
+                    iSize = iSize * 2 '(ex. 8192 & 16384 & 32768 & 65536 ... )
                 Else
-                    iBaAddr = iBaAddr + &H100000
+                    iSize = iSize + &H100000
                 End If
                 Application.DoEvents()
             End While
@@ -90,8 +90,8 @@ Partial Public Class frmMainMenu
 
             If txtBlockSize.Text <> "" Then
                 ' The block size is entered in hex. Non-hex text throws here.
-                iBaAddr = Convert.ToInt32(txtBlockSize.Text, 16)
-                strCmd = Hex(iBaAddr) & ";"
+                iSize = Convert.ToInt32(txtBlockSize.Text, 16)
+                strCmd = Hex(iSize) & ";"
                 Send_CommPort(strCmd, "Short")            'reset ram space
             End If
         End If
