@@ -67,9 +67,9 @@ E1Loop: 'Loop here until "Command" is found in the response
         elapsed_time = VB.DateAndTime.Now.Subtract(start_time)
         If elapsed_time.TotalSeconds > tmrTimeout Then
             MsgStr = "Timeout seconds exceeded! " & Val(frmSerMon.mtxtSerReadTimeout.Text) & vbCrLf & vbCrLf & vbTab & "Extend timeout wait period for this current operation?" & vbCrLf
-            ' Style 4 is Yes/No and 6 is Yes; Yes restarts the pass with a fresh start_time.
-            sMsg = CInt(MsgBox(MsgStr, 4, "Extend Wait Period?"))
-            If sMsg = 6 Then start_time = VB.DateAndTime.Now : GoTo E1Loop
+            ' Yes restarts the pass with a fresh start_time.
+            sMsg = CInt(MsgBox(MsgStr, vbYesNo, "Extend Wait Period?"))
+            If sMsg = vbYes Then start_time = VB.DateAndTime.Now : GoTo E1Loop
             strCmdStatus = "Fail"
             GoTo WrapUpGoTo
         End If
@@ -96,7 +96,7 @@ E1Loop: 'Loop here until "Command" is found in the response
         SerialPort1.Write(strCmd)
         frmSerMon.rtbSend.Text = strCmd & vbCrLf & frmSerMon.rtbSend.Text
         start_time = VB.DateAndTime.Now
-Apos: 'Loop here until "Option:" or an error is found in the response
+OptionLoop: 'Loop here until "Option:" or an error is found in the response
         strRead = "" : strRead1 = ""
         wait(500)
         For i = 1 To SerialPort1.BytesToRead
@@ -118,7 +118,7 @@ Apos: 'Loop here until "Option:" or an error is found in the response
             frmSerMon.rtbReceive.Text = MsgStr & vbCrLf & frmSerMon.rtbReceive.Text
             Application.DoEvents()
             If LPak_TimedOut(tmrTimeout) Then strCmdStatus = "Fail" : GoTo WrapUpGoTo
-            GoTo Apos
+            GoTo OptionLoop
         End If
         If Not InStr(UCase(strRead1), "ERROR") = 0 Then
             Beep()
@@ -206,8 +206,8 @@ CRLoop1: 'Loop here if Command prompt not found
                 elapsed_time = VB.DateAndTime.Now.Subtract(start_time)
                 If elapsed_time.TotalSeconds > tmrTimeout Then
                     MsgStr = "Timeout seconds exceeded! " & Val(frmSerMon.mtxtSerReadTimeout.Text) & vbCrLf & vbCrLf & vbTab & "Extend timeout wait period for this current operation?" & vbCrLf
-                    sMsg = CInt(MsgBox(MsgStr, 4, "Extend Wait Period?"))
-                    If sMsg = 6 Then GoTo CRLoop1
+                    sMsg = CInt(MsgBox(MsgStr, vbYesNo, "Extend Wait Period?"))
+                    If sMsg = vbYes Then GoTo CRLoop1
                     strCmdStatus = "Fail"
                     GoTo WrapUpGoTo
                 End If
@@ -229,10 +229,10 @@ CRLoop1: 'Loop here if Command prompt not found
             If Not (InStr(UCase(strRead1), "F")) = 0 Then
                 strCmdStatus = "ERRORCODE"
             ElseIf Not InStr(UCase(strRead1), "NON BLANK") = 0 Then
-                ' MsgStr holds the answer here; 6 is Yes. On No, strCmdStatus becomes "Fail" and
+                ' MsgStr holds the answer here. On No, strCmdStatus becomes "Fail" and
                 ' flow drops to WrapUpGoTo.
                 MsgStr = CInt(MsgBox("Device is non-blank! Continue wth Programming?", MsgBoxStyle.YesNo Or MsgBoxStyle.Critical))
-                If MsgStr = 6 Then 'Yes
+                If MsgStr = vbYes Then 'Yes
                     strCmd = vbCr
                     SerialPort1.Write(strCmd)
                     frmSerMon.rtbSend.Text = Cr & vbCrLf & frmSerMon.rtbSend.Text
@@ -254,8 +254,8 @@ CRLoop1: 'Loop here if Command prompt not found
             End If
         Catch ex1 As TimeoutException
             Beep()
-            sMsg = CInt(MsgBox(MsgStr, 4, "Extend Wait Period?"))
-            If sMsg = 6 Then GoTo CRLoop1
+            sMsg = CInt(MsgBox(MsgStr, vbYesNo, "Extend Wait Period?"))
+            If sMsg = vbYes Then GoTo CRLoop1
             strCmdStatus = "Fail"
         Catch ex As Exception
             SerialPort1.Close()
@@ -298,7 +298,7 @@ WrapUpGoTo:
     Private Function LPak_TimedOut(ByVal tmrTimeout As Integer) As Boolean
         elapsed_time = VB.DateAndTime.Now.Subtract(start_time)
         If elapsed_time.TotalSeconds <= tmrTimeout Then Return False
-        If MsgBox("Timeout seconds exceeded! " & tmrTimeout & vbCrLf & vbCrLf & vbTab & "Extend timeout wait period for this current operation?" & vbCrLf, 4, "Extend Wait Period?") <> 6 Then Return True
+        If MsgBox("Timeout seconds exceeded! " & tmrTimeout & vbCrLf & vbCrLf & vbTab & "Extend timeout wait period for this current operation?" & vbCrLf, vbYesNo, "Extend Wait Period?") <> vbYes Then Return True
         start_time = VB.DateAndTime.Now
         Return False
     End Function
