@@ -68,14 +68,14 @@ Partial Public Class frmMainMenu
 
     Sub PSXFootnoteFind(ByVal strFootnote As String)
         Dim stream As StreamReader
-        Dim FilePath2 As String = "PSX-FN.STR"
-        If My.Computer.FileSystem.FileExists(FilePath2) = False Then
+        Dim FilePath As String = "PSX-FN.STR"
+        If My.Computer.FileSystem.FileExists(FilePath) = False Then
             Beep()
             MsgBox("Footnote defintion file not found!", CriticalOKOnly, "Get 'PSX-FN.STR' Definition File")
             Exit Sub
         Else
             Try
-                stream = My.Computer.FileSystem.OpenTextFileReader(FilePath2)
+                stream = My.Computer.FileSystem.OpenTextFileReader(FilePath)
             Catch exc As Exception
                 MessageBox.Show(strFootnote & " footnote not find the error definition file: PSX-FN.STR." & vbCrLf & "Will abort.")
                 Exit Sub
@@ -117,11 +117,11 @@ Partial Public Class frmMainMenu
     Sub ErrorFind(ByVal strFailCode As String)
         'This subroutine looks up a failcode found in the Pl_Error.STR file and displays details about the failure
 
-        Dim FilePath2 As String
+        Dim FilePath As String
         If Not strModel = "Stag3000" Then
-            FilePath2 = "PLERROR.STR"
+            FilePath = "PLERROR.STR"
         Else
-            FilePath2 = "StagErr.STR"
+            FilePath = "StagErr.STR"
             ' Stag3000 fail codes are cut down to their third and fourth characters before lookup.
             strFailCode = Mid$(strFailCode, 3, 2) '"R2,31]" -> 31
         End If
@@ -131,9 +131,9 @@ Partial Public Class frmMainMenu
             MsgBox("A programmer must be selected", CriticalOKOnly, "Establish Connection")
             Exit Sub
         Else
-            If My.Computer.FileSystem.FileExists(FilePath2) = False Then
+            If My.Computer.FileSystem.FileExists(FilePath) = False Then
                 Beep()
-                MsgBox("Error defintion file not found!", CriticalOKOnly, "Get '" & FilePath2 & "', Error Definition File")
+                MsgBox("Error defintion file not found!", CriticalOKOnly, "Get '" & FilePath & "', Error Definition File")
                 Exit Sub
             End If
             Dim testresult As Integer, stream As StreamReader, strError As String, sLineLen, sDotPos, DecAlgoMode_Bin As Integer, strFoundFailCode, strDigiAlgo As String
@@ -141,7 +141,7 @@ Partial Public Class frmMainMenu
 
 TryAgain:
             Try
-                stream = My.Computer.FileSystem.OpenTextFileReader(FilePath2)
+                stream = My.Computer.FileSystem.OpenTextFileReader(FilePath)
             Catch exc As Exception
                 MessageBox.Show(strFailCode & " error occured but did not find the error definition file: PLERROR.STR." & vbCrLf & "Will abort.")
                 Exit Sub
