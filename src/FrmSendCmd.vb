@@ -54,11 +54,11 @@ endOfproc:
         'Purpose: To give user ability to send commands from the computer to programmer.
         '----
         '     Load up intro Form - send SET\RESET commands to Programmer
-        Dim textbox1 As String = ""
+        Dim strDirections As String = ""
         Dim prod_name As String = ""
 
         prod_name = ""          'reset for now
-        textbox1 = "Type up to 2 command lines below to send to" & vbCrLf & _
+        strDirections = "Type up to 2 command lines below to send to" & vbCrLf & _
             "programmer. Leave 2nd line blank if not needed." & vbCrLf & vbCrLf & _
             " - Chr(27) for Escape character." & vbCrLf & _
             "May use ASCII code for other control characters."
@@ -66,19 +66,19 @@ endOfproc:
 
         ' The extra commands are listed only when bUniFamily is set.
         If bUniFamily = True Then                                           '11-05-07
-            textbox1 = textbox1 & vbCrLf & _
+            strDirections = strDirections & vbCrLf & _
             " - 49] transfers control to Terminal port." & vbCrLf & _
             "Return to Remote port with terminal's 'REMOTE' cmd."
-            textbox1 = textbox1 & vbCrLf & _
+            strDirections = strDirections & vbCrLf & _
             " - 60] gets number of Sectors in selected device." & vbCrLf & _
             "See decimal count in Response field below."
-            textbox1 = textbox1 & vbCrLf & " - 71] erase an E-Erasable device in socket."
-            textbox1 = textbox1 & vbCrLf & _
+            strDirections = strDirections & vbCrLf & " - 71] erase an E-Erasable device in socket."
+            strDirections = strDirections & vbCrLf & _
             " - 77] transfer control from Remote to Parallel port." & vbCrLf & _
             "NOTE: There is no remote command to transfer control back to the Remote port."
         End If
 
-        txtDirections.Text = textbox1
+        txtDirections.Text = strDirections
         txt2ndLn.Text = ""
         txt1stLn.Text = ""
         txt1stLn.Select()           'set cursor to typing box.
