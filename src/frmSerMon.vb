@@ -51,8 +51,8 @@ Public Class frmSerMon
         Dim astrReceiveLine() As String
         Dim astrTempString As String = ""
         Dim strLine As String
-        Dim strDates As String
-        Dim X1 As Integer
+        Dim strClipData As String
+        Dim intLastRow As Integer
         strTempReceiveRep = Replace(rtbReceive.Text, vbCr, "")
         strTempSend = Replace(rtbSend.Text, vbCr, "")
         X = 0
@@ -68,24 +68,24 @@ Public Class frmSerMon
             n += 1
         Next
         ' Pads the shorter column to the longer one. For example, 3 sent and 5 received lines give
-        ' X1 = 4, and rows 3 and 4 get an empty send cell.
+        ' intLastRow = 4, and rows 3 and 4 get an empty send cell.
         If X > n Then
             ReDim Preserve astrTempSendRep(X)
             ReDim Preserve astrTempReceiveRep(X)
-            X1 = X - 1
+            intLastRow = X - 1
 
         Else
             ReDim Preserve astrTempSendRep(n)
             ReDim Preserve astrTempReceiveRep(n)
-            X1 = n - 1
+            intLastRow = n - 1
         End If
         ' Tabs split each row into two spreadsheet columns. The header also keeps the text from
         ' ever being empty, which SetText rejects.
-        strDates = Now & vbCrLf & "To Pgmr" & HT & "From Pgmr"
-        For X = 0 To X1
-            strDates = strDates & vbCrLf & astrTempSendRep(X) & HT & astrTempReceiveRep(X)
+        strClipData = Now & vbCrLf & "To Pgmr" & HT & "From Pgmr"
+        For X = 0 To intLastRow
+            strClipData = strClipData & vbCrLf & astrTempSendRep(X) & HT & astrTempReceiveRep(X)
         Next
-        My.Computer.Clipboard.SetText(strDates)
+        My.Computer.Clipboard.SetText(strClipData)
     End Sub
 
     ''' <summary>
@@ -94,12 +94,12 @@ Public Class frmSerMon
     ''' </summary>
     Private Sub rtbSend_VScroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rtbSend.VScroll
 
-        Dim test As New Drawing.Point
+        Dim ptScroll As New Drawing.Point
 
         Try
-            SendMessage(rtbSend.Handle, EM_GETSCROLLPOS, 0, test)
+            SendMessage(rtbSend.Handle, EM_GETSCROLLPOS, 0, ptScroll)
 
-            SendMessage(rtbReceive.Handle, EM_SETSCROLLPOS, 0, test)
+            SendMessage(rtbReceive.Handle, EM_SETSCROLLPOS, 0, ptScroll)
         Catch ex As TypeLoadException
             ' Where user32 has no SendMessageW (Mono), the panes are left to scroll on their own.
         End Try
