@@ -10,7 +10,7 @@ Public Class frmIOFormat
     Private Sub IOFormat_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         Dim currentRow As String()
         Dim ProgID, nLines As Integer, strIOFormats As String = "IOFormats2.csv"
-        Dim l2, i2 As Integer
+        Dim intRow, intCol As Integer
 
         ' Stag3000 reads its own format file. Every other model shares IOFormats2.csv.
         If strModel = "Stag3000" Then strIOFormats = "StagIOFormats.csv"
@@ -36,17 +36,17 @@ Public Class frmIOFormat
             Using MyReader As New Microsoft.VisualBasic.FileIO.TextFieldParser(strIOFormats)
                 MyReader.TextFieldType = FileIO.FieldType.Delimited
                 MyReader.SetDelimiters(",")
-                l2 = 1
-                i2 = 1 'column marker
+                intRow = 1
+                intCol = 1 'column marker
                 Do While Not MyReader.EndOfData
                     Try
                         currentRow = MyReader.ReadFields()
                         For Each strLine In currentRow
-                            IOFormat(l2, i2) = strLine
-                            i2 = i2 + 1
+                            IOFormat(intRow, intCol) = strLine
+                            intCol = intCol + 1
                         Next
-                        l2 += 1
-                        i2 = 1
+                        intRow += 1
+                        intCol = 1
                     Catch ex As Microsoft.VisualBasic.FileIO.MalformedLineException
                         Beep()
                         MsgBox("Line " & ex.Message & "is not valid and will be skipped.")
@@ -65,13 +65,13 @@ Public Class frmIOFormat
         Dim fmt20 As String = "91", fmt21 As String = "92", fmt22 As String = ""
         If strModel = "Stag3000" Then fmt20 = "0" : fmt21 = "1" : fmt22 = "3"
 
-        For l2 = 1 To nLines
+        For intRow = 1 To nLines
 
             ' A first column starting with "~" skips only this row, because end_list is the loop's
             ' Next.
-            If Microsoft.VisualBasic.Left(IOFormat(l2, 1), 1) = "~" Then GoTo end_list
+            If Microsoft.VisualBasic.Left(IOFormat(intRow, 1), 1) = "~" Then GoTo end_list
             'Should the device allow this format?
-            ptn = IOFormat(l2, 3)
+            ptn = IOFormat(intRow, 3)
             ' Column 3 holds a hex mask of the programmers allowed to use the format. A row is
             ' kept only when every bit of DecProgTest is set in it. For example, mask "0F" with
             ' DecProgTest 4 gives 15 And 4 = 4, so the row is kept. If DecProgTest is 0, every row
@@ -81,12 +81,12 @@ Public Class frmIOFormat
             If match = DecProgTest Then
 
                 If LogicDevice = True Then
-                    If IOFormat(l2, 2) = fmt20 Or IOFormat(l2, 2) = fmt21 Then
+                    If IOFormat(intRow, 2) = fmt20 Or IOFormat(intRow, 2) = fmt21 Then
                         ' Items are built as "code, name, limit". The main form and other handlers
                         ' read the first 2 characters as the code and the text after the last
                         ' comma as the limit, so the limit column must hold no comma.
-                        Me.lstIOFormat.Items.Add(IOFormat(l2, 2) & ", " & IOFormat(l2, 1) & _
-                        ", " & IOFormat(l2, 4))
+                        Me.lstIOFormat.Items.Add(IOFormat(intRow, 2) & ", " & IOFormat(intRow, 1) & _
+                        ", " & IOFormat(intRow, 4))
                         IOTot = IOTot + 1
                     End If
 
@@ -94,13 +94,13 @@ Public Class frmIOFormat
                     ' Logic devices get only fmt20/fmt21, and all other devices get every format
                     ' but those. fmt22 is blank except for Stag3000, so otherwise it excludes only
                     ' a blank code.
-                    If IOFormat(l2, 2) <> fmt20 And IOFormat(l2, 2) <> fmt21 And _
-                    IOFormat(l2, 2) <> fmt22 Then   'Remove formats already default above
+                    If IOFormat(intRow, 2) <> fmt20 And IOFormat(intRow, 2) <> fmt21 And _
+                    IOFormat(intRow, 2) <> fmt22 Then   'Remove formats already default above
 
-                        If IOFormat(l2, 2) = "16" Then
-                            Me.lstIOFormat.Items.Add(IOFormat(l2, 2) & ", " & IOFormat(l2, 1) & " * !, " & IOFormat(l2, 4))
+                        If IOFormat(intRow, 2) = "16" Then
+                            Me.lstIOFormat.Items.Add(IOFormat(intRow, 2) & ", " & IOFormat(intRow, 1) & " * !, " & IOFormat(intRow, 4))
                         Else
-                            Me.lstIOFormat.Items.Add(IOFormat(l2, 2) & ", " & IOFormat(l2, 1) & ", " & IOFormat(l2, 4))
+                            Me.lstIOFormat.Items.Add(IOFormat(intRow, 2) & ", " & IOFormat(intRow, 1) & ", " & IOFormat(intRow, 4))
                         End If
                         IOTot = IOTot + 1
                     End If
@@ -166,19 +166,19 @@ end_list:
         ' as "7," on both sides, so it still matches.
         fmt = Microsoft.VisualBasic.Left(frmMainMenu.txtIOFormat.Text, 2)
         If fmt <> "" Then
-            For l2 = 0 To Me.lstIOFormat.Items.Count - 1
-                If fmt = Microsoft.VisualBasic.Left(Me.lstIOFormat.Items(l2), 2) Then
-                    lstIOFormat.SetSelected(l2, True)
+            For intRow = 0 To Me.lstIOFormat.Items.Count - 1
+                If fmt = Microsoft.VisualBasic.Left(Me.lstIOFormat.Items(intRow), 2) Then
+                    lstIOFormat.SetSelected(intRow, True)
                     GoTo Done
                 End If
-            Next l2
+            Next intRow
         End If
 Done:
 
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        Dim l2 As Integer, fmt As String
+        Dim intCommaPos As Integer, fmt As String
 
         ' Reset first, so closing without a valid choice leaves FormatChanged False.
         FormatChanged = False 'Initialize
@@ -199,9 +199,9 @@ Done:
         End If
 
         'Retain the chosen File IO Format
-        l2 = InStrRev(Me.lstIOFormat.Text, ",")
+        intCommaPos = InStrRev(Me.lstIOFormat.Text, ",")
         ' Keeps "code, name" and drops the byte limit after the last comma.
-        frmMainMenu.txtIOFormat.Text = Mid(Me.lstIOFormat.Text, 1, l2 - 1)
+        frmMainMenu.txtIOFormat.Text = Mid(Me.lstIOFormat.Text, 1, intCommaPos - 1)
         FormatChanged = True
 
         Beep()
@@ -211,16 +211,16 @@ Done:
 
     Private Sub lstIOFormat_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstIOFormat.SelectedIndexChanged
         'display the selected format's name and byte limit
-        Dim devmax As Long, i2 As Integer, str As String, IOFile As String = "IOFormats2.csv"
+        Dim devmax As Long, intCommaPos As Integer, strLimit As String, IOFile As String = "IOFormats2.csv"
 
-        i2 = InStrRev(Me.lstIOFormat.Text, ",")
-        str = Trim(Mid(Me.lstIOFormat.Text, i2 + 1, Len(Me.lstIOFormat.Text) - i2))
-        txtByteLimit.Text = str
+        intCommaPos = InStrRev(Me.lstIOFormat.Text, ",")
+        strLimit = Trim(Mid(Me.lstIOFormat.Text, intCommaPos + 1, Len(Me.lstIOFormat.Text) - intCommaPos))
+        txtByteLimit.Text = strLimit
 
-        If str <> "n/a" And str <> "unsure" Then
+        If strLimit <> "n/a" And strLimit <> "unsure" Then
             ' The limit is stored in hex and shown with its decimal value, e.g. "10000" becomes
             ' "10000; 65,536". "n/a" and "unsure" are shown as-is.
-            devmax = Convert.ToInt64((str), 16)
+            devmax = Convert.ToInt64(strLimit, 16)
             txtByteLimit.Text = txtByteLimit.Text & "; " & devmax.ToString("#,##0")
         End If
     End Sub
