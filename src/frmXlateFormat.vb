@@ -20,7 +20,7 @@ Public Class frmXlateFormat
         Dim i As Integer
         Dim i16 As Integer
         Dim buffer104 As Byte
-        Dim MenuRLken As String
+        Dim MenuRecLen As String
 
         If (rbSrc10.Checked And rbCopy10.Checked) Or (rbSrc16.Checked And rbCopy16.Checked) Or _
            (rbSrc82.Checked And rbCopy87.Checked) Or (rbSrc83.Checked And rbCopy83.Checked) Or _
@@ -30,7 +30,7 @@ Public Class frmXlateFormat
         End If
 
         i = srcdata.Length 'Return the length of the loaded file
-        MenuRLken = ""
+        MenuRecLen = ""
 
         txtStatus.Text = "Converting..."
         btnSaveCopy.Enabled = False
@@ -80,7 +80,7 @@ Public Class frmXlateFormat
                     txtSumChk.Text = srcdata16SumChk
                 End If
 
-            Catch ErrAtext As Exception
+            Catch ex As Exception
                 MsgBox("Error converting to Absolute Binary. Will abort.", MsgBoxStyle.Critical)
                 Exit Sub
             End Try
@@ -112,11 +112,11 @@ Public Class frmXlateFormat
                 ' Convert16_to_81 takes its record length from frmIOFormat.mtxtRecLength. This
                 ' form's record size is put there for the call, and the main entry is put back
                 ' afterwards.
-                MenuRLken = frmIOFormat.mtxtRecLength.Text  'user input record size
+                MenuRecLen = frmIOFormat.mtxtRecLength.Text  'user input record size
                 frmIOFormat.mtxtRecLength.Text = txtRcdSize.Text
                 copydata = Convert16_to_81(srcdata16)
                 'data conversion dependend on user input record size
-                frmIOFormat.mtxtRecLength.Text = MenuRLken 'restore user input entry
+                frmIOFormat.mtxtRecLength.Text = MenuRecLen 'restore user input entry
             End If
 
             If rbCopy83.Checked = True Then
@@ -125,21 +125,21 @@ Public Class frmXlateFormat
                     MsgBox("Data Exceeds size limit for 83 Intel Intellec.", MsgBoxStyle.Critical)
                     Exit Try
                 End If
-                MenuRLken = frmIOFormat.mtxtRecLength.Text  'user input record size
+                MenuRecLen = frmIOFormat.mtxtRecLength.Text  'user input record size
                 frmIOFormat.mtxtRecLength.Text = txtRcdSize.Text
                 copydata = Convert16_to_83(srcdata16)
                 'data conversion dependend on user input record size
-                frmIOFormat.mtxtRecLength.Text = MenuRLken 'restore user input entry
+                frmIOFormat.mtxtRecLength.Text = MenuRecLen 'restore user input entry
             End If
 
             ' The Motorola output has no size check, because that choice picks 82, 87 or 95 from
             ' the data size.
             If rbCopy87.Checked = True Then  'no data length limit
-                MenuRLken = frmIOFormat.mtxtRecLength.Text  'user input record size
+                MenuRecLen = frmIOFormat.mtxtRecLength.Text  'user input record size
                 frmIOFormat.mtxtRecLength.Text = txtRcdSize.Text
                 copydata = Convert16_to_87(srcdata16)
                 'data conversion dependend on user input record size
-                frmIOFormat.mtxtRecLength.Text = MenuRLken 'restore user input entry
+                frmIOFormat.mtxtRecLength.Text = MenuRecLen 'restore user input entry
             End If
 
             ' Saving is enabled only when the conversion finishes without an error or a size
@@ -150,7 +150,7 @@ Public Class frmXlateFormat
 
             Beep()
 
-        Catch ErrAtext As Exception
+        Catch ex As Exception
             txtStatus.Text = "Error"
             MsgBox("Error encountered Converting File. Will Abort." & vbCrLf & vbCrLf & _
                    "Please make sure Source File Type is correct.", MsgBoxStyle.Critical)
