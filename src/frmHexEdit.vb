@@ -295,15 +295,15 @@ Public Class frmHexEdit
     ' Display file in Hex format, 3 characters per byte for visual spacing 
     Private Sub Populate_Tables()
         Dim intAddr As Integer
-        Dim intRem As Integer = 0
+        Dim intByteValue As Integer = 0
         Dim strTbl As String = ""
-        Dim sByteValue As String
+        Dim sRowAddr As String
         rtbHexTbl.Text = ""
         Dim strLine As String = ""
         Try
             For inx As Integer = 0 To intBlockSize - 1
-                intRem = bytes(inx)
-                strTbl = strTbl & intRem.ToString("X2") & " "
+                intByteValue = bytes(inx)
+                strTbl = strTbl & intByteValue.ToString("X2") & " "
             Next
 
             'Break into 16 bytes per line (48 characters)
@@ -321,19 +321,19 @@ Public Class frmHexEdit
         Try
             ' Display File Offset address at front of each line 
             intAddr = intStartAddr
-            sByteValue = intAddr.ToString("X6")
+            sRowAddr = intAddr.ToString("X6")
             ' Each row holds 16 bytes, so only the first five hex digits of its address are shown
             ' and "x" stands for the column heading. Example: a start of 0x100 gives "00010x",
             ' then "00011x".
-            rtbAddr.Text = Mid(sByteValue, 1, 5) & "x"
+            rtbAddr.Text = Mid(sRowAddr, 1, 5) & "x"
             ' Adds rows until there is one per 48 characters of hex text, e.g. 16 rows for 256
             ' bytes.
             Do
                 'Do until at the last line
                 If rtbAddr.Lines.Length = Math.Ceiling(Len(rtbHexTbl.Text) / 48) Then Exit Do
                 intAddr += 16
-                sByteValue = intAddr.ToString("X6")
-                rtbAddr.AppendText(vbCrLf & Mid(sByteValue, 1, 5) & "x")
+                sRowAddr = intAddr.ToString("X6")
+                rtbAddr.AppendText(vbCrLf & Mid(sRowAddr, 1, 5) & "x")
             Loop
             'Center text on lines
             rtbAddr.SelectAll()
@@ -659,7 +659,7 @@ Public Class frmHexEdit
 
     ' Retrieve a block of data from Pgmr to RAM
     Private Sub GetDataBlock()
-        Dim sendbytes As Integer
+        Dim intBytesRead As Integer
         Dim strTempOut As String = ""
         Dim strOutput As String = "10A"
         Dim intEndBlk As Integer
@@ -733,8 +733,8 @@ Public Class frmHexEdit
             Try
                 While frmMainMenu.SerialPort1.BytesToRead > 0
                     lngByteRead = frmMainMenu.SerialPort1.BytesToRead
-                    sendbytes = frmMainMenu.SerialPort1.Read(bytesTemp, lngByteCnt, lngByteRead)
-                    lngByteCnt = lngByteCnt + sendbytes
+                    intBytesRead = frmMainMenu.SerialPort1.Read(bytesTemp, lngByteCnt, lngByteRead)
+                    lngByteCnt = lngByteCnt + intBytesRead
                     ' Waits 500 ms after each chunk. The loop ends at the first pause with no new
                     ' bytes, which is the only end-of-reply test.
                     frmMainMenu.wait(500) 'Allow more characters
