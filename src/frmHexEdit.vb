@@ -522,7 +522,7 @@ Public Class frmHexEdit
 
         ' Start of the last whole block, with the remainder folded into it. Example: a 2300-byte
         ' device and 256-byte blocks give 8 blocks, a start of 1792 and a last block of 508 bytes.
-        intStartAddr = CInt(((intDevBlockSize \ intBlockSize) - 1) * intBlockSize)
+        intStartAddr = ((intDevBlockSize \ intBlockSize) - 1) * intBlockSize
         intLastBlockSize = intDevBlockSize - intStartAddr
 
         bFirstEnabled = True : bBackEnabled = True : bLastEnabled = False : bNextEnabled = False
