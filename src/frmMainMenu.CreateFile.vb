@@ -15,12 +15,12 @@ Partial Public Class frmMainMenu
     ''' </summary>
     Private Sub btnCreateFile_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCreateFile.Click
         'CREATES FILE FROM MEMORY DATA / INCLUDES SUPPORT FOR LOGIC FILE
-        Dim i As Integer, CkSum As Integer, Read_Start As Integer, Bytar() As Byte
+        Dim i As Integer, intBytesRead As Integer, intDataLen As Integer, Bytar() As Byte
         Dim StatMsg As String, Certification As String
-        Dim nReadBytes As Integer, arrBuffer As Integer
+        Dim nReadBytes As Integer, intBytesWaiting As Integer
         Dim strInput As String, strData As String
         Dim strRamBlockSize As String, SetBlockSize As Integer
-        Dim newByte As Long
+        Dim RecAddr As Long
         Dim strDatPortBytes As String
 
         btn = CType(sender, Button)
@@ -291,12 +291,12 @@ Partial Public Class frmMainMenu
             Exit Sub
         End Try
 
-        Read_Start = 0
+        intDataLen = 0
         nReadBytes = 0
 
         'CALCULATE TRUE AUTO-SIZING BUFFER
-        Read_Start = 20 * Val("&H" & txtBlockSize.Text & "&")
-        If (strModel = "Stag3000") And LogicDevice = True Then Read_Start = 30000
+        intDataLen = 20 * Val("&H" & txtBlockSize.Text & "&")
+        If (strModel = "Stag3000") And LogicDevice = True Then intDataLen = 30000
 
         'Have decided to make Programmer doing a quick calculation more accurate and then add some overrun.
         'Timeout must be long enough for RAM Readall time to return handshaking. However to speed operation
@@ -307,8 +307,8 @@ Partial Public Class frmMainMenu
         Application.DoEvents()
 
         txtBytesFromRam.Text = ""
-        ReDim Bytar(Read_Start)
-        CkSum = 0
+        ReDim Bytar(intDataLen)
+        intBytesRead = 0
 
         If SerialPort1.IsOpen = True Then
 
@@ -326,15 +326,15 @@ Partial Public Class frmMainMenu
                 ' Gives one extra 200 ms for the first bytes before the loop test.
                 If SerialPort1.BytesToRead = 0 Then wait(200)
                 Do While SerialPort1.BytesToRead > 0
-                    arrBuffer = SerialPort1.BytesToRead
-                    ' CkSum is the running byte count and write offset, not a checksum. If more
+                    intBytesWaiting = SerialPort1.BytesToRead
+                    ' intBytesRead is the running byte count and write offset. If more
                     ' arrives than Bytar holds, Read throws and the Catch aborts.
-                    nReadBytes = SerialPort1.Read(Bytar, CkSum, arrBuffer)
-                    CkSum += nReadBytes
+                    nReadBytes = SerialPort1.Read(Bytar, intBytesRead, intBytesWaiting)
+                    intBytesRead += nReadBytes
                     ' The loop ends the first time no bytes are waiting after this pause, so the
                     ' programmer must not stall longer than that mid-transfer.
                     wait(500)
-                    txtBytesFromRam.Text = String.Format(CkSum, "#,0.")
+                    txtBytesFromRam.Text = String.Format(intBytesRead, "#,0.")
                     Application.DoEvents()
                     If chkShowInfo.Checked = True Then Beep()
                 Loop
@@ -352,12 +352,12 @@ Partial Public Class frmMainMenu
         ' The port is needed only for the read, with or without a file.
         SerialPort1.Close()
 
-        ' If nothing arrived, CkSum is 0 and ReDim Preserve to -1 yields an empty array, which the
+        ' If nothing arrived, intBytesRead is 0 and ReDim Preserve to -1 yields an empty array, which the
         ' Length check below catches.
-        Read_Start = CkSum - 1
-        txtBytesFromRam.Text = String.Format(Read_Start + 1, "#,0.")
+        intDataLen = intBytesRead - 1
+        txtBytesFromRam.Text = String.Format(intDataLen + 1, "#,0.")
         txtBytesFromRam.BackColor = OrigColor
-        ReDim Preserve Bytar(Read_Start)
+        ReDim Preserve Bytar(intDataLen)
         Application.DoEvents()
 
         If Bytar.Length = 0 Then
@@ -393,34 +393,34 @@ Partial Public Class frmMainMenu
                 txtFileCS.Text = CStr(Sumcheck(Bytar))
                 Application.DoEvents()
             End If
-            Read_Start = Bytar.Length
+            intDataLen = Bytar.Length
 
             ' Formats 91/92 drop every zero byte. For example, 41 00 42 becomes 41 42.
             If ioformat = "91" Or ioformat = "92" Then
                 strData = ""
-                For i = 0 To (Read_Start - 1)
+                For i = 0 To (intDataLen - 1)
                     If Bytar(i) = 0 Then Continue For
                     strData &= Chr(Bytar(i))
                 Next
-                Read_Start = Len(strData)
-                ReDim Bytar(Read_Start - 1)
-                For i = 1 To Read_Start
+                intDataLen = Len(strData)
+                ReDim Bytar(intDataLen - 1)
+                For i = 1 To intDataLen
                     Bytar(i - 1) = CByte(Asc(Mid(strData, i, 1)))
                 Next
             End If
 
-            Read_Start = Bytar.Length
+            intDataLen = Bytar.Length
             ' ReDim to Length-8 keeps indices 0..Length-8, so 100 bytes become 93. Format Z also
             ' drops the first byte.
             If strModel = "Stag3000" Then
-                Read_Start = Read_Start - 8
+                intDataLen = intDataLen - 8
                 strEndingTerm = "{crlf}00{crlf}>"
-                ReDim Preserve Bytar(Read_Start)
+                ReDim Preserve Bytar(intDataLen)
                 If ioformat = "Z" Then
-                    Dim ST As New List(Of Byte)
-                    ST.AddRange(Bytar)
-                    ST.RemoveAt(0)
-                    Bytar = ST.ToArray()
+                    Dim lstBytes As New List(Of Byte)
+                    lstBytes.AddRange(Bytar)
+                    lstBytes.RemoveAt(0)
+                    Bytar = lstBytes.ToArray()
                 End If
             End If
 
@@ -436,35 +436,35 @@ Partial Public Class frmMainMenu
 
                     'ON A FM3000 THE PLS CAN BE PAIRED ON A SINGLE 8.5X11 PAGE LANDSCAPE TO LOOK EXACTLY LIKE THE ORIGINAL.
 
-                    Dim FuseBytes(Read_Start) As Byte
+                    Dim FuseBytes(intDataLen) As Byte
                     Dim FuseByteCount As Integer = 0
-                    For i = 1 To Read_Start
+                    For i = 1 To intDataLen
                         If Bytar(i) = Asc("%") Then
-                            Dim StartOfFile, RecLen, RecTyp, RecCheck As Int16
-                            Dim InitChar As Integer
+                            Dim BlockLen, AddrLen, RecTyp, RecCheck As Int16
+                            Dim DataChars As Integer
                             Dim DigitCnt As Int64
                             'GET file INFO
-                            StartOfFile = Val("&H" & Chr(Bytar(i + 1))) * 16 + Val("&H" & Chr(Bytar(i + 2)))
+                            BlockLen = Val("&H" & Chr(Bytar(i + 1))) * 16 + Val("&H" & Chr(Bytar(i + 2)))
 
                             RecTyp = Val("&H" & Chr(Bytar(i + 3)))
                             If (RecTyp = 8) Then Exit For
                             RecCheck = Val("&H" & Chr(Bytar(i + 4))) * 16 + Val("&H" & Chr(Bytar(i + 5)))         'GET Last byte
-                            RecLen = Val("&H" & Chr(Bytar(i + 6)))
+                            AddrLen = Val("&H" & Chr(Bytar(i + 6)))
                             DigitCnt = 0
                             i += 7
-                            For BlockSize As Integer = RecLen To 1 Step -1
-                                ' newByte only accumulates the RecLen digits after the header so
+                            For AddrDigit As Integer = AddrLen To 1 Step -1
+                                ' RecAddr only accumulates the AddrLen digits after the header so
                                 ' the index moves past them; the fuse bytes are taken from what
                                 ' follows.
-                                newByte = Val("&H" & Chr(Bytar(i))) * 16 ^ (BlockSize - 1) + newByte
+                                RecAddr = Val("&H" & Chr(Bytar(i))) * 16 ^ (AddrDigit - 1) + RecAddr
                                 i += 1
                             Next
 
-                            ' Data characters are StartOfFile minus 6 header characters minus
-                            ' RecLen. For example, 0x26 = 38 with RecLen 4 gives 28 characters,
+                            ' Data characters are BlockLen minus 6 header characters minus
+                            ' AddrLen. For example, 0x26 = 38 with AddrLen 4 gives 28 characters,
                             ' which is 14 fuse bytes.
-                            InitChar = (StartOfFile - 2 - 1 - 2 - 1 - RecLen) '1-: RecCount, 2-: len RecCount, 1-: RecType, 2-: len RecCheck, RecCheck, 
-                            For n As Double = 1 To (InitChar / 2)
+                            DataChars = (BlockLen - 2 - 1 - 2 - 1 - AddrLen) '1-: RecCount, 2-: len RecCount, 1-: RecType, 2-: len RecCheck, RecCheck, 
+                            For n As Double = 1 To (DataChars / 2)
                                 FuseBytes(FuseByteCount) = Val("&H" & Chr(Bytar(i))) * 16 + Val("&H" & Chr(Bytar(i + 1)))
                                 i += 2
                                 FuseByteCount += 1
@@ -509,13 +509,13 @@ Partial Public Class frmMainMenu
                     strNameOnly = strNameOnly & " (" & strInput & ") "
                 End If
 
-                ' CkSum still holds the raw count received, and Read_Start holds the saved length.
-                Certification = "Removed " & (CkSum - Read_Start - 1) & " Bytes from conversion and:" & vbCrLf & _
+                ' intBytesRead still holds the raw count received, and intDataLen holds the saved length.
+                Certification = "Removed " & (intBytesRead - intDataLen - 1) & " Bytes from conversion and:" & vbCrLf & _
                                     strInitialNulls50 & strArrowToRubout & "the ending " & _
                                     strEnding2Nulls & strEndingChksum & strEnding50Nulls & strEndingTerm
 
                 MsgBox("Saved..." & vbCrLf & strPath & vbCrLf & vbTab & strNameOnly & vbCrLf _
-                       & Read_Start & " Bytes in " & elapsed_time.TotalSeconds.ToString("0.0") & " seconds!" & vbCrLf & vbCrLf & Certification, InfoOKOnly, "Create File from RAM")
+                       & intDataLen & " Bytes in " & elapsed_time.TotalSeconds.ToString("0.0") & " seconds!" & vbCrLf & vbCrLf & Certification, InfoOKOnly, "Create File from RAM")
             End If
             Cursor = Cursors.Default
 
