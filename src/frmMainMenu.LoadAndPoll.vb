@@ -40,8 +40,8 @@ Partial Public Class frmMainMenu
         ' does not fire BR_Checkedchanged.
         For Each c As Control In grpComm.Controls
             If TypeOf c Is RadioButton Then
-                Dim dev As RadioButton = c
-                AddHandler dev.CheckedChanged, AddressOf Me.BR_Checkedchanged
+                Dim rbt As RadioButton = c
+                AddHandler rbt.CheckedChanged, AddressOf Me.BR_Checkedchanged
             End If
         Next
 
@@ -224,10 +224,10 @@ Partial Public Class frmMainMenu
 
     Private Sub SendFamPinOut()
 
-        Dim iComma As Integer
+        Dim iFirstSlash As Integer
         Dim strModelCodeReceived As String
         Dim strTemp, strTemp2 As String
-        Dim comma As Integer
+        Dim iLastSlash As Integer
 
 
         ' Defaults to Pass, so a 1Pak returns success without sending anything.
@@ -319,18 +319,18 @@ Partial Public Class frmMainMenu
 
                 ' The reply is read as "code/word size/state": text before the first slash is the
                 ' code, and text after the last slash is the state.
-                iComma = InStr(strRead, "/")
+                iFirstSlash = InStr(strRead, "/")
 
-                If iComma = 0 Then
+                If iFirstSlash = 0 Then
                     Beep()
                     MsgBox("Device parameters not received from programmer." & vbCrLf _
-                           & "Will Abort!" & vbCrLf & strRead & "First slash at: " & iComma)
+                           & "Will Abort!" & vbCrLf & strRead & "First slash at: " & iFirstSlash)
                     strCmdStatus = "Fail"
                     Exit Sub
                 End If
 
 
-                strModelCodeReceived = Microsoft.VisualBasic.Left(strRead, iComma - 1)
+                strModelCodeReceived = Microsoft.VisualBasic.Left(strRead, iFirstSlash - 1)
 
                 If LogicDevice Then
                     Label4.Text = "JEDEC"
@@ -372,8 +372,8 @@ Partial Public Class frmMainMenu
 
                 End If
 
-                comma = InStrRev(strRead, "/")
-                txtWordSize.Text = Mid(strRead, iComma + 1, comma - iComma - 1)
+                iLastSlash = InStrRev(strRead, "/")
+                txtWordSize.Text = Mid(strRead, iFirstSlash + 1, iLastSlash - iFirstSlash - 1)
                 intWordSize = Val(txtWordSize.Text)
 
                 If strModel = "LogicPak" Then
@@ -385,7 +385,7 @@ Partial Public Class frmMainMenu
                 strModelCodeReceived = "High"
                 ' A "1" after the last slash means Low and anything else High. Model 60 inverts
                 ' this below.
-                If Mid(strRead, comma + 1, 1) = "1" Then
+                If Mid(strRead, iLastSlash + 1, 1) = "1" Then
                     strModelCodeReceived = "Low"
                 End If
 
