@@ -166,7 +166,7 @@ Partial Public Class frmMainMenu
         Dim index As Integer
         Dim data() As Byte
         Dim strBlockSize As String
-        Dim strChkSum As String
+        Dim strTail As String
         ' SaveFile sets strFileName and strPath. Cancelling there aborts before any command is
         ' sent to the programmer.
         SaveFile(3)
@@ -245,11 +245,11 @@ Partial Public Class frmMainMenu
         ' A reply ending in the ">" CR LF prompt has those three bytes removed so they are not
         ' saved in the file.
         If bytesRead >= 3 Then
-            strChkSum = Chr(data(bytesRead - 3)) & Chr(data(bytesRead - 2)) & _
+            strTail = Chr(data(bytesRead - 3)) & Chr(data(bytesRead - 2)) & _
                         Chr(data(bytesRead - 1))
-            Debug.Print(strChkSum)
+            Debug.Print(strTail)
             Debug.Print(data(bytesRead - 3))
-            If (strChkSum = ">" & Chr(13) & Chr(10)) Then
+            If (strTail = ">" & Chr(13) & Chr(10)) Then
                 frmSerMon.rtbReceive.Text = ">" & Cr & Lf & Chr(13) & Chr(10) & frmSerMon.rtbReceive.Text
                 bytesRead = bytesRead - 3
             End If
