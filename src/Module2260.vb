@@ -577,11 +577,11 @@ Module Module2260
 
     Public Sub OpenFile(ByVal strFltr As String)
         Dim dataFile As Integer
-        Dim strTestLen As Integer = 0
+        Dim intLastSlash As Integer = 0
 
         ' This is measured before the "C:\" default is written, so a name without a backslash
         ' leaves InitialDirectory unset.
-        strTestLen = InStrRev(frmMainMenu.txtDataFile.Text, "\")
+        intLastSlash = InStrRev(frmMainMenu.txtDataFile.Text, "\")
 
         If InStr(frmMainMenu.txtDataFile.Text, "\") = 0 Then        ' test for \ in filename
             frmMainMenu.txtDataFile.Text = "C:\"
@@ -589,9 +589,9 @@ Module Module2260
         Using dlgOpnFile As New OpenFileDialog()
 
             dlgOpnFile.Title = "Select File to Load..."
-            If Not strTestLen = 0 Then      'test for file in remaining string line
+            If Not intLastSlash = 0 Then      'test for file in remaining string line
                 ' Left keeps the trailing backslash, for example "D:\data\".
-                strPath = Microsoft.VisualBasic.Left(frmMainMenu.txtDataFile.Text, strTestLen)
+                strPath = Microsoft.VisualBasic.Left(frmMainMenu.txtDataFile.Text, intLastSlash)
                 dlgOpnFile.InitialDirectory = strPath
             End If
 
