@@ -22,7 +22,7 @@ Partial Public Class frmMainMenu
     ''' </summary>
     Friend strRead As String
     Private strRead1, strCmd, UserResponse As String
-    Private RAMTest As Boolean 'form OData follows this   'Mod3
+    Private RAMTest As Boolean 'form OData follows this
     Private bFam_Pin_Current As Boolean
     ''' <summary>
     ''' The reply text is seven characters: CR, LF, the two digits 00, CR, LF, then the &gt; prompt.
