@@ -165,7 +165,6 @@ Module Module2260
         Dim shift_reg(0 To 16) As UInteger
         Dim feedback As Integer
         Dim nBits As Integer
-        Dim sig_str As String
         Dim y As Long
 
         feedback = 0
@@ -210,8 +209,7 @@ Module Module2260
         Next i
         ' Only the low 16 bits are kept, since Hex of a negative Integer gives 8 digits. The
         ' result is not zero-padded, so 0x003F returns "3F" and empty data returns "0".
-        sig_str = Microsoft.VisualBasic.Right(Hex(feedback), 4)
-        Return sig_str
+        Return Microsoft.VisualBasic.Right(Hex(feedback), 4)
     End Function
 
     ''' <summary>
