@@ -165,7 +165,6 @@ Module Module2260
         Dim shift_reg(0 To 16) As UInteger
         Dim feedback As Integer
         Dim nBits As Integer
-        Dim sig_str As String
         Dim y As Long
 
         feedback = 0
@@ -210,8 +209,7 @@ Module Module2260
         Next i
         ' Only the low 16 bits are kept, since Hex of a negative Integer gives 8 digits. The
         ' result is not zero-padded, so 0x003F returns "3F" and empty data returns "0".
-        sig_str = Microsoft.VisualBasic.Right(Hex(feedback), 4)
-        Return sig_str
+        Return Microsoft.VisualBasic.Right(Hex(feedback), 4)
     End Function
 
     ''' <summary>
@@ -577,11 +575,11 @@ Module Module2260
 
     Public Sub OpenFile(ByVal strFltr As String)
         Dim dataFile As Integer
-        Dim strTestLen As Integer = 0
+        Dim intLastSlash As Integer = 0
 
         ' This is measured before the "C:\" default is written, so a name without a backslash
         ' leaves InitialDirectory unset.
-        strTestLen = InStrRev(frmMainMenu.txtDataFile.Text, "\")
+        intLastSlash = InStrRev(frmMainMenu.txtDataFile.Text, "\")
 
         If InStr(frmMainMenu.txtDataFile.Text, "\") = 0 Then        ' test for \ in filename
             frmMainMenu.txtDataFile.Text = "C:\"
@@ -589,9 +587,9 @@ Module Module2260
         Using dlgOpnFile As New OpenFileDialog()
 
             dlgOpnFile.Title = "Select File to Load..."
-            If Not strTestLen = 0 Then      'test for file in remaining string line
+            If Not intLastSlash = 0 Then      'test for file in remaining string line
                 ' Left keeps the trailing backslash, for example "D:\data\".
-                strPath = Microsoft.VisualBasic.Left(frmMainMenu.txtDataFile.Text, strTestLen)
+                strPath = Microsoft.VisualBasic.Left(frmMainMenu.txtDataFile.Text, intLastSlash)
                 dlgOpnFile.InitialDirectory = strPath
             End If
 
