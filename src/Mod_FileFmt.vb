@@ -172,9 +172,9 @@ Module Mod_FileFmt
         Dim SpecChar() As Integer = {&H20, &H25, &H27}
         Dim strSpecChar(5) As String
         Dim endCharCnt As Integer
-        Dim tmpStr1 As Integer
+        Dim ptrEndMark As Integer
         Dim tmpCode As Integer
-        Dim SOH As Integer
+        Dim ptrStartChar As Integer
         Dim staAddrPart As String
         Dim chkAddr As String
         strSpecChar(0) = "Space [30]"
@@ -190,7 +190,7 @@ Module Mod_FileFmt
         For intCnt = 0 To intFileLength - 1
             ' returnvalue is untyped, so these string literals are compared as numbers. "18"
             ' matches byte value 18 in decimal and "02" matches 2. The first byte with any of the
-            ' three values fixes both the start character and SOH.
+            ' three values fixes both the start character and ptrStartChar.
             If returnvalue(intCnt) = "02" Or returnvalue(intCnt) = "01" Or returnvalue(intCnt) = "18" Then
                 If returnvalue(intCnt) = "02" Then
                     strStartChar = "STX"
@@ -201,7 +201,7 @@ Module Mod_FileFmt
                 If returnvalue(intCnt) = "18" Then
                     strStartChar = "SOM"
                 End If
-                SOH = intCnt
+                ptrStartChar = intCnt
                 Exit For
             End If
         Next intCnt
@@ -218,7 +218,7 @@ Module Mod_FileFmt
         ' 51 positions of the start character. SOH and SOM swap in their own labels.
         For k = 0 To 2
             tmpCode = SpecChar(k)
-            For intCnt = SOH To SOH + 50
+            For intCnt = ptrStartChar To ptrStartChar + 50
                 If returnvalue(intCnt) = tmpCode AndAlso returnvalue(intCnt + 4) = tmpCode AndAlso returnvalue(intCnt + 8) = tmpCode AndAlso returnvalue(intCnt + 12) = tmpCode Then
                     strFileFormat = strSpecChar(k)
                     If k = 0 And strStartChar = "SOH" Then strFileFormat = strSpecChar(3)
@@ -235,7 +235,7 @@ Module Mod_FileFmt
         endCharCnt = 0
         ' This counts separators from two past the start character up to the first '$', giving the
         ' data bytes before the first address field.
-        For intCnt = SOH + 2 To intFileLength - 1
+        For intCnt = ptrStartChar + 2 To intFileLength - 1
             If returnvalue(intCnt) = tmpCode Then
                 endCharCnt = endCharCnt + 1
             Else
@@ -245,18 +245,18 @@ Module Mod_FileFmt
             End If
         Next intCnt
 
-        tmpStr1 = 0
+        ptrEndMark = 0
 
         ' The last byte with value 3 or 20 marks the end. The scan stops at index 1, so a marker
-        ' at index 0 leaves tmpStr1 at 0.
+        ' at index 0 leaves ptrEndMark at 0.
         For intCnt = intFileLength - 1 To 1 Step -1
             If returnvalue(intCnt) = 3 Or returnvalue(intCnt) = 20 Then
-                tmpStr1 = intCnt
+                ptrEndMark = intCnt
                 Exit For
             End If
         Next intCnt
 
-        If tmpStr1 = 0 Then
+        If ptrEndMark = 0 Then
             strFileFormat = ""
             ' There is no Exit Sub here, so the routine falls through to the end without a
             ' message.
@@ -265,7 +265,7 @@ Module Mod_FileFmt
             ptrLstRecStart = 0
             ' This finds the last "$A" (0x24 0x41) before the end marker. The search stops at
             ' index 20.
-            For intCnt = tmpStr1 - 1 To 20 Step -1
+            For intCnt = ptrEndMark - 1 To 20 Step -1
                 If returnvalue(intCnt) = &H24 And returnvalue(intCnt + 1) = &H41 Then
                     ptrLstRecStart = intCnt
                     Exit For
@@ -284,7 +284,7 @@ Module Mod_FileFmt
                 Next intCnt
 
                 deccharCnt = 0
-                For intCnt = k + 1 To tmpStr1
+                For intCnt = k + 1 To ptrEndMark
                     If returnvalue(intCnt) = tmpCode Then
                         deccharCnt = deccharCnt + 1
                     End If
@@ -489,7 +489,7 @@ Module Mod_FileFmt
 
     Sub Check_ASCIIHex_Format(ByVal intFileLength, ByVal returnvalue)
         Dim intCnt As Integer
-        Dim intTmp1 As Integer
+        Dim ptrSavedStart As Integer
         Dim intTmp2 As Integer
         Dim intTmp3 As Integer
         Dim i As Integer
@@ -508,9 +508,9 @@ Module Mod_FileFmt
         Dim SpecChar() As Integer = {&H20, &H25, &H27, &H2C}
         Dim strSpecChar(7) As String
         Dim endCharCnt As Integer
-        Dim tmpStr1 As Integer
+        Dim ptrEndMark As Integer
         Dim tmpCode As Integer
-        Dim SOH As Integer
+        Dim ptrStartChar As Integer
         Dim staAddrPart As String
         Dim chkAddr As String
         Dim AddrValue As Integer
@@ -529,7 +529,7 @@ Module Mod_FileFmt
         endCharCnt = 0
         For intCnt = 0 To intFileLength - 1
             ' As above, these literals are compared as numbers, and the first match fixes the
-            ' start character and SOH.
+            ' start character and ptrStartChar.
             If returnvalue(intCnt) = "02" Or returnvalue(intCnt) = "01" Or returnvalue(intCnt) = "18" Then
                 If returnvalue(intCnt) = "02" Then
                     strStartChar = "STX"
@@ -540,7 +540,7 @@ Module Mod_FileFmt
                 If returnvalue(intCnt) = "18" Then
                     strStartChar = "SOM"
                 End If
-                SOH = intCnt
+                ptrStartChar = intCnt
                 Exit For
             End If
         Next intCnt
@@ -556,7 +556,7 @@ Module Mod_FileFmt
         ' separator). Comma is a fourth candidate.
         For k = 0 To 3
             tmpCode = SpecChar(k)
-            For intCnt = SOH To SOH + 50
+            For intCnt = ptrStartChar To ptrStartChar + 50
                 If returnvalue(intCnt) = tmpCode AndAlso returnvalue(intCnt + 3) = tmpCode AndAlso returnvalue(intCnt + 6) = tmpCode AndAlso returnvalue(intCnt + 9) = tmpCode AndAlso returnvalue(intCnt + 12) = tmpCode AndAlso returnvalue(intCnt + 15) = tmpCode AndAlso returnvalue(intCnt + 18) = tmpCode AndAlso returnvalue(intCnt + 21) = tmpCode Then
                     strFileFormat = strSpecChar(k)
                     If k = 0 And strStartChar = "SOH" Then strFileFormat = strSpecChar(4)
@@ -576,7 +576,7 @@ Module Mod_FileFmt
         End If
 
         endCharCnt = 0
-        For intCnt = SOH + 2 To intFileLength - 1
+        For intCnt = ptrStartChar + 2 To intFileLength - 1
             If returnvalue(intCnt) = tmpCode Then
                 endCharCnt = endCharCnt + 1
             Else
@@ -586,19 +586,19 @@ Module Mod_FileFmt
             End If
         Next intCnt
 
-        tmpStr1 = 0
+        ptrEndMark = 0
         For intCnt = intFileLength - 1 To 1 Step -1
             If returnvalue(intCnt) = 3 Or returnvalue(intCnt) = 20 Then
-                tmpStr1 = intCnt
+                ptrEndMark = intCnt
                 Exit For
             End If
         Next intCnt
-        If tmpStr1 = 0 Then
+        If ptrEndMark = 0 Then
             strFileFormat = ""
             strCmdStatus = "Not Found"
         Else
             ptrLstRecStart = 0
-            For intCnt = tmpStr1 - 1 To 20 Step -1
+            For intCnt = ptrEndMark - 1 To 20 Step -1
                 If returnvalue(intCnt) = &H24 And returnvalue(intCnt + 1) = &H41 Then
                     ptrLstRecStart = intCnt
                     Exit For
@@ -616,24 +616,24 @@ Module Mod_FileFmt
             Else
                 ' With no "$A" address record, the byte count is estimated from the characters
                 ' between the start character and the end marker. CR and LF are counted and
-                ' removed, and SOH is reused as that counter. Each byte takes three characters,
+                ' removed, and ptrStartChar is reused as that counter. Each byte takes three characters,
                 ' and halving then taking off a third leaves one third. Example: 3072 characters
                 ' give 1536, then 1024.
-                intTmp1 = SOH
-                SOH = 0
-                For intCnt = intTmp1 To tmpStr1
+                ptrSavedStart = ptrStartChar
+                ptrStartChar = 0
+                For intCnt = ptrSavedStart To ptrEndMark
                     If returnvalue(intCnt) = &HA Or returnvalue(intCnt) = &HD Then
-                        SOH = SOH + 1
+                        ptrStartChar = ptrStartChar + 1
                     End If
                 Next intCnt
-                deccharCnt = tmpStr1 - intTmp1 - SOH
+                deccharCnt = ptrEndMark - ptrSavedStart - ptrStartChar
                 deccharCnt = CInt(deccharCnt / 2)
                 deccharCnt = CInt(deccharCnt - (deccharCnt / 3))
 
             End If
             If ptrLstRecStart <> 0 Then
                 hexCnt2 = 0
-                For intCnt = k + 1 To tmpStr1
+                For intCnt = k + 1 To ptrEndMark
                     If returnvalue(intCnt) = tmpCode Then
                         hexCnt2 = hexCnt2 + 1
                     End If
