@@ -96,43 +96,43 @@ Module Mod_FileFmt
             Exit Sub
         End If
 
-        Dim intFound As Integer
-        intFound = -1
+        Dim ptrSTX As Integer
+        ptrSTX = -1
         ' The first STX (2) must lie within the first intFileLength − 9 bytes.
         For intCnt = 0 To intFileLength - 10
             If returnvalue(intCnt) = 2 Then
-                intFound = intCnt
+                ptrSTX = intCnt
                 Exit For
             End If
         Next intCnt
 
-        If intFound = -1 Then
+        If ptrSTX = -1 Then
             strCmdStatus = "Not Found"
             Exit Sub
         End If
 
-        Dim ptrTwoLsOpen As Integer
+        Dim ptrL0Field As Integer
         ' Three searches find where the first "L0" field starts: after LF, after '*', or after LF
-        ' CR. Each later match overwrites ptrTwoLsOpen, so LF CR beats '*', and '*' beats LF.
-        For intCnt = intFound + 1 To intFileLength - 3
+        ' CR. Each later match overwrites ptrL0Field, so LF CR beats '*', and '*' beats LF.
+        For intCnt = ptrSTX + 1 To intFileLength - 3
             If returnvalue(intCnt) = &HA AndAlso Chr(returnvalue(intCnt + 1)) = "L" AndAlso Chr(returnvalue(intCnt + 2)) = "0" Then
-                ptrTwoLsOpen = intCnt + 1
+                ptrL0Field = intCnt + 1
                 strCmdStatus = "Found"
                 Exit For
             End If
         Next intCnt
 
-        For intCnt = intFound + 1 To intFileLength - 3
+        For intCnt = ptrSTX + 1 To intFileLength - 3
             If Chr(returnvalue(intCnt)) = "*" AndAlso Chr(returnvalue(intCnt + 1)) = "L" AndAlso Chr(returnvalue(intCnt + 2)) = "0" Then
-                ptrTwoLsOpen = intCnt + 1
+                ptrL0Field = intCnt + 1
                 strCmdStatus = "Found"
                 Exit For
             End If
         Next intCnt
 
-        For k = intFound + 1 To intFileLength - 4
+        For k = ptrSTX + 1 To intFileLength - 4
             If returnvalue(k) = &HA AndAlso returnvalue(k + 1) = &HD AndAlso Chr(returnvalue(k + 2)) = "L" AndAlso Chr(returnvalue(k + 3)) = "0" Then
-                ptrTwoLsOpen = k + 2
+                ptrL0Field = k + 2
                 strCmdStatus = "Found"
                 Exit For
             End If
@@ -143,7 +143,7 @@ Module Mod_FileFmt
         End If
 
         ' Everything between STX and that 'L' is shown as header text.
-        For intCnt = intFound + 1 To ptrTwoLsOpen - 1
+        For intCnt = ptrSTX + 1 To ptrL0Field - 1
             strFileFormat = strFileFormat & Chr(returnvalue(intCnt))
         Next intCnt
 
@@ -323,9 +323,9 @@ Module Mod_FileFmt
         Dim intBlockSize As Integer
         Dim intOffsetAf As Integer
         Dim intGapSize As Integer
-        Dim intTmp1 As Integer
+        Dim ptrFirstX As Integer
         Dim j As Integer
-        Dim intTmp2 As Integer
+        Dim ptrEndStar As Integer
         Dim strBlockSize As String
         Dim strFileFormat As String = ""
         Dim SIXxx() As Integer = {&H53, &H30, &H30, &H30, &H30}
@@ -335,7 +335,7 @@ Module Mod_FileFmt
         For intCnt = 0 To intFileLength - 1
             If returnvalue(intCnt) = 83 And (returnvalue(intCnt + 5) = 88 Or returnvalue(intCnt + 6) = 88 Or returnvalue(intCnt + 7) = 88) Then
                 strFileFormat = "Found"
-                intTmp1 = intCnt + 5
+                ptrFirstX = intCnt + 5
                 Exit For
             Else
                 strFileFormat = ""
@@ -346,11 +346,11 @@ Module Mod_FileFmt
 
         ' In the three bytes from the recorded position, the first 'X' (88) needs another 'X' 18
         ' to 20 bytes later, or the file is rejected.
-        For intCnt = intTmp1 To intTmp1 + 2
+        For intCnt = ptrFirstX To ptrFirstX + 2
             If returnvalue(intCnt) = 88 Then
                 If returnvalue(intCnt + 18) = 88 Or returnvalue(intCnt + 19) = 88 Or returnvalue(intCnt + 20) = 88 Then
                     strFileFormat = "Found"
-                    intTmp1 = intCnt
+                    ptrFirstX = intCnt
                     Exit For
                 Else
                     strFileFormat = ""
@@ -364,13 +364,13 @@ Module Mod_FileFmt
         For intCnt = intFileLength - 1 To intFileLength - 3 Step -1
             If returnvalue(intCnt) = 42 Then
                 strCmdStatus = "Found"
-                intTmp2 = intCnt
+                ptrEndStar = intCnt
                 strFileFormat = "Likely Fairchild Fairbug [80]"
             End If
         Next intCnt
 
         intCharCnt = 0
-        For intCnt = intTmp1 To intTmp2 - 1
+        For intCnt = ptrFirstX To ptrEndStar - 1
             If returnvalue(intCnt) = 88 Then
                 intCharCnt = intCharCnt + 1
             End If
