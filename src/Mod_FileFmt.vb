@@ -731,12 +731,12 @@ Module Mod_FileFmt
         Dim intCnt As Integer
         Dim intCharCnt As Integer
         Dim intBlockSize As Integer
-        Dim intphyPartA As Integer
-        Dim intphyPartB As Integer
-        Dim gapintGapSize As Integer
+        Dim intLastCount As Integer
+        Dim intLastAddr As Integer
+        Dim intAddrWidth As Integer
         Dim strBlockSize As String
         Dim strLastRec As String
-        Dim strNextByte As String
+        Dim strRecLen As String
         Dim strFileFormat As String = ""
         Dim strBytes As String = ""
         Dim ptrStart As Integer
@@ -754,7 +754,7 @@ Module Mod_FileFmt
             End If
         Next intCnt
         strLastRec = ""
-        strNextByte = ""
+        strRecLen = ""
         Try
             ' If no end record was found, ptrEnd is 0 and this loop does not run. strLastRec then
             ' stays empty and the check fails.
@@ -762,11 +762,11 @@ Module Mod_FileFmt
                 If Chr(returnvalue(intCnt)) = "%" And Chr(returnvalue(intCnt + 3)) = "6" Then
                     ' The character at +6 is one hex digit giving the address width, and 0 stands
                     ' for 16. A character that is not hex raises and is reported as Not Found.
-                    gapintGapSize = "&H" & Chr(returnvalue(intCnt + 6))
-                    If gapintGapSize = 0 Then
-                        gapintGapSize = 16
+                    intAddrWidth = "&H" & Chr(returnvalue(intCnt + 6))
+                    If intAddrWidth = 0 Then
+                        intAddrWidth = 16
                     End If
-                    strNextByte = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
+                    strRecLen = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
                     ptrEnd = intCnt 'start of last record
                     Exit For
                 End If
@@ -778,7 +778,7 @@ Module Mod_FileFmt
 
         strLastRec = ""
         ' The address digits start at +7, after the width digit.
-        For intCnt = ptrEnd + 7 To ptrEnd + 7 + gapintGapSize - 1
+        For intCnt = ptrEnd + 7 To ptrEnd + 7 + intAddrWidth - 1
             strLastRec = strLastRec & Chr(returnvalue(intCnt))
         Next intCnt
 
@@ -787,18 +787,18 @@ Module Mod_FileFmt
             Exit Sub
         Else
             Try
-                intphyPartB = "&H" & strLastRec
+                intLastAddr = "&H" & strLastRec
             Catch
                 strCmdStatus = "Not Found"
                 Exit Sub
             End Try
-            intphyPartB = "&H" & strLastRec
-            intphyPartA = "&H" & strNextByte
+            intLastAddr = "&H" & strLastRec
+            intLastCount = "&H" & strRecLen
             ' The record length (the characters after '%') less 6 and the address width, halved,
             ' gives the data bytes. Example: length "49" = 73 with 3 address digits gives 64, then
             ' 32 bytes. With address 3E0 (992) the block is 1024.
-            intphyPartA = (intphyPartA - 2 - 1 - 2 - gapintGapSize - 1) / 2
-            intBlockSize = intphyPartB + intphyPartA
+            intLastCount = (intLastCount - 2 - 1 - 2 - intAddrWidth - 1) / 2
+            intBlockSize = intLastAddr + intLastCount
             strBlockSize = Hex(intBlockSize)
             strFileFormat = strFileFormat & vbCrLf & "Block Size is [Dec]" & intBlockSize & " [Hex]" & strBlockSize
             strFileFormat = strFileFormat & vbCrLf & EPROM_Type(strBlockSize)
@@ -812,13 +812,12 @@ Module Mod_FileFmt
         Dim intBlockSize As Integer
         Dim intGapSize As Integer
         Dim intRecSize As Integer
-        Dim intphyPartA As Integer
-        Dim intphyPartB As Integer
+        Dim intLastCount As Integer
+        Dim intLastAddr As Integer
         Dim strBlockSize As String
-        Dim strGapSize As String
-        Dim strNextByte As String
+        Dim strLastAddr As String
+        Dim strLastCount As String
         Dim strFileFormat As String = ""
-        Dim strLastRec As String = ""
         Dim ptrStart As Integer
         Dim ptrEnd As Integer
         intRecSize = 0
@@ -833,33 +832,32 @@ Module Mod_FileFmt
                 Exit For
             End If
         Next intCnt
-        strGapSize = ""
-        strNextByte = ""
+        strLastAddr = ""
+        strLastCount = ""
         ' The nearest earlier '/' is the last data record, with the address at +1..+4 and the
         ' count at +5..+6.
         For intCnt = ptrEnd - 1 To 1 Step -1
             If Chr(returnvalue(intCnt)) = "/" Then
-                strGapSize = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2)) & Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4))
-                strNextByte = Chr(returnvalue(intCnt + 5)) & Chr(returnvalue(intCnt + 6))
+                strLastAddr = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2)) & Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4))
+                strLastCount = Chr(returnvalue(intCnt + 5)) & Chr(returnvalue(intCnt + 6))
                 Exit For
             End If
         Next intCnt
-        If strGapSize = "" Then
+        If strLastAddr = "" Then
             strCmdStatus = "Not Found"
             Exit Sub
         Else
             Try
-                intphyPartB = "&H" & strGapSize
+                intLastAddr = "&H" & strLastAddr
             Catch
                 strCmdStatus = "Not Found"
                 Exit Sub
             End Try
-            intphyPartA = "&H" & strNextByte
-            strLastRec = strNextByte
-            intRecSize = "&H" & strLastRec
+            intLastCount = "&H" & strLastCount
+            intRecSize = "&H" & strLastCount
             ' Example: "/03F010" gives 0x3F0 + 0x10 = 1024. The record size reported is the count
             ' of the last record only.
-            intBlockSize = intphyPartB + intphyPartA
+            intBlockSize = intLastAddr + intLastCount
             strBlockSize = Hex(intBlockSize)
             strFileFormat = strFileFormat & vbCrLf & "Block Size is [Dec]" & intBlockSize & " [Hex]" & strBlockSize
             strFileFormat = strFileFormat & vbCrLf & "Record size is [Dec]" & intRecSize & " [Hex]" & Hex(intRecSize)
@@ -874,13 +872,12 @@ Module Mod_FileFmt
         Dim intBlockSize As Integer
         Dim intGapSize As Integer
         Dim intRecSize As Integer
-        Dim intphyPartA As Integer
-        Dim intphyPartB As Integer
+        Dim intLastCount As Integer
+        Dim intLastAddr As Integer
         Dim strBlockSize As String
-        Dim strGapSize As String
-        Dim strNextByte As String
+        Dim strLastAddr As String
+        Dim strLastCount As String
         Dim strFileFormat As String = ""
-        Dim strLastRec As String = ""
         Dim ptrStart As Integer
         Dim ptrEnd As Integer
         intRecSize = 0
@@ -894,32 +891,31 @@ Module Mod_FileFmt
                 Exit For
             End If
         Next intCnt
-        strGapSize = ""
-        strNextByte = ""
+        strLastAddr = ""
+        strLastCount = ""
         For intCnt = ptrEnd - 1 To 1 Step -1
             If Chr(returnvalue(intCnt)) = ";" Then
                 ' Here the count comes first at +1..+2, then the four address digits.
-                strNextByte = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
-                strGapSize = Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4)) & Chr(returnvalue(intCnt + 5)) & Chr(returnvalue(intCnt + 6))
+                strLastCount = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
+                strLastAddr = Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4)) & Chr(returnvalue(intCnt + 5)) & Chr(returnvalue(intCnt + 6))
                 Exit For
             End If
         Next intCnt
-        If strGapSize = "" Then
+        If strLastAddr = "" Then
             strCmdStatus = "Not Found"
             Exit Sub
         Else
             Try
-                intphyPartB = "&H" & strGapSize
+                intLastAddr = "&H" & strLastAddr
             Catch
                 strCmdStatus = "Not Found"
                 Exit Sub
             End Try
 
-            intphyPartA = "&H" & strNextByte
-            strLastRec = strNextByte
-            intRecSize = "&H" & strLastRec
+            intLastCount = "&H" & strLastCount
+            intRecSize = "&H" & strLastCount
             ' Example: ";1003F0" gives 0x3F0 + 0x10 = 1024, Hex 400.
-            intBlockSize = intphyPartB + intphyPartA
+            intBlockSize = intLastAddr + intLastCount
             strBlockSize = Hex(intBlockSize)
             strFileFormat = strFileFormat & vbCrLf & "Block Size is [Dec]" & intBlockSize & " [Hex]" & strBlockSize
             strFileFormat = strFileFormat & vbCrLf & "Record size is [Dec]" & intRecSize & " [Hex]" & Hex(intRecSize)
@@ -931,13 +927,13 @@ Module Mod_FileFmt
 
     Sub Check_Signetics_Format(ByVal intFileLength As Integer, ByVal returnvalue() As Byte)
         Dim intCnt As Integer
-        Dim intphyPartA As Integer
-        Dim intphyPartB As Integer
+        Dim intLastCount As Integer
+        Dim intLastAddr As Integer
         Dim intBlockSize As Integer
         Dim strphyPartB As String
         Dim strphyPartA As String
-        Dim strNextByte As String
-        Dim strGapSize As String
+        Dim strLastAddr As String
+        Dim strLastCount As String
         Dim strBlockSize As String
         Dim strFileFormat As String = "Likely Signetics [85]"
         Dim strLastRec As String = ""
@@ -955,31 +951,31 @@ Module Mod_FileFmt
             End If
         Next intCnt
 
-        strNextByte = ""
-        strGapSize = ""
+        strLastAddr = ""
+        strLastCount = ""
         ' The record at index 0 is never read here. When no other ':' comes before ptrStart, or no
-        ' end record was found, strNextByte stays empty and the check fails.
+        ' end record was found, strLastAddr stays empty and the check fails.
         For intCnt = ptrStart - 1 To 1 Step -1
             If Chr(returnvalue(intCnt)) = ":" Then
                 ' Here the address is at +1..+4 and the count at +5..+6, the reverse of the MOS
                 ' layout. Example: ":03F010" gives 0x3F0 + 0x10 = 1024.
-                strGapSize = Chr(returnvalue(intCnt + 5)) & Chr(returnvalue(intCnt + 6))
-                strNextByte = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2)) & Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4))
+                strLastCount = Chr(returnvalue(intCnt + 5)) & Chr(returnvalue(intCnt + 6))
+                strLastAddr = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2)) & Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4))
                 Exit For
             End If
         Next intCnt
-        If strNextByte = "" Then
+        If strLastAddr = "" Then
             strCmdStatus = "Not Found"
             Exit Sub
         Else
             Try
-                intphyPartB = "&H" & strNextByte
+                intLastAddr = "&H" & strLastAddr
             Catch
                 strCmdStatus = "Not Found"
                 Exit Sub
             End Try
-            intphyPartA = "&H" & strGapSize
-            intBlockSize = intphyPartB + intphyPartA
+            intLastCount = "&H" & strLastCount
+            intBlockSize = intLastAddr + intLastCount
             strBlockSize = Hex(intBlockSize)
             strFileFormat = strFileFormat & vbCrLf & "Block Size is [Dec]" & intBlockSize & " [Hex]" & strBlockSize
             strFileFormat = strFileFormat & vbCrLf & EPROM_Type(strBlockSize)
@@ -990,8 +986,8 @@ Module Mod_FileFmt
 
     Sub Check_Intel_Format(ByVal intFileLength As Integer, ByVal returnvalue() As Byte)
         Dim intCnt As Integer
-        Dim intphyPartA As Integer
-        Dim intphyPartB As Integer
+        Dim intLastCount As Integer
+        Dim intLastAddr As Integer
         Dim intphyPartX As Integer
         Dim intphyPartY As Integer
         Dim intBlockSize As Integer
@@ -1001,17 +997,17 @@ Module Mod_FileFmt
         Dim strphyPartY As String
         Dim strphyPartX As String
         Dim strBlockSize As String
-        Dim strNextByte As String
-        Dim strGapSize As String
+        Dim strLastAddr As String
+        Dim strLastCount As String
         Dim strFileFormat As String = "Likely Intel"
         Dim IntelLastRec As String = ":00000001FF"
         Dim ptrStart As Integer
         Dim ptrEnd As Integer
         Dim ptrloopcnt As Integer
         Dim strRecType As String
-        Dim strRecTypeErr As Integer
-        strRecTypeErr = 0
-        Dim strExtBytes As String = ""
+        Dim intMatchCnt As Integer
+        intMatchCnt = 0
+        Dim strRecSize As String = ""
         intRecSize = 0
         Dim StrAddrUppB As String
         Dim StrAddrUppA As String
@@ -1030,8 +1026,8 @@ Module Mod_FileFmt
         For intCnt = intFileLength - 1 - 10 To 1 Step -1
             If Chr(returnvalue(intCnt)) = ":" Then
                 For ptrloopcnt = intCnt To intCnt + 10
-                    If Chr(returnvalue(ptrloopcnt)) = IntelLastRec(strRecTypeErr) Then
-                        strRecTypeErr = strRecTypeErr + 1
+                    If Chr(returnvalue(ptrloopcnt)) = IntelLastRec(intMatchCnt) Then
+                        intMatchCnt = intMatchCnt + 1
                     Else
                         strCmdStatus = "Not Found"
                         Exit Sub
@@ -1088,25 +1084,25 @@ Module Mod_FileFmt
         ' gives 16.
         For intCnt = 0 To intFileLength - 1
             If Chr(returnvalue(intCnt)) = ":" AndAlso Chr(returnvalue(intCnt + 7)) = "0" AndAlso Chr(returnvalue(intCnt + 8)) = "0" Then
-                strExtBytes = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
-                intRecSize = CInt("&H" & strExtBytes)
+                strRecSize = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
+                intRecSize = CInt("&H" & strRecSize)
                 Exit For
             End If
         Next intCnt
 
-        strNextByte = ""
-        strGapSize = ""
+        strLastAddr = ""
+        strLastCount = ""
         ' This finds the last data record before the end record, with the length at +1..+2 and the
         ' address at +3..+6.
         For intCnt = ptrEnd - 1 To 1 Step -1
             If Chr(returnvalue(intCnt)) = ":" And Chr(returnvalue(intCnt + 7)) = "0" And Chr(returnvalue(intCnt + 8)) = "0" Then
-                strGapSize = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
-                strNextByte = Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4)) & Chr(returnvalue(intCnt + 5)) & Chr(returnvalue(intCnt + 6))
+                strLastCount = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
+                strLastAddr = Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4)) & Chr(returnvalue(intCnt + 5)) & Chr(returnvalue(intCnt + 6))
                 ptrStart = intCnt
                 Exit For
             End If
         Next intCnt
-        If strNextByte = "" Then
+        If strLastAddr = "" Then
             strCmdStatus = "Not Found"
             Exit Sub
         End If
@@ -1128,12 +1124,12 @@ Module Mod_FileFmt
             End If
         Next intCnt
         Try
-            intphyPartB = "&H" & strNextByte
+            intLastAddr = "&H" & strLastAddr
 
             intAddrUppB = "&H" & StrAddrUppB
             intAddrUppA = "&H" & StrAddrUppA
 
-            intphyPartA = "&H" & strGapSize
+            intLastCount = "&H" & strLastCount
         Catch ex As Exception
             strCmdStatus = "Not Found"
             Exit Sub
@@ -1141,7 +1137,7 @@ Module Mod_FileFmt
         ' The full size adds the last data address, its length, the 02 segment times 16 and the 04
         ' upper value times 65536. Example: a last data record ":10FFF000" with no 02 or 04
         ' records gives 0xFFF0 + 0x10 = 65536, Hex "10000".
-        intBlockSize = intphyPartB + intphyPartA + intAddrUppB + intAddrUppA
+        intBlockSize = intLastAddr + intLastCount + intAddrUppB + intAddrUppA
         strBlockSize = Hex(intBlockSize)
         strFileFormat = strFileFormat & vbCrLf & "Block Size is [Dec]" & intBlockSize & " [Hex]" & strBlockSize
         strFileFormat = strFileFormat & vbCrLf & "Record size is [Dec]" & intRecSize & " [Hex]" & Hex(intRecSize)
@@ -1246,10 +1242,10 @@ Module Mod_FileFmt
         Dim intBlockSize As Integer = 0
         Dim strBlockSize As String = ""
         Dim strFileFormat As String = ""
-        Dim strphyPartB As String = ""
-        Dim intphyPartB As Integer = 0
-        Dim strphyPartA As String = ""
-        Dim intphyPartA As Integer = 0
+        Dim strFirstAddr As String = ""
+        Dim intFirstAddr As Integer = 0
+        Dim strSecondAddr As String = ""
+        Dim intSecondAddr As Integer = 0
         Dim strLastRec As String = ""
         Dim intSizeLastAddrRec As Integer = 0
         Dim ptrStart As Integer
@@ -1289,7 +1285,7 @@ Module Mod_FileFmt
         ' gives the second address.
         For intCnt = myfoundIndex + 19 To myfoundIndex + 25
             If Chr(returnvalue(intCnt)) = "9" Then
-                strphyPartB = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2)) & Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4))
+                strFirstAddr = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2)) & Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4))
                 Exit For
             End If
         Next intCnt
@@ -1297,16 +1293,16 @@ Module Mod_FileFmt
 
         For intCnt = myfoundIndex + 26 To intFileLength - 20
             If Chr(returnvalue(intCnt)) = "9" Then
-                strphyPartA = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2)) & Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4))
+                strSecondAddr = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2)) & Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4))
                 Exit For
             End If
         Next intCnt
         Try
-            intphyPartB = "&H" & strphyPartB
-            intphyPartA = "&H" & strphyPartA
+            intFirstAddr = "&H" & strFirstAddr
+            intSecondAddr = "&H" & strSecondAddr
             ' The record size is the difference between the first two addresses. Example: 0000 and
             ' 0020 give 32.
-            intGapSize = intphyPartA - intphyPartB
+            intGapSize = intSecondAddr - intFirstAddr
         Catch ex As Exception
             strCmdStatus = "Not Found"
             Exit Sub
