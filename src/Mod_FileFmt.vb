@@ -1155,7 +1155,7 @@ Module Mod_FileFmt
         Dim strFileFormat As String
         Dim strLastRec As String = ""
         Dim strBlockSize As String = ""
-        Dim foundspace As Boolean = False
+        Dim foundETX As Boolean = False
         Dim ii As Integer
 
         strFileFormat = ""
@@ -1196,17 +1196,17 @@ Module Mod_FileFmt
         For intCnt = intFileLength - 1 To intFileLength - 5 Step -1
             Debug.Print(returnvalue(intCnt))
             If returnvalue(intCnt) = &H3 Then
-                foundspace = True
+                foundETX = True
                 Exit For
             Else
-                foundspace = False
+                foundETX = False
             End If
         Next intCnt
-        If foundspace = True And strFileFormat <> "Likely SPECT-STX [12]" Then
+        If foundETX = True And strFileFormat <> "Likely SPECT-STX [12]" Then
             strCmdStatus = "Not Found"
             Exit Sub
         End If
-        If foundspace = False And strFileFormat <> "Likely SPECT-NOSTX [13]" Then
+        If foundETX = False And strFileFormat <> "Likely SPECT-NOSTX [13]" Then
             strCmdStatus = "Not Found"
             Exit Sub
         End If
@@ -1336,23 +1336,23 @@ Module Mod_FileFmt
     Sub Check_Motorola_Format(ByVal intFileLength As Integer, ByVal returnvalue() As Byte)
         Dim intCnt As Integer
         Dim intregA As Integer
-        Dim intregB As Integer
+        Dim intLastAddr As Integer
         Dim intmemoryByte As Integer
         Dim intrecordLength As Integer
         Dim intRecSize As Integer
-        Dim intmachCode As Integer
+        Dim intLastRecBytes As Integer
         Dim intcharCnt As Integer
         Dim intaddrType As Integer
-        Dim staintOffset As Integer
-        Dim intHexRecSize As Integer
-        Dim intaddrTypeF As Boolean
-        Dim intaddrTypeD As Boolean
+        Dim intStartOffset As Integer
+        Dim ptrSignOff As Integer
+        Dim blnS3Found As Boolean
+        Dim blnS2Found As Boolean
         Dim StrRecStartAddr As Integer
         Dim strBlockSize As String
         Dim strGapSize As String
         Dim strphyPartA As String
         Dim strFileFormat As String = ""
-        Dim StrRecEndAddr As String
+        Dim StrRecCount As String
         Dim strLastRec As String = ""
         Dim tmpStr As String = ""
         Dim intBlockSize As Integer
@@ -1403,7 +1403,7 @@ Module Mod_FileFmt
         If tmpStr = "" Then tmpStr = "No Optional SignOn found" & vbCrLf
 
         intaddrType = 0
-        staintOffset = 0
+        intStartOffset = 0
         tmpStr1 = ""
         Try
             ' This takes the first record after a CR LF. S1, S2 and S3 give 4, 6 or 8 address
@@ -1425,7 +1425,7 @@ Module Mod_FileFmt
                     For intCnt3 = intCnt + 6 To intCnt + 6 + intaddrType - 1
                         tmpStr1 = tmpStr1 & Chr(returnvalue(intCnt3))
                     Next intCnt3
-                    staintOffset = CInt("&H" & tmpStr1)
+                    intStartOffset = CInt("&H" & tmpStr1)
                     Exit For
                 End If
             Next intCnt
@@ -1434,26 +1434,26 @@ Module Mod_FileFmt
             Exit Sub
         End Try
 
-        If staintOffset <> 0 Then
-            tmpStr = tmpStr & "Start Address Offset [Dec]" & staintOffset & " [Hex]" & tmpStr1 & vbCrLf
+        If intStartOffset <> 0 Then
+            tmpStr = tmpStr & "Start Address Offset [Dec]" & intStartOffset & " [Hex]" & tmpStr1 & vbCrLf
         End If
 
-        intaddrTypeD = False
-        intaddrTypeF = False
+        blnS2Found = False
+        blnS3Found = False
         For intCnt = intCnt3 To intFileLength - 4
             If returnvalue(intCnt) = 13 And returnvalue(intCnt + 1) = 10 And Chr(returnvalue(intCnt + 2)) = "S" And Chr(returnvalue(intCnt + 3)) = "3" Then
-                intaddrTypeF = True
+                blnS3Found = True
                 Exit For
             End If
         Next intCnt
         For intCnt = intCnt3 To intFileLength - 4
             If returnvalue(intCnt) = 13 And returnvalue(intCnt + 1) = 10 And Chr(returnvalue(intCnt + 2)) = "S" And Chr(returnvalue(intCnt + 3)) = "2" Then
-                intaddrTypeD = True
+                blnS2Found = True
                 Exit For
             End If
         Next intCnt
 
-        intHexRecSize = 0
+        ptrSignOff = 0
         strphyPartA = "030000"
         ' intCnt − 1 is read as well, so the scan stops at 1.
         For intCnt = intFileLength - 8 To 1 Step -1
@@ -1461,18 +1461,18 @@ Module Mod_FileFmt
             tmpStr1 = Chr(returnvalue(intCnt - 1)) & Chr(returnvalue(intCnt))
             If tmpStr1 = "S7" Or tmpStr1 = "S8" Then
                 tmpStr = tmpStr & tmpStr1 & " Signoff found." & vbCrLf & vbCrLf & "Likely Motorola 32-Bit (S3) [95]."
-                intHexRecSize = intCnt
+                ptrSignOff = intCnt
                 Exit For
             End If
         Next intCnt
-        If intHexRecSize = 0 Then
+        If ptrSignOff = 0 Then
             For intCnt = intFileLength - 8 To 1 Step -1
                 If Chr(returnvalue(intCnt - 1)) = "S" And Chr(returnvalue(intCnt)) = "9" Then
                     tmpStr = tmpStr & "S9 Signoff found." & vbCrLf & vbCrLf
-                    intHexRecSize = intCnt
-                    If intaddrTypeF = True Then
+                    ptrSignOff = intCnt
+                    If blnS3Found = True Then
                         tmpStr = tmpStr & "Likely Motorola 32-Bit (S3) [95]."
-                    ElseIf intaddrTypeD = True Then
+                    ElseIf blnS2Found = True Then
                         tmpStr = tmpStr & "Likely EXORmacs[87] or Motorola 32-Bit (S3) [95]."
                     Else
                         tmpStr = tmpStr & "Likely EXORcisor[82], EXORmacs[87] or Motorola 32-Bit (S3) [95]."
@@ -1481,7 +1481,7 @@ Module Mod_FileFmt
                 End If
             Next intCnt
         End If
-        intCnt = intHexRecSize
+        intCnt = ptrSignOff
         If Chr(returnvalue(intCnt + 1)) <> "0" And Chr(returnvalue(intCnt + 2)) <> "3" Then
             tmpStr = "SignOff not Found"
         End If
@@ -1489,33 +1489,33 @@ Module Mod_FileFmt
             strCmdStatus = "Not Found"
             Exit Sub
         End If
-        If intHexRecSize <> 0 Then
+        If ptrSignOff <> 0 Then
             StrAddr = ""
             Try
                 ' This finds the nearest S1, S2 or S3 record before the terminator. Its count
                 ' minus the address bytes and checksum (3, 4 or 5) gives the data bytes.
-                For intCnt = intHexRecSize - 1 To 1 Step -1
+                For intCnt = ptrSignOff - 1 To 1 Step -1
                     If Chr(returnvalue(intCnt - 1)) = "S" And Chr(returnvalue(intCnt)) = "1" Then
                         strBlockSize = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
                         intmemoryByte = CInt("&H" & strBlockSize) - 3
                         StrAddr = Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4)) & Chr(returnvalue(intCnt + 5)) & Chr(returnvalue(intCnt + 6))
-                        StrRecEndAddr = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
-                        intmachCode = CInt("&H" & StrRecEndAddr) - 3
+                        StrRecCount = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
+                        intLastRecBytes = CInt("&H" & StrRecCount) - 3
                         Exit For
 
                     ElseIf Chr(returnvalue(intCnt - 1)) = "S" And Chr(returnvalue(intCnt)) = "2" Then
                         strBlockSize = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
                         intmemoryByte = CInt("&H" & strBlockSize) - 4
                         StrAddr = Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4)) & Chr(returnvalue(intCnt + 5)) & Chr(returnvalue(intCnt + 6)) & Chr(returnvalue(intCnt + 7)) & Chr(returnvalue(intCnt + 8))
-                        StrRecEndAddr = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
-                        intmachCode = CInt("&H" & StrRecEndAddr) - 4
+                        StrRecCount = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
+                        intLastRecBytes = CInt("&H" & StrRecCount) - 4
                         Exit For
                     ElseIf Chr(returnvalue(intCnt - 1)) = "S" And Chr(returnvalue(intCnt)) = "3" Then
                         strBlockSize = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
                         intmemoryByte = CInt("&H" & strBlockSize) - 5
                         StrAddr = Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4)) & Chr(returnvalue(intCnt + 5)) & Chr(returnvalue(intCnt + 6)) & Chr(returnvalue(intCnt + 7)) & Chr(returnvalue(intCnt + 8)) & Chr(returnvalue(intCnt + 9)) & Chr(returnvalue(intCnt + 10))
-                        StrRecEndAddr = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
-                        intmachCode = CInt("&H" & StrRecEndAddr) - 5
+                        StrRecCount = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
+                        intLastRecBytes = CInt("&H" & StrRecCount) - 5
                         Exit For
                     End If
                 Next intCnt
@@ -1528,7 +1528,7 @@ Module Mod_FileFmt
                 Exit Sub
             Else
                 Try
-                    intregB = CInt("&H" & StrAddr)
+                    intLastAddr = CInt("&H" & StrAddr)
                 Catch ex As Exception
                     strCmdStatus = "Not Found"
                     Exit Sub
@@ -1536,7 +1536,7 @@ Module Mod_FileFmt
 
                 ' Example: first address 0000 and last "S1130FF0" give 0x13 − 3 = 16 and 0x0FF0 =
                 ' 4080, so the size is 4096, Hex 1000 (2732).
-                intBlockSize = intregB + intmachCode - staintOffset
+                intBlockSize = intLastAddr + intLastRecBytes - intStartOffset
                 strBlockSize = Hex(intBlockSize)
                 strFileFormat = tmpStr & vbCrLf & "Block Size is [Dec]" & intBlockSize & " [Hex]" & strBlockSize
                 strFileFormat = strFileFormat & vbCrLf & "Record size is [Dec]" & intmemoryByte & " [Hex]" & Hex(intmemoryByte)
@@ -1577,7 +1577,7 @@ Module Mod_FileFmt
 
         strFileFormat = "Likely Binary [10]."
         strBlockSize = ""
-        Dim FinalRecSize As Integer
+        Dim intBlockSize As Integer
         ' Short files carry the size in bytes 6..9 and Long files in bytes 6..13. The Hex() digits
         ' of each byte are joined and read as one hex number.
         If strBinFrmTyp = "Short" Then
@@ -1592,13 +1592,13 @@ Module Mod_FileFmt
         Try
             ' More than eight significant hex digits overflow Integer and are reported as Not
             ' Found.
-            FinalRecSize = CInt("&H" & strBlockSize)
+            intBlockSize = CInt("&H" & strBlockSize)
         Catch ex As Exception
             strCmdStatus = "Not Found"
             Exit Sub
         End Try
-        strBlockSize = Hex(FinalRecSize)
-        strFileFormat = strFileFormat & vbCrLf & "Block Size is [Dec]" & FinalRecSize & " [Hex]" & strBlockSize
+        strBlockSize = Hex(intBlockSize)
+        strFileFormat = strFileFormat & vbCrLf & "Block Size is [Dec]" & intBlockSize & " [Hex]" & strBlockSize
 
         strFileFormat = strFileFormat & vbCrLf & EPROM_Type(strBlockSize)
         Beep()
