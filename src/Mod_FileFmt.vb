@@ -96,43 +96,43 @@ Module Mod_FileFmt
             Exit Sub
         End If
 
-        Dim intFound As Integer
-        intFound = -1
+        Dim ptrSTX As Integer
+        ptrSTX = -1
         ' The first STX (2) must lie within the first intFileLength − 9 bytes.
         For intCnt = 0 To intFileLength - 10
             If returnvalue(intCnt) = 2 Then
-                intFound = intCnt
+                ptrSTX = intCnt
                 Exit For
             End If
         Next intCnt
 
-        If intFound = -1 Then
+        If ptrSTX = -1 Then
             strCmdStatus = "Not Found"
             Exit Sub
         End If
 
-        Dim ptrTwoLsOpen As Integer
+        Dim ptrL0Field As Integer
         ' Three searches find where the first "L0" field starts: after LF, after '*', or after LF
-        ' CR. Each later match overwrites ptrTwoLsOpen, so LF CR beats '*', and '*' beats LF.
-        For intCnt = intFound + 1 To intFileLength - 3
+        ' CR. Each later match overwrites ptrL0Field, so LF CR beats '*', and '*' beats LF.
+        For intCnt = ptrSTX + 1 To intFileLength - 3
             If returnvalue(intCnt) = &HA AndAlso Chr(returnvalue(intCnt + 1)) = "L" AndAlso Chr(returnvalue(intCnt + 2)) = "0" Then
-                ptrTwoLsOpen = intCnt + 1
+                ptrL0Field = intCnt + 1
                 strCmdStatus = "Found"
                 Exit For
             End If
         Next intCnt
 
-        For intCnt = intFound + 1 To intFileLength - 3
+        For intCnt = ptrSTX + 1 To intFileLength - 3
             If Chr(returnvalue(intCnt)) = "*" AndAlso Chr(returnvalue(intCnt + 1)) = "L" AndAlso Chr(returnvalue(intCnt + 2)) = "0" Then
-                ptrTwoLsOpen = intCnt + 1
+                ptrL0Field = intCnt + 1
                 strCmdStatus = "Found"
                 Exit For
             End If
         Next intCnt
 
-        For k = intFound + 1 To intFileLength - 4
+        For k = ptrSTX + 1 To intFileLength - 4
             If returnvalue(k) = &HA AndAlso returnvalue(k + 1) = &HD AndAlso Chr(returnvalue(k + 2)) = "L" AndAlso Chr(returnvalue(k + 3)) = "0" Then
-                ptrTwoLsOpen = k + 2
+                ptrL0Field = k + 2
                 strCmdStatus = "Found"
                 Exit For
             End If
@@ -143,7 +143,7 @@ Module Mod_FileFmt
         End If
 
         ' Everything between STX and that 'L' is shown as header text.
-        For intCnt = intFound + 1 To ptrTwoLsOpen - 1
+        For intCnt = ptrSTX + 1 To ptrL0Field - 1
             strFileFormat = strFileFormat & Chr(returnvalue(intCnt))
         Next intCnt
 
@@ -172,9 +172,9 @@ Module Mod_FileFmt
         Dim SpecChar() As Integer = {&H20, &H25, &H27}
         Dim strSpecChar(5) As String
         Dim endCharCnt As Integer
-        Dim tmpStr1 As Integer
+        Dim ptrEndMark As Integer
         Dim tmpCode As Integer
-        Dim SOH As Integer
+        Dim ptrStartChar As Integer
         Dim staAddrPart As String
         Dim chkAddr As String
         strSpecChar(0) = "Space [30]"
@@ -190,7 +190,7 @@ Module Mod_FileFmt
         For intCnt = 0 To intFileLength - 1
             ' returnvalue is untyped, so these string literals are compared as numbers. "18"
             ' matches byte value 18 in decimal and "02" matches 2. The first byte with any of the
-            ' three values fixes both the start character and SOH.
+            ' three values fixes both the start character and ptrStartChar.
             If returnvalue(intCnt) = "02" Or returnvalue(intCnt) = "01" Or returnvalue(intCnt) = "18" Then
                 If returnvalue(intCnt) = "02" Then
                     strStartChar = "STX"
@@ -201,7 +201,7 @@ Module Mod_FileFmt
                 If returnvalue(intCnt) = "18" Then
                     strStartChar = "SOM"
                 End If
-                SOH = intCnt
+                ptrStartChar = intCnt
                 Exit For
             End If
         Next intCnt
@@ -218,7 +218,7 @@ Module Mod_FileFmt
         ' 51 positions of the start character. SOH and SOM swap in their own labels.
         For k = 0 To 2
             tmpCode = SpecChar(k)
-            For intCnt = SOH To SOH + 50
+            For intCnt = ptrStartChar To ptrStartChar + 50
                 If returnvalue(intCnt) = tmpCode AndAlso returnvalue(intCnt + 4) = tmpCode AndAlso returnvalue(intCnt + 8) = tmpCode AndAlso returnvalue(intCnt + 12) = tmpCode Then
                     strFileFormat = strSpecChar(k)
                     If k = 0 And strStartChar = "SOH" Then strFileFormat = strSpecChar(3)
@@ -235,7 +235,7 @@ Module Mod_FileFmt
         endCharCnt = 0
         ' This counts separators from two past the start character up to the first '$', giving the
         ' data bytes before the first address field.
-        For intCnt = SOH + 2 To intFileLength - 1
+        For intCnt = ptrStartChar + 2 To intFileLength - 1
             If returnvalue(intCnt) = tmpCode Then
                 endCharCnt = endCharCnt + 1
             Else
@@ -245,18 +245,18 @@ Module Mod_FileFmt
             End If
         Next intCnt
 
-        tmpStr1 = 0
+        ptrEndMark = 0
 
         ' The last byte with value 3 or 20 marks the end. The scan stops at index 1, so a marker
-        ' at index 0 leaves tmpStr1 at 0.
+        ' at index 0 leaves ptrEndMark at 0.
         For intCnt = intFileLength - 1 To 1 Step -1
             If returnvalue(intCnt) = 3 Or returnvalue(intCnt) = 20 Then
-                tmpStr1 = intCnt
+                ptrEndMark = intCnt
                 Exit For
             End If
         Next intCnt
 
-        If tmpStr1 = 0 Then
+        If ptrEndMark = 0 Then
             strFileFormat = ""
             ' There is no Exit Sub here, so the routine falls through to the end without a
             ' message.
@@ -265,7 +265,7 @@ Module Mod_FileFmt
             ptrLstRecStart = 0
             ' This finds the last "$A" (0x24 0x41) before the end marker. The search stops at
             ' index 20.
-            For intCnt = tmpStr1 - 1 To 20 Step -1
+            For intCnt = ptrEndMark - 1 To 20 Step -1
                 If returnvalue(intCnt) = &H24 And returnvalue(intCnt + 1) = &H41 Then
                     ptrLstRecStart = intCnt
                     Exit For
@@ -284,7 +284,7 @@ Module Mod_FileFmt
                 Next intCnt
 
                 deccharCnt = 0
-                For intCnt = k + 1 To tmpStr1
+                For intCnt = k + 1 To ptrEndMark
                     If returnvalue(intCnt) = tmpCode Then
                         deccharCnt = deccharCnt + 1
                     End If
@@ -323,9 +323,9 @@ Module Mod_FileFmt
         Dim intBlockSize As Integer
         Dim intOffsetAf As Integer
         Dim intGapSize As Integer
-        Dim intTmp1 As Integer
+        Dim ptrFirstX As Integer
         Dim j As Integer
-        Dim intTmp2 As Integer
+        Dim ptrEndStar As Integer
         Dim strBlockSize As String
         Dim strFileFormat As String = ""
         Dim SIXxx() As Integer = {&H53, &H30, &H30, &H30, &H30}
@@ -335,7 +335,7 @@ Module Mod_FileFmt
         For intCnt = 0 To intFileLength - 1
             If returnvalue(intCnt) = 83 And (returnvalue(intCnt + 5) = 88 Or returnvalue(intCnt + 6) = 88 Or returnvalue(intCnt + 7) = 88) Then
                 strFileFormat = "Found"
-                intTmp1 = intCnt + 5
+                ptrFirstX = intCnt + 5
                 Exit For
             Else
                 strFileFormat = ""
@@ -346,11 +346,11 @@ Module Mod_FileFmt
 
         ' In the three bytes from the recorded position, the first 'X' (88) needs another 'X' 18
         ' to 20 bytes later, or the file is rejected.
-        For intCnt = intTmp1 To intTmp1 + 2
+        For intCnt = ptrFirstX To ptrFirstX + 2
             If returnvalue(intCnt) = 88 Then
                 If returnvalue(intCnt + 18) = 88 Or returnvalue(intCnt + 19) = 88 Or returnvalue(intCnt + 20) = 88 Then
                     strFileFormat = "Found"
-                    intTmp1 = intCnt
+                    ptrFirstX = intCnt
                     Exit For
                 Else
                     strFileFormat = ""
@@ -364,13 +364,13 @@ Module Mod_FileFmt
         For intCnt = intFileLength - 1 To intFileLength - 3 Step -1
             If returnvalue(intCnt) = 42 Then
                 strCmdStatus = "Found"
-                intTmp2 = intCnt
+                ptrEndStar = intCnt
                 strFileFormat = "Likely Fairchild Fairbug [80]"
             End If
         Next intCnt
 
         intCharCnt = 0
-        For intCnt = intTmp1 To intTmp2 - 1
+        For intCnt = ptrFirstX To ptrEndStar - 1
             If returnvalue(intCnt) = 88 Then
                 intCharCnt = intCharCnt + 1
             End If
@@ -489,7 +489,7 @@ Module Mod_FileFmt
 
     Sub Check_ASCIIHex_Format(ByVal intFileLength, ByVal returnvalue)
         Dim intCnt As Integer
-        Dim intTmp1 As Integer
+        Dim ptrSavedStart As Integer
         Dim intTmp2 As Integer
         Dim intTmp3 As Integer
         Dim i As Integer
@@ -508,9 +508,9 @@ Module Mod_FileFmt
         Dim SpecChar() As Integer = {&H20, &H25, &H27, &H2C}
         Dim strSpecChar(7) As String
         Dim endCharCnt As Integer
-        Dim tmpStr1 As Integer
+        Dim ptrEndMark As Integer
         Dim tmpCode As Integer
-        Dim SOH As Integer
+        Dim ptrStartChar As Integer
         Dim staAddrPart As String
         Dim chkAddr As String
         Dim AddrValue As Integer
@@ -529,7 +529,7 @@ Module Mod_FileFmt
         endCharCnt = 0
         For intCnt = 0 To intFileLength - 1
             ' As above, these literals are compared as numbers, and the first match fixes the
-            ' start character and SOH.
+            ' start character and ptrStartChar.
             If returnvalue(intCnt) = "02" Or returnvalue(intCnt) = "01" Or returnvalue(intCnt) = "18" Then
                 If returnvalue(intCnt) = "02" Then
                     strStartChar = "STX"
@@ -540,7 +540,7 @@ Module Mod_FileFmt
                 If returnvalue(intCnt) = "18" Then
                     strStartChar = "SOM"
                 End If
-                SOH = intCnt
+                ptrStartChar = intCnt
                 Exit For
             End If
         Next intCnt
@@ -556,7 +556,7 @@ Module Mod_FileFmt
         ' separator). Comma is a fourth candidate.
         For k = 0 To 3
             tmpCode = SpecChar(k)
-            For intCnt = SOH To SOH + 50
+            For intCnt = ptrStartChar To ptrStartChar + 50
                 If returnvalue(intCnt) = tmpCode AndAlso returnvalue(intCnt + 3) = tmpCode AndAlso returnvalue(intCnt + 6) = tmpCode AndAlso returnvalue(intCnt + 9) = tmpCode AndAlso returnvalue(intCnt + 12) = tmpCode AndAlso returnvalue(intCnt + 15) = tmpCode AndAlso returnvalue(intCnt + 18) = tmpCode AndAlso returnvalue(intCnt + 21) = tmpCode Then
                     strFileFormat = strSpecChar(k)
                     If k = 0 And strStartChar = "SOH" Then strFileFormat = strSpecChar(4)
@@ -576,7 +576,7 @@ Module Mod_FileFmt
         End If
 
         endCharCnt = 0
-        For intCnt = SOH + 2 To intFileLength - 1
+        For intCnt = ptrStartChar + 2 To intFileLength - 1
             If returnvalue(intCnt) = tmpCode Then
                 endCharCnt = endCharCnt + 1
             Else
@@ -586,19 +586,19 @@ Module Mod_FileFmt
             End If
         Next intCnt
 
-        tmpStr1 = 0
+        ptrEndMark = 0
         For intCnt = intFileLength - 1 To 1 Step -1
             If returnvalue(intCnt) = 3 Or returnvalue(intCnt) = 20 Then
-                tmpStr1 = intCnt
+                ptrEndMark = intCnt
                 Exit For
             End If
         Next intCnt
-        If tmpStr1 = 0 Then
+        If ptrEndMark = 0 Then
             strFileFormat = ""
             strCmdStatus = "Not Found"
         Else
             ptrLstRecStart = 0
-            For intCnt = tmpStr1 - 1 To 20 Step -1
+            For intCnt = ptrEndMark - 1 To 20 Step -1
                 If returnvalue(intCnt) = &H24 And returnvalue(intCnt + 1) = &H41 Then
                     ptrLstRecStart = intCnt
                     Exit For
@@ -616,24 +616,24 @@ Module Mod_FileFmt
             Else
                 ' With no "$A" address record, the byte count is estimated from the characters
                 ' between the start character and the end marker. CR and LF are counted and
-                ' removed, and SOH is reused as that counter. Each byte takes three characters,
+                ' removed, and ptrStartChar is reused as that counter. Each byte takes three characters,
                 ' and halving then taking off a third leaves one third. Example: 3072 characters
                 ' give 1536, then 1024.
-                intTmp1 = SOH
-                SOH = 0
-                For intCnt = intTmp1 To tmpStr1
+                ptrSavedStart = ptrStartChar
+                ptrStartChar = 0
+                For intCnt = ptrSavedStart To ptrEndMark
                     If returnvalue(intCnt) = &HA Or returnvalue(intCnt) = &HD Then
-                        SOH = SOH + 1
+                        ptrStartChar = ptrStartChar + 1
                     End If
                 Next intCnt
-                deccharCnt = tmpStr1 - intTmp1 - SOH
+                deccharCnt = ptrEndMark - ptrSavedStart - ptrStartChar
                 deccharCnt = CInt(deccharCnt / 2)
                 deccharCnt = CInt(deccharCnt - (deccharCnt / 3))
 
             End If
             If ptrLstRecStart <> 0 Then
                 hexCnt2 = 0
-                For intCnt = k + 1 To tmpStr1
+                For intCnt = k + 1 To ptrEndMark
                     If returnvalue(intCnt) = tmpCode Then
                         hexCnt2 = hexCnt2 + 1
                     End If
@@ -731,12 +731,12 @@ Module Mod_FileFmt
         Dim intCnt As Integer
         Dim intCharCnt As Integer
         Dim intBlockSize As Integer
-        Dim intphyPartA As Integer
-        Dim intphyPartB As Integer
-        Dim gapintGapSize As Integer
+        Dim intLastCount As Integer
+        Dim intLastAddr As Integer
+        Dim intAddrWidth As Integer
         Dim strBlockSize As String
         Dim strLastRec As String
-        Dim strNextByte As String
+        Dim strRecLen As String
         Dim strFileFormat As String = ""
         Dim strBytes As String = ""
         Dim ptrStart As Integer
@@ -754,7 +754,7 @@ Module Mod_FileFmt
             End If
         Next intCnt
         strLastRec = ""
-        strNextByte = ""
+        strRecLen = ""
         Try
             ' If no end record was found, ptrEnd is 0 and this loop does not run. strLastRec then
             ' stays empty and the check fails.
@@ -762,11 +762,11 @@ Module Mod_FileFmt
                 If Chr(returnvalue(intCnt)) = "%" And Chr(returnvalue(intCnt + 3)) = "6" Then
                     ' The character at +6 is one hex digit giving the address width, and 0 stands
                     ' for 16. A character that is not hex raises and is reported as Not Found.
-                    gapintGapSize = "&H" & Chr(returnvalue(intCnt + 6))
-                    If gapintGapSize = 0 Then
-                        gapintGapSize = 16
+                    intAddrWidth = "&H" & Chr(returnvalue(intCnt + 6))
+                    If intAddrWidth = 0 Then
+                        intAddrWidth = 16
                     End If
-                    strNextByte = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
+                    strRecLen = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
                     ptrEnd = intCnt 'start of last record
                     Exit For
                 End If
@@ -778,7 +778,7 @@ Module Mod_FileFmt
 
         strLastRec = ""
         ' The address digits start at +7, after the width digit.
-        For intCnt = ptrEnd + 7 To ptrEnd + 7 + gapintGapSize - 1
+        For intCnt = ptrEnd + 7 To ptrEnd + 7 + intAddrWidth - 1
             strLastRec = strLastRec & Chr(returnvalue(intCnt))
         Next intCnt
 
@@ -787,18 +787,18 @@ Module Mod_FileFmt
             Exit Sub
         Else
             Try
-                intphyPartB = "&H" & strLastRec
+                intLastAddr = "&H" & strLastRec
             Catch
                 strCmdStatus = "Not Found"
                 Exit Sub
             End Try
-            intphyPartB = "&H" & strLastRec
-            intphyPartA = "&H" & strNextByte
+            intLastAddr = "&H" & strLastRec
+            intLastCount = "&H" & strRecLen
             ' The record length (the characters after '%') less 6 and the address width, halved,
             ' gives the data bytes. Example: length "49" = 73 with 3 address digits gives 64, then
             ' 32 bytes. With address 3E0 (992) the block is 1024.
-            intphyPartA = (intphyPartA - 2 - 1 - 2 - gapintGapSize - 1) / 2
-            intBlockSize = intphyPartB + intphyPartA
+            intLastCount = (intLastCount - 2 - 1 - 2 - intAddrWidth - 1) / 2
+            intBlockSize = intLastAddr + intLastCount
             strBlockSize = Hex(intBlockSize)
             strFileFormat = strFileFormat & vbCrLf & "Block Size is [Dec]" & intBlockSize & " [Hex]" & strBlockSize
             strFileFormat = strFileFormat & vbCrLf & EPROM_Type(strBlockSize)
@@ -812,13 +812,12 @@ Module Mod_FileFmt
         Dim intBlockSize As Integer
         Dim intGapSize As Integer
         Dim intRecSize As Integer
-        Dim intphyPartA As Integer
-        Dim intphyPartB As Integer
+        Dim intLastCount As Integer
+        Dim intLastAddr As Integer
         Dim strBlockSize As String
-        Dim strGapSize As String
-        Dim strNextByte As String
+        Dim strLastAddr As String
+        Dim strLastCount As String
         Dim strFileFormat As String = ""
-        Dim strLastRec As String = ""
         Dim ptrStart As Integer
         Dim ptrEnd As Integer
         intRecSize = 0
@@ -833,33 +832,32 @@ Module Mod_FileFmt
                 Exit For
             End If
         Next intCnt
-        strGapSize = ""
-        strNextByte = ""
+        strLastAddr = ""
+        strLastCount = ""
         ' The nearest earlier '/' is the last data record, with the address at +1..+4 and the
         ' count at +5..+6.
         For intCnt = ptrEnd - 1 To 1 Step -1
             If Chr(returnvalue(intCnt)) = "/" Then
-                strGapSize = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2)) & Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4))
-                strNextByte = Chr(returnvalue(intCnt + 5)) & Chr(returnvalue(intCnt + 6))
+                strLastAddr = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2)) & Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4))
+                strLastCount = Chr(returnvalue(intCnt + 5)) & Chr(returnvalue(intCnt + 6))
                 Exit For
             End If
         Next intCnt
-        If strGapSize = "" Then
+        If strLastAddr = "" Then
             strCmdStatus = "Not Found"
             Exit Sub
         Else
             Try
-                intphyPartB = "&H" & strGapSize
+                intLastAddr = "&H" & strLastAddr
             Catch
                 strCmdStatus = "Not Found"
                 Exit Sub
             End Try
-            intphyPartA = "&H" & strNextByte
-            strLastRec = strNextByte
-            intRecSize = "&H" & strLastRec
+            intLastCount = "&H" & strLastCount
+            intRecSize = "&H" & strLastCount
             ' Example: "/03F010" gives 0x3F0 + 0x10 = 1024. The record size reported is the count
             ' of the last record only.
-            intBlockSize = intphyPartB + intphyPartA
+            intBlockSize = intLastAddr + intLastCount
             strBlockSize = Hex(intBlockSize)
             strFileFormat = strFileFormat & vbCrLf & "Block Size is [Dec]" & intBlockSize & " [Hex]" & strBlockSize
             strFileFormat = strFileFormat & vbCrLf & "Record size is [Dec]" & intRecSize & " [Hex]" & Hex(intRecSize)
@@ -874,13 +872,12 @@ Module Mod_FileFmt
         Dim intBlockSize As Integer
         Dim intGapSize As Integer
         Dim intRecSize As Integer
-        Dim intphyPartA As Integer
-        Dim intphyPartB As Integer
+        Dim intLastCount As Integer
+        Dim intLastAddr As Integer
         Dim strBlockSize As String
-        Dim strGapSize As String
-        Dim strNextByte As String
+        Dim strLastAddr As String
+        Dim strLastCount As String
         Dim strFileFormat As String = ""
-        Dim strLastRec As String = ""
         Dim ptrStart As Integer
         Dim ptrEnd As Integer
         intRecSize = 0
@@ -894,32 +891,31 @@ Module Mod_FileFmt
                 Exit For
             End If
         Next intCnt
-        strGapSize = ""
-        strNextByte = ""
+        strLastAddr = ""
+        strLastCount = ""
         For intCnt = ptrEnd - 1 To 1 Step -1
             If Chr(returnvalue(intCnt)) = ";" Then
                 ' Here the count comes first at +1..+2, then the four address digits.
-                strNextByte = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
-                strGapSize = Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4)) & Chr(returnvalue(intCnt + 5)) & Chr(returnvalue(intCnt + 6))
+                strLastCount = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
+                strLastAddr = Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4)) & Chr(returnvalue(intCnt + 5)) & Chr(returnvalue(intCnt + 6))
                 Exit For
             End If
         Next intCnt
-        If strGapSize = "" Then
+        If strLastAddr = "" Then
             strCmdStatus = "Not Found"
             Exit Sub
         Else
             Try
-                intphyPartB = "&H" & strGapSize
+                intLastAddr = "&H" & strLastAddr
             Catch
                 strCmdStatus = "Not Found"
                 Exit Sub
             End Try
 
-            intphyPartA = "&H" & strNextByte
-            strLastRec = strNextByte
-            intRecSize = "&H" & strLastRec
+            intLastCount = "&H" & strLastCount
+            intRecSize = "&H" & strLastCount
             ' Example: ";1003F0" gives 0x3F0 + 0x10 = 1024, Hex 400.
-            intBlockSize = intphyPartB + intphyPartA
+            intBlockSize = intLastAddr + intLastCount
             strBlockSize = Hex(intBlockSize)
             strFileFormat = strFileFormat & vbCrLf & "Block Size is [Dec]" & intBlockSize & " [Hex]" & strBlockSize
             strFileFormat = strFileFormat & vbCrLf & "Record size is [Dec]" & intRecSize & " [Hex]" & Hex(intRecSize)
@@ -931,13 +927,13 @@ Module Mod_FileFmt
 
     Sub Check_Signetics_Format(ByVal intFileLength As Integer, ByVal returnvalue() As Byte)
         Dim intCnt As Integer
-        Dim intphyPartA As Integer
-        Dim intphyPartB As Integer
+        Dim intLastCount As Integer
+        Dim intLastAddr As Integer
         Dim intBlockSize As Integer
         Dim strphyPartB As String
         Dim strphyPartA As String
-        Dim strNextByte As String
-        Dim strGapSize As String
+        Dim strLastAddr As String
+        Dim strLastCount As String
         Dim strBlockSize As String
         Dim strFileFormat As String = "Likely Signetics [85]"
         Dim strLastRec As String = ""
@@ -955,31 +951,31 @@ Module Mod_FileFmt
             End If
         Next intCnt
 
-        strNextByte = ""
-        strGapSize = ""
+        strLastAddr = ""
+        strLastCount = ""
         ' The record at index 0 is never read here. When no other ':' comes before ptrStart, or no
-        ' end record was found, strNextByte stays empty and the check fails.
+        ' end record was found, strLastAddr stays empty and the check fails.
         For intCnt = ptrStart - 1 To 1 Step -1
             If Chr(returnvalue(intCnt)) = ":" Then
                 ' Here the address is at +1..+4 and the count at +5..+6, the reverse of the MOS
                 ' layout. Example: ":03F010" gives 0x3F0 + 0x10 = 1024.
-                strGapSize = Chr(returnvalue(intCnt + 5)) & Chr(returnvalue(intCnt + 6))
-                strNextByte = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2)) & Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4))
+                strLastCount = Chr(returnvalue(intCnt + 5)) & Chr(returnvalue(intCnt + 6))
+                strLastAddr = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2)) & Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4))
                 Exit For
             End If
         Next intCnt
-        If strNextByte = "" Then
+        If strLastAddr = "" Then
             strCmdStatus = "Not Found"
             Exit Sub
         Else
             Try
-                intphyPartB = "&H" & strNextByte
+                intLastAddr = "&H" & strLastAddr
             Catch
                 strCmdStatus = "Not Found"
                 Exit Sub
             End Try
-            intphyPartA = "&H" & strGapSize
-            intBlockSize = intphyPartB + intphyPartA
+            intLastCount = "&H" & strLastCount
+            intBlockSize = intLastAddr + intLastCount
             strBlockSize = Hex(intBlockSize)
             strFileFormat = strFileFormat & vbCrLf & "Block Size is [Dec]" & intBlockSize & " [Hex]" & strBlockSize
             strFileFormat = strFileFormat & vbCrLf & EPROM_Type(strBlockSize)
@@ -990,8 +986,8 @@ Module Mod_FileFmt
 
     Sub Check_Intel_Format(ByVal intFileLength As Integer, ByVal returnvalue() As Byte)
         Dim intCnt As Integer
-        Dim intphyPartA As Integer
-        Dim intphyPartB As Integer
+        Dim intLastCount As Integer
+        Dim intLastAddr As Integer
         Dim intphyPartX As Integer
         Dim intphyPartY As Integer
         Dim intBlockSize As Integer
@@ -1001,17 +997,17 @@ Module Mod_FileFmt
         Dim strphyPartY As String
         Dim strphyPartX As String
         Dim strBlockSize As String
-        Dim strNextByte As String
-        Dim strGapSize As String
+        Dim strLastAddr As String
+        Dim strLastCount As String
         Dim strFileFormat As String = "Likely Intel"
         Dim IntelLastRec As String = ":00000001FF"
         Dim ptrStart As Integer
         Dim ptrEnd As Integer
         Dim ptrloopcnt As Integer
         Dim strRecType As String
-        Dim strRecTypeErr As Integer
-        strRecTypeErr = 0
-        Dim strExtBytes As String = ""
+        Dim intMatchCnt As Integer
+        intMatchCnt = 0
+        Dim strRecSize As String = ""
         intRecSize = 0
         Dim StrAddrUppB As String
         Dim StrAddrUppA As String
@@ -1030,8 +1026,8 @@ Module Mod_FileFmt
         For intCnt = intFileLength - 1 - 10 To 1 Step -1
             If Chr(returnvalue(intCnt)) = ":" Then
                 For ptrloopcnt = intCnt To intCnt + 10
-                    If Chr(returnvalue(ptrloopcnt)) = IntelLastRec(strRecTypeErr) Then
-                        strRecTypeErr = strRecTypeErr + 1
+                    If Chr(returnvalue(ptrloopcnt)) = IntelLastRec(intMatchCnt) Then
+                        intMatchCnt = intMatchCnt + 1
                     Else
                         strCmdStatus = "Not Found"
                         Exit Sub
@@ -1088,25 +1084,25 @@ Module Mod_FileFmt
         ' gives 16.
         For intCnt = 0 To intFileLength - 1
             If Chr(returnvalue(intCnt)) = ":" AndAlso Chr(returnvalue(intCnt + 7)) = "0" AndAlso Chr(returnvalue(intCnt + 8)) = "0" Then
-                strExtBytes = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
-                intRecSize = CInt("&H" & strExtBytes)
+                strRecSize = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
+                intRecSize = CInt("&H" & strRecSize)
                 Exit For
             End If
         Next intCnt
 
-        strNextByte = ""
-        strGapSize = ""
+        strLastAddr = ""
+        strLastCount = ""
         ' This finds the last data record before the end record, with the length at +1..+2 and the
         ' address at +3..+6.
         For intCnt = ptrEnd - 1 To 1 Step -1
             If Chr(returnvalue(intCnt)) = ":" And Chr(returnvalue(intCnt + 7)) = "0" And Chr(returnvalue(intCnt + 8)) = "0" Then
-                strGapSize = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
-                strNextByte = Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4)) & Chr(returnvalue(intCnt + 5)) & Chr(returnvalue(intCnt + 6))
+                strLastCount = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
+                strLastAddr = Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4)) & Chr(returnvalue(intCnt + 5)) & Chr(returnvalue(intCnt + 6))
                 ptrStart = intCnt
                 Exit For
             End If
         Next intCnt
-        If strNextByte = "" Then
+        If strLastAddr = "" Then
             strCmdStatus = "Not Found"
             Exit Sub
         End If
@@ -1128,12 +1124,12 @@ Module Mod_FileFmt
             End If
         Next intCnt
         Try
-            intphyPartB = "&H" & strNextByte
+            intLastAddr = "&H" & strLastAddr
 
             intAddrUppB = "&H" & StrAddrUppB
             intAddrUppA = "&H" & StrAddrUppA
 
-            intphyPartA = "&H" & strGapSize
+            intLastCount = "&H" & strLastCount
         Catch ex As Exception
             strCmdStatus = "Not Found"
             Exit Sub
@@ -1141,7 +1137,7 @@ Module Mod_FileFmt
         ' The full size adds the last data address, its length, the 02 segment times 16 and the 04
         ' upper value times 65536. Example: a last data record ":10FFF000" with no 02 or 04
         ' records gives 0xFFF0 + 0x10 = 65536, Hex "10000".
-        intBlockSize = intphyPartB + intphyPartA + intAddrUppB + intAddrUppA
+        intBlockSize = intLastAddr + intLastCount + intAddrUppB + intAddrUppA
         strBlockSize = Hex(intBlockSize)
         strFileFormat = strFileFormat & vbCrLf & "Block Size is [Dec]" & intBlockSize & " [Hex]" & strBlockSize
         strFileFormat = strFileFormat & vbCrLf & "Record size is [Dec]" & intRecSize & " [Hex]" & Hex(intRecSize)
@@ -1159,7 +1155,7 @@ Module Mod_FileFmt
         Dim strFileFormat As String
         Dim strLastRec As String = ""
         Dim strBlockSize As String = ""
-        Dim foundspace As Boolean = False
+        Dim foundETX As Boolean = False
         Dim ii As Integer
 
         strFileFormat = ""
@@ -1200,17 +1196,17 @@ Module Mod_FileFmt
         For intCnt = intFileLength - 1 To intFileLength - 5 Step -1
             Debug.Print(returnvalue(intCnt))
             If returnvalue(intCnt) = &H3 Then
-                foundspace = True
+                foundETX = True
                 Exit For
             Else
-                foundspace = False
+                foundETX = False
             End If
         Next intCnt
-        If foundspace = True And strFileFormat <> "Likely SPECT-STX [12]" Then
+        If foundETX = True And strFileFormat <> "Likely SPECT-STX [12]" Then
             strCmdStatus = "Not Found"
             Exit Sub
         End If
-        If foundspace = False And strFileFormat <> "Likely SPECT-NOSTX [13]" Then
+        If foundETX = False And strFileFormat <> "Likely SPECT-NOSTX [13]" Then
             strCmdStatus = "Not Found"
             Exit Sub
         End If
@@ -1246,10 +1242,10 @@ Module Mod_FileFmt
         Dim intBlockSize As Integer = 0
         Dim strBlockSize As String = ""
         Dim strFileFormat As String = ""
-        Dim strphyPartB As String = ""
-        Dim intphyPartB As Integer = 0
-        Dim strphyPartA As String = ""
-        Dim intphyPartA As Integer = 0
+        Dim strFirstAddr As String = ""
+        Dim intFirstAddr As Integer = 0
+        Dim strSecondAddr As String = ""
+        Dim intSecondAddr As Integer = 0
         Dim strLastRec As String = ""
         Dim intSizeLastAddrRec As Integer = 0
         Dim ptrStart As Integer
@@ -1289,7 +1285,7 @@ Module Mod_FileFmt
         ' gives the second address.
         For intCnt = myfoundIndex + 19 To myfoundIndex + 25
             If Chr(returnvalue(intCnt)) = "9" Then
-                strphyPartB = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2)) & Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4))
+                strFirstAddr = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2)) & Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4))
                 Exit For
             End If
         Next intCnt
@@ -1297,16 +1293,16 @@ Module Mod_FileFmt
 
         For intCnt = myfoundIndex + 26 To intFileLength - 20
             If Chr(returnvalue(intCnt)) = "9" Then
-                strphyPartA = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2)) & Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4))
+                strSecondAddr = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2)) & Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4))
                 Exit For
             End If
         Next intCnt
         Try
-            intphyPartB = "&H" & strphyPartB
-            intphyPartA = "&H" & strphyPartA
+            intFirstAddr = "&H" & strFirstAddr
+            intSecondAddr = "&H" & strSecondAddr
             ' The record size is the difference between the first two addresses. Example: 0000 and
             ' 0020 give 32.
-            intGapSize = intphyPartA - intphyPartB
+            intGapSize = intSecondAddr - intFirstAddr
         Catch ex As Exception
             strCmdStatus = "Not Found"
             Exit Sub
@@ -1340,23 +1336,23 @@ Module Mod_FileFmt
     Sub Check_Motorola_Format(ByVal intFileLength As Integer, ByVal returnvalue() As Byte)
         Dim intCnt As Integer
         Dim intregA As Integer
-        Dim intregB As Integer
+        Dim intLastAddr As Integer
         Dim intmemoryByte As Integer
         Dim intrecordLength As Integer
         Dim intRecSize As Integer
-        Dim intmachCode As Integer
+        Dim intLastRecBytes As Integer
         Dim intcharCnt As Integer
         Dim intaddrType As Integer
-        Dim staintOffset As Integer
-        Dim intHexRecSize As Integer
-        Dim intaddrTypeF As Boolean
-        Dim intaddrTypeD As Boolean
+        Dim intStartOffset As Integer
+        Dim ptrSignOff As Integer
+        Dim blnS3Found As Boolean
+        Dim blnS2Found As Boolean
         Dim StrRecStartAddr As Integer
         Dim strBlockSize As String
         Dim strGapSize As String
         Dim strphyPartA As String
         Dim strFileFormat As String = ""
-        Dim StrRecEndAddr As String
+        Dim StrRecCount As String
         Dim strLastRec As String = ""
         Dim tmpStr As String = ""
         Dim intBlockSize As Integer
@@ -1407,7 +1403,7 @@ Module Mod_FileFmt
         If tmpStr = "" Then tmpStr = "No Optional SignOn found" & vbCrLf
 
         intaddrType = 0
-        staintOffset = 0
+        intStartOffset = 0
         tmpStr1 = ""
         Try
             ' This takes the first record after a CR LF. S1, S2 and S3 give 4, 6 or 8 address
@@ -1429,7 +1425,7 @@ Module Mod_FileFmt
                     For intCnt3 = intCnt + 6 To intCnt + 6 + intaddrType - 1
                         tmpStr1 = tmpStr1 & Chr(returnvalue(intCnt3))
                     Next intCnt3
-                    staintOffset = CInt("&H" & tmpStr1)
+                    intStartOffset = CInt("&H" & tmpStr1)
                     Exit For
                 End If
             Next intCnt
@@ -1438,26 +1434,26 @@ Module Mod_FileFmt
             Exit Sub
         End Try
 
-        If staintOffset <> 0 Then
-            tmpStr = tmpStr & "Start Address Offset [Dec]" & staintOffset & " [Hex]" & tmpStr1 & vbCrLf
+        If intStartOffset <> 0 Then
+            tmpStr = tmpStr & "Start Address Offset [Dec]" & intStartOffset & " [Hex]" & tmpStr1 & vbCrLf
         End If
 
-        intaddrTypeD = False
-        intaddrTypeF = False
+        blnS2Found = False
+        blnS3Found = False
         For intCnt = intCnt3 To intFileLength - 4
             If returnvalue(intCnt) = 13 And returnvalue(intCnt + 1) = 10 And Chr(returnvalue(intCnt + 2)) = "S" And Chr(returnvalue(intCnt + 3)) = "3" Then
-                intaddrTypeF = True
+                blnS3Found = True
                 Exit For
             End If
         Next intCnt
         For intCnt = intCnt3 To intFileLength - 4
             If returnvalue(intCnt) = 13 And returnvalue(intCnt + 1) = 10 And Chr(returnvalue(intCnt + 2)) = "S" And Chr(returnvalue(intCnt + 3)) = "2" Then
-                intaddrTypeD = True
+                blnS2Found = True
                 Exit For
             End If
         Next intCnt
 
-        intHexRecSize = 0
+        ptrSignOff = 0
         strphyPartA = "030000"
         ' intCnt − 1 is read as well, so the scan stops at 1.
         For intCnt = intFileLength - 8 To 1 Step -1
@@ -1465,18 +1461,18 @@ Module Mod_FileFmt
             tmpStr1 = Chr(returnvalue(intCnt - 1)) & Chr(returnvalue(intCnt))
             If tmpStr1 = "S7" Or tmpStr1 = "S8" Then
                 tmpStr = tmpStr & tmpStr1 & " Signoff found." & vbCrLf & vbCrLf & "Likely Motorola 32-Bit (S3) [95]."
-                intHexRecSize = intCnt
+                ptrSignOff = intCnt
                 Exit For
             End If
         Next intCnt
-        If intHexRecSize = 0 Then
+        If ptrSignOff = 0 Then
             For intCnt = intFileLength - 8 To 1 Step -1
                 If Chr(returnvalue(intCnt - 1)) = "S" And Chr(returnvalue(intCnt)) = "9" Then
                     tmpStr = tmpStr & "S9 Signoff found." & vbCrLf & vbCrLf
-                    intHexRecSize = intCnt
-                    If intaddrTypeF = True Then
+                    ptrSignOff = intCnt
+                    If blnS3Found = True Then
                         tmpStr = tmpStr & "Likely Motorola 32-Bit (S3) [95]."
-                    ElseIf intaddrTypeD = True Then
+                    ElseIf blnS2Found = True Then
                         tmpStr = tmpStr & "Likely EXORmacs[87] or Motorola 32-Bit (S3) [95]."
                     Else
                         tmpStr = tmpStr & "Likely EXORcisor[82], EXORmacs[87] or Motorola 32-Bit (S3) [95]."
@@ -1485,7 +1481,7 @@ Module Mod_FileFmt
                 End If
             Next intCnt
         End If
-        intCnt = intHexRecSize
+        intCnt = ptrSignOff
         If Chr(returnvalue(intCnt + 1)) <> "0" And Chr(returnvalue(intCnt + 2)) <> "3" Then
             tmpStr = "SignOff not Found"
         End If
@@ -1493,33 +1489,33 @@ Module Mod_FileFmt
             strCmdStatus = "Not Found"
             Exit Sub
         End If
-        If intHexRecSize <> 0 Then
+        If ptrSignOff <> 0 Then
             StrAddr = ""
             Try
                 ' This finds the nearest S1, S2 or S3 record before the terminator. Its count
                 ' minus the address bytes and checksum (3, 4 or 5) gives the data bytes.
-                For intCnt = intHexRecSize - 1 To 1 Step -1
+                For intCnt = ptrSignOff - 1 To 1 Step -1
                     If Chr(returnvalue(intCnt - 1)) = "S" And Chr(returnvalue(intCnt)) = "1" Then
                         strBlockSize = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
                         intmemoryByte = CInt("&H" & strBlockSize) - 3
                         StrAddr = Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4)) & Chr(returnvalue(intCnt + 5)) & Chr(returnvalue(intCnt + 6))
-                        StrRecEndAddr = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
-                        intmachCode = CInt("&H" & StrRecEndAddr) - 3
+                        StrRecCount = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
+                        intLastRecBytes = CInt("&H" & StrRecCount) - 3
                         Exit For
 
                     ElseIf Chr(returnvalue(intCnt - 1)) = "S" And Chr(returnvalue(intCnt)) = "2" Then
                         strBlockSize = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
                         intmemoryByte = CInt("&H" & strBlockSize) - 4
                         StrAddr = Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4)) & Chr(returnvalue(intCnt + 5)) & Chr(returnvalue(intCnt + 6)) & Chr(returnvalue(intCnt + 7)) & Chr(returnvalue(intCnt + 8))
-                        StrRecEndAddr = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
-                        intmachCode = CInt("&H" & StrRecEndAddr) - 4
+                        StrRecCount = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
+                        intLastRecBytes = CInt("&H" & StrRecCount) - 4
                         Exit For
                     ElseIf Chr(returnvalue(intCnt - 1)) = "S" And Chr(returnvalue(intCnt)) = "3" Then
                         strBlockSize = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
                         intmemoryByte = CInt("&H" & strBlockSize) - 5
                         StrAddr = Chr(returnvalue(intCnt + 3)) & Chr(returnvalue(intCnt + 4)) & Chr(returnvalue(intCnt + 5)) & Chr(returnvalue(intCnt + 6)) & Chr(returnvalue(intCnt + 7)) & Chr(returnvalue(intCnt + 8)) & Chr(returnvalue(intCnt + 9)) & Chr(returnvalue(intCnt + 10))
-                        StrRecEndAddr = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
-                        intmachCode = CInt("&H" & StrRecEndAddr) - 5
+                        StrRecCount = Chr(returnvalue(intCnt + 1)) & Chr(returnvalue(intCnt + 2))
+                        intLastRecBytes = CInt("&H" & StrRecCount) - 5
                         Exit For
                     End If
                 Next intCnt
@@ -1532,7 +1528,7 @@ Module Mod_FileFmt
                 Exit Sub
             Else
                 Try
-                    intregB = CInt("&H" & StrAddr)
+                    intLastAddr = CInt("&H" & StrAddr)
                 Catch ex As Exception
                     strCmdStatus = "Not Found"
                     Exit Sub
@@ -1540,7 +1536,7 @@ Module Mod_FileFmt
 
                 ' Example: first address 0000 and last "S1130FF0" give 0x13 − 3 = 16 and 0x0FF0 =
                 ' 4080, so the size is 4096, Hex 1000 (2732).
-                intBlockSize = intregB + intmachCode - staintOffset
+                intBlockSize = intLastAddr + intLastRecBytes - intStartOffset
                 strBlockSize = Hex(intBlockSize)
                 strFileFormat = tmpStr & vbCrLf & "Block Size is [Dec]" & intBlockSize & " [Hex]" & strBlockSize
                 strFileFormat = strFileFormat & vbCrLf & "Record size is [Dec]" & intmemoryByte & " [Hex]" & Hex(intmemoryByte)
@@ -1581,7 +1577,7 @@ Module Mod_FileFmt
 
         strFileFormat = "Likely Binary [10]."
         strBlockSize = ""
-        Dim FinalRecSize As Integer
+        Dim intBlockSize As Integer
         ' Short files carry the size in bytes 6..9 and Long files in bytes 6..13. The Hex() digits
         ' of each byte are joined and read as one hex number.
         If strBinFrmTyp = "Short" Then
@@ -1596,13 +1592,13 @@ Module Mod_FileFmt
         Try
             ' More than eight significant hex digits overflow Integer and are reported as Not
             ' Found.
-            FinalRecSize = CInt("&H" & strBlockSize)
+            intBlockSize = CInt("&H" & strBlockSize)
         Catch ex As Exception
             strCmdStatus = "Not Found"
             Exit Sub
         End Try
-        strBlockSize = Hex(FinalRecSize)
-        strFileFormat = strFileFormat & vbCrLf & "Block Size is [Dec]" & FinalRecSize & " [Hex]" & strBlockSize
+        strBlockSize = Hex(intBlockSize)
+        strFileFormat = strFileFormat & vbCrLf & "Block Size is [Dec]" & intBlockSize & " [Hex]" & strBlockSize
 
         strFileFormat = strFileFormat & vbCrLf & EPROM_Type(strBlockSize)
         Beep()
