@@ -153,7 +153,7 @@ Private Sub btnLoadFile_Click(ByVal sender As System.Object, ByVal e As System.E
         If strDataFormat = "16" Or strDataFormat = "D" Or strDataFormat = "Z" Then
             'Checksum Stuff for Absolute Binary files
             Label4.Text = "Absolute Binary"
-            iLenSize = CInt(fil.Length)
+            iLenSize = fil.Length
             ' The highest address (length - 1) picks the EPROM type. Example: 65536 bytes gives
             ' "FFFF".
             strPartTypeFromFile = EPROM_Type(Hex(iLenSize - 1))
@@ -300,7 +300,7 @@ Private Sub btnLoadFile_Click(ByVal sender As System.Object, ByVal e As System.E
             'Get actual Fuse data Header info of file here
             strInfo = ""
             Dim strCSString As String = ""
-            Dim strTransCSFromFile As String = ""
+            Dim strNext3Chars As String = ""
 
             Try
                 ' Collect header text up to the first "*" CRLF "L", "*" LF "L" or CRLF "*" "L"
@@ -309,9 +309,9 @@ Private Sub btnLoadFile_Click(ByVal sender As System.Object, ByVal e As System.E
                 For i = 0 To iLenSize - 1
                     strCSString = Chr(fil(i)) & Chr(fil(i + 1)) & Chr(fil(i + 2)) _
                                 & Chr(fil(i + 3))
-                    strTransCSFromFile = Chr(fil(i)) & Chr(fil(i + 1)) & Chr(fil(i + 2))
+                    strNext3Chars = Chr(fil(i)) & Chr(fil(i + 1)) & Chr(fil(i + 2))
                     If strCSString <> "*" & vbCrLf & "L" And _
-                            strTransCSFromFile <> Chr(42) & Chr(10) & "L" And _
+                            strNext3Chars <> Chr(42) & Chr(10) & "L" And _
                              strCSString <> vbCrLf + Chr(42) + "L" Then
                         If fil(i) <> 0 Then
                             strInfo = strInfo & Chr(fil(i))
@@ -627,8 +627,8 @@ Dim X2 As Integer
 
             'take care of the extra bits left over
             'get extra bits
-            Dim Left As Integer = 2
-            Dim fLeft As Integer = (iLenSize Mod Left)
+            Dim iBytesPerWrite As Integer = 2
+            Dim iBytesLeftOver As Integer = (iLenSize Mod iBytesPerWrite)
 
             'If have to send IDL, need to do it
             'here before XOFF - XON with Progr.
@@ -652,12 +652,12 @@ Dim X2 As Integer
                 ProgressBar1.Visible = True
                 Dim iCntr As Integer = 0
                 Dim X3 As Integer = 0
-                For X2 = 0 To iLenSize - 1 - fLeft Step Left
+                For X2 = 0 To iLenSize - 1 - iBytesLeftOver Step iBytesPerWrite
 
-                    'xmits data from file 2 bytes at a time (determined by value of "Left")
-                    SerialPort1.Write(fil, X2, Left)
+                    'xmits data from file 2 bytes at a time (determined by value of "iBytesPerWrite")
+                    SerialPort1.Write(fil, X2, iBytesPerWrite)
 
-                    ProgressBar1.Value = ProgressBar1.Value + Left
+                    ProgressBar1.Value = ProgressBar1.Value + iBytesPerWrite
                     ProgressBar1.Update()
 
                     ' Between byte pairs, drain whatever the programmer sent. On XOFF (19), block
@@ -719,10 +719,10 @@ Dim X2 As Integer
 
                 Next X2     'X loop
 
-                SerialPort1.Write(fil, iLenSize - 1 - fLeft + 1, fLeft)
+                SerialPort1.Write(fil, iLenSize - 1 - iBytesLeftOver + 1, iBytesLeftOver)
 
                 'Update Progress Bar here
-                ProgressBar1.Value = ProgressBar1.Value + fLeft
+                ProgressBar1.Value = ProgressBar1.Value + iBytesLeftOver
                 ' Ending one below Maximum leaves the bar visibly full.
                 ProgressBar1.Value = ProgressBar1.Maximum - 1
                 ProgressBar1.Update()

@@ -292,10 +292,10 @@ Partial Public Class frmMainMenu
     End Sub
 
     Private Sub BR_Checkedchanged(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim ButtonName As RadioButton = sender
+        Dim rbtChanged As RadioButton = sender
         ' CheckedChanged fires for the button being unchecked as well as the one being checked;
         ' only the newly checked one goes on, so the change is handled once.
-        If Not ButtonName.Checked Then Exit Sub
+        If Not rbtChanged.Checked Then Exit Sub
         If comport = "" Then Exit Sub  'to avoid trying selecting programmer at start.
         ' Cancel below sets a radio button back, which fires this handler again; that call ends
         ' here because the button now matches the port's rate.
@@ -321,7 +321,7 @@ Partial Public Class frmMainMenu
                 EnableDisableButtons(False)
             End If
         Else
-            Select Case ButtonName.Text
+            Select Case rbtChanged.Text
                 Case "9600" : SerialPort1.BaudRate = 9600
                 Case "19200" : SerialPort1.BaudRate = 19200
                 Case "38400" : SerialPort1.BaudRate = 38400
@@ -390,23 +390,23 @@ Partial Public Class frmMainMenu
         Dim Data1() As Byte
         'convert to byte array
         Data1 = My.Computer.FileSystem.ReadAllBytes(strFileName)
-        Dim leny As Integer = Data1.Length 'Length
+        Dim intLen1 As Integer = Data1.Length 'Length
         Beep()
         OpenFile("X")    'The X "forces the user to enter the name of a file to open
         If strFileStatus = "Cancel" Then Exit Sub
         strNameOnly2 = strNameOnly
-        Dim len As Integer
+        Dim intLen2 As Integer
         Dim Data2() As Byte
         'convert to byte array
         Data2 = My.Computer.FileSystem.ReadAllBytes(strFileName)
-        len = Data2.Length ' this is file length
-        If leny <> len Then
+        intLen2 = Data2.Length ' this is file length
+        If intLen1 <> intLen2 Then
             Beep()
-            Dim strNotEqual As String = "Number of bytes not same: " & leny & " vs " & len & vbCrLf
+            Dim strNotEqual As String = "Number of bytes not same: " & intLen1 & " vs " & intLen2 & vbCrLf
             UserResponse = MsgBox(strNotEqual & "Continue?", QuestionYN)
             ' MsgBox returns 6 for Yes.
             If UserResponse <> 6 Then Exit Sub
-            If len < leny Then leny = len
+            If intLen2 < intLen1 Then intLen1 = intLen2
         End If
         ' The full path and file name are compared, so the same name in two different folders
         ' counts as different files.
@@ -425,12 +425,12 @@ Partial Public Class frmMainMenu
             If UserResponse = 2 Then Exit Sub
         End If
         Dim DataNew() As Byte
-        ' The output is twice the shorter file's length (leny), and both loops take their count
+        ' The output is twice the shorter file's length (intLen1), and both loops take their count
         ' from it.
-        ReDim DataNew(0 To 2 * leny - 1)
+        ReDim DataNew(0 To 2 * intLen1 - 1)
         Dim strInfo1 As String = "Path: " & strPath & vbCrLf
         ChkSum = 0
-        For i As Integer = 0 To 2 * leny - 1 Step 2
+        For i As Integer = 0 To 2 * intLen1 - 1 Step 2
             ' Bytes alternate with the first file at even positions, e.g. Data1 {A0,A1} and
             ' Data2 {B0,B1} give {A0,B0,A1,B1}; i is always even, so i / 2 is a whole index.
             DataNew(i) = Data1(i / 2)
@@ -448,7 +448,7 @@ Partial Public Class frmMainMenu
         ChkSum = 0
         ' Same bytes in the other order, so this sum equals the first one and both names carry
         ' the same checksum suffix.
-        For i As Integer = 0 To 2 * leny - 1 Step 2
+        For i As Integer = 0 To 2 * intLen1 - 1 Step 2
             DataNew(i) = Data2(i / 2)
             DataNew(i + 1) = Data1(i / 2)
             ChkSum = ChkSum + DataNew(i) + DataNew(i + 1)
