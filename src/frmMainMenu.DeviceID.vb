@@ -122,11 +122,11 @@ Partial Public Class frmMainMenu
         Dim bFound As Boolean
         Dim words(,) As Object = New Object(1, 5) {}
         Dim count As Integer
-        Dim nRowsPPL_PPrt As Integer
-        Dim strFePart As String = ""
+        Dim nRows As Integer
+        Dim strCsvFile As String = ""
         Dim strIDInfo As String
         Dim MfgPart As Integer
-        Dim MfgIDPin As Integer
+        Dim MfgName As Integer
         Dim MfgEndInfo As Integer
         Dim strChipID As String
         Dim m, n As Integer
@@ -136,45 +136,45 @@ Partial Public Class frmMainMenu
         Dim delim As String
         Dim lines() As String
         Dim col As String
-        Dim s1 As String
-        Dim head2 As Integer
-        Dim LenLeft1 As Integer
+        Dim delimPart As String
+        Dim ElectIDCol As Integer
+        Dim LenDevID As Integer
 
 
         '*****************************************************************************************
         '
         If strSource = "PSX500" Then
-            strFePart = "PSX500-Ver4_1-Device_Upload.csv"
+            strCsvFile = "PSX500-Ver4_1-Device_Upload.csv"
             ' Column numbers are 1-based, matching how words() is filled.
-            head2 = 5 '5th Col has ElectIDs
+            ElectIDCol = 5 '5th Col has ElectIDs
             MfgPart = 3 '2=MFG Code, 3=MFG Part#, 4=Description, 5=Pin
-            MfgIDPin = 2
+            MfgName = 2
             MfgEndInfo = 5
         ElseIf strSource = "GQ-4X" Then
-            strFePart = "GQ-4X-Ver6_38_ChipID.csv"
-            head2 = 7 '7th Col has ElectIDs
+            strCsvFile = "GQ-4X-Ver6_38_ChipID.csv"
+            ElectIDCol = 7 '7th Col has ElectIDs
             MfgPart = 4 '3=MFG Code, 4=MFG Part#, 5=Description, 6=Pin
-            MfgIDPin = 2
+            MfgName = 2
             MfgEndInfo = 8
         ElseIf strSource = "212" Then
-            strFePart = "212-V5.3-Mem-upload.csv"
-            head2 = 5 '5th Col has ElectIDs
+            strCsvFile = "212-V5.3-Mem-upload.csv"
+            ElectIDCol = 5 '5th Col has ElectIDs
             MfgPart = 3 '2=MFG Code, 3=MFG Part#, 4=Description, 5=Pin
-            MfgIDPin = 2
+            MfgName = 2
             MfgEndInfo = 5
         End If
         '
         Try
             'lines() will be an array containing each row of the input file.
-            lines = System.IO.File.ReadAllLines(strFePart)
+            lines = System.IO.File.ReadAllLines(strCsvFile)
             ' Sizes words() from the raw line count; blank lines are skipped by the parser, so spare
             ' rows stay empty.
-            nRowsPPL_PPrt = lines.Length
+            nRows = lines.Length
             ' Write elements into the array.
-            ReDim words(nRowsPPL_PPrt, MfgEndInfo)
+            ReDim words(nRows, MfgEndInfo)
             '
 
-            Using MyReader As New Microsoft.VisualBasic.FileIO.TextFieldParser(strFePart)
+            Using MyReader As New Microsoft.VisualBasic.FileIO.TextFieldParser(strCsvFile)
                 MyReader.TextFieldType = FileIO.FieldType.Delimited
                 MyReader.SetDelimiters(",")
                 '
@@ -209,7 +209,7 @@ Partial Public Class frmMainMenu
             End Using
         Catch ex As Exception
             Beep()
-            MsgBox("Error reading IC part numbers File: " & strFePart & vbCrLf & "Will abort!", MsgBoxStyle.Critical)
+            MsgBox("Error reading IC part numbers File: " & strCsvFile & vbCrLf & "Will abort!", MsgBoxStyle.Critical)
             strChipID = ""
             Exit Sub
         End Try
@@ -218,15 +218,15 @@ Partial Public Class frmMainMenu
         strIDInfo = ""
         strChipID = ""
         '
-        LenLeft1 = Len(txtDevID.Text) '
+        LenDevID = Len(txtDevID.Text) '
         ' "0000ABCD" becomes "ABCD" + "0000ABCD", cut to "ABCD0000", then the trailing "0000" is
         ' trimmed, leaving "ABCD".
-        If LenLeft1 = 8 And Strings.Left(txtDevID.Text, 4) = "0000" Then
+        If LenDevID = 8 And Strings.Left(txtDevID.Text, 4) = "0000" Then
             strChipID = Strings.Right(txtDevID.Text, 4)
         End If
         ' 
         'Load strChipID in the likely stuff
-        For c = 1 To LenLeft1
+        For c = 1 To LenDevID
             ' Spaces are dropped, so "C2 20 16 FF" becomes "C22016FF".
             If Not Mid(txtDevID.Text, c, 1) = " " Then
                 strChipID = strChipID & Mid(txtDevID.Text, c, 1)
@@ -242,34 +242,34 @@ Partial Public Class frmMainMenu
         ELECT_ID = "E_ID" & StrDup(Math.Max(Len(strChipID) - 4, 0), " ")
         ' PSX500 and 212 share one layout, where the column after the part is family/pin. For
         ' GQ-4X it is the type.
-        If strFePart = "PSX500-Ver4_1-Device_Upload.csv" Or strFePart = "212-V5.3-Mem-upload.csv" Then
+        If strCsvFile = "PSX500-Ver4_1-Device_Upload.csv" Or strCsvFile = "212-V5.3-Mem-upload.csv" Then
             'List Cmn Header Stuff With Each Part
-            frmDevice_ID_Search.lstChipID.Items.Add("*Mostly from " & strFePart & ":")
+            frmDevice_ID_Search.lstChipID.Items.Add("*Mostly from " & strCsvFile & ":")
             frmDevice_ID_Search.lstChipID.Items.Add(ELECT_ID & " - Mfg        - Mfg P/N            - Fam/Pin")
         Else
-            frmDevice_ID_Search.lstChipID.Items.Add("*From " & strFePart & ":")
+            frmDevice_ID_Search.lstChipID.Items.Add("*From " & strCsvFile & ":")
             frmDevice_ID_Search.lstChipID.Items.Add(ELECT_ID & " - Mfg        - Mfg P/N            - Type")
         End If
         '
         'Search the array and return values based on the row with matched chip ID
         '
-        For m = 1 To nRowsPPL_PPrt
+        For m = 1 To nRows
             bFound = False 'Did not find it yet
             '
             'Search the 8 Char ID entry to see if ID is found from Array Data list
-            If words(m, head2) = Mid(strChipID, 1, Len(strChipID)) Then
+            If words(m, ElectIDCol) = Mid(strChipID, 1, Len(strChipID)) Then
                 bFound = True
                 strIDInfo = (Mid(strChipID, 1, 8)) & " - "
                 ' Once a row matches, strChipID is cut to the matched prefix. Every later row is
                 ' then compared against that shorter prefix only.
                 strChipID = Mid(strChipID, 1, 8)
                 '
-            ElseIf words(m, head2) = Mid(strChipID, 1, 6) Then
+            ElseIf words(m, ElectIDCol) = Mid(strChipID, 1, 6) Then
                 bFound = True
                 strIDInfo = (Mid(strChipID, 1, 6)) & " - "
                 strChipID = Mid(strChipID, 1, 6)
                 '
-            ElseIf words(m, head2) = Mid(strChipID, 1, 4) Then
+            ElseIf words(m, ElectIDCol) = Mid(strChipID, 1, 4) Then
                 bFound = True
                 strIDInfo = (Mid(strChipID, 1, 4)) & " - "
                 strChipID = Mid(strChipID, 1, 4)
@@ -278,20 +278,20 @@ Partial Public Class frmMainMenu
             If bFound Then 'See bFound
                 'Found it - Can List fields from other colums bbased on
                 'Now List the entries from from the arrary
-                s1 = " "
+                delimPart = " "
                 delim = " "
                 ' Pads Mfg to 10 chars. If it is longer, only one space separates the columns and
                 ' the " - " is left out.
-                If Len(words(m, MfgIDPin)) < 10 Then
-                    delim = Space(10 - Len(words(m, MfgIDPin))) & " - "
+                If Len(words(m, MfgName)) < 10 Then
+                    delim = Space(10 - Len(words(m, MfgName))) & " - "
                 End If
                 ' Pads the part to 18 chars. Longer parts are cut at 20, again with only a space
                 ' before the next column.
                 If Len(words(m, MfgPart)) < 18 Then
-                    s1 = Space(18 - Len(words(m, MfgPart))) & " - "
+                    delimPart = Space(18 - Len(words(m, MfgPart))) & " - "
                 End If
                 '
-                strIDInfo = strIDInfo & words(m, MfgIDPin) & delim & Mid(words(m, MfgPart), 1, 20) & s1 & words(m, MfgPart + 1)
+                strIDInfo = strIDInfo & words(m, MfgName) & delim & Mid(words(m, MfgPart), 1, 20) & delimPart & words(m, MfgPart + 1)
                 frmDevice_ID_Search.lstChipID.Items.Add(strIDInfo) 'Append ELECT_IDs for the match
             End If
         Next m

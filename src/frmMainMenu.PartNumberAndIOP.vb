@@ -14,9 +14,9 @@ Partial Public Class frmMainMenu
         Dim XferFP As Integer, iX As Integer, iY As Integer
         Dim ArrFile(,) As Object
         Dim HoldArr() As String
-        Dim wD As Integer
-        Dim Manufacturer As Integer, IC_Type As Integer, Part_Num As Integer, IC_ID As Integer
-        Dim strPN As String, StgLine As String
+        Dim nRows As Integer
+        Dim Elect_ID As Integer, IC_Type As Integer, Part_Num As Integer, Num_Cols As Integer
+        Dim strCsvFile As String, StgLine As String
         Dim strDevice As String
         Dim Arr() As String, i As Integer, C As Integer
         Dim strICPartNumber As String, strOutput As String
@@ -31,40 +31,40 @@ Partial Public Class frmMainMenu
         strICPartNumber = txtPartNumber.Text
         strOutput = ""
         ReDim ArrFile(1, 5)
-        strPN = ""
+        strCsvFile = ""
 
         If strSource = "PSX500" Then
-            strPN = "PSX500-Ver4_1-Device_Upload.csv"
-            Manufacturer = 5
+            strCsvFile = "PSX500-Ver4_1-Device_Upload.csv"
+            Elect_ID = 5
             Part_Num = 3
             IC_Type = 4
-            IC_ID = 5
+            Num_Cols = 5
         ElseIf strSource = "GQ-4X" Then
-            strPN = "GQ-4X-Ver6_38_ChipID.csv"
-            Manufacturer = 7
+            strCsvFile = "GQ-4X-Ver6_38_ChipID.csv"
+            Elect_ID = 7
             Part_Num = 4
             IC_Type = 5
-            IC_ID = 8
+            Num_Cols = 8
         Else
             If strSource = "212" Then
-                strPN = "212-V5.3-Mem-upload.csv"
-                Manufacturer = 5
+                strCsvFile = "212-V5.3-Mem-upload.csv"
+                Elect_ID = 5
                 Part_Num = 3
                 IC_Type = 4
-                IC_ID = 5
+                Num_Cols = 5
             End If
         End If
 
         Try
             ' This read only sizes the array: one row per physical line, with row 0 left unused
-            ' because parsing starts at row 1. The array's width is IC_ID, so a line with more
-            ' fields than IC_ID goes past the array and ends up in the outer Catch, which aborts.
-            Arr = IO.File.ReadAllLines(strPN)
-            wD = Arr.Length
-            ReDim ArrFile(wD, IC_ID)
+            ' because parsing starts at row 1. The array's width is Num_Cols, so a line with more
+            ' fields than Num_Cols goes past the array and ends up in the outer Catch, which aborts.
+            Arr = IO.File.ReadAllLines(strCsvFile)
+            nRows = Arr.Length
+            ReDim ArrFile(nRows, Num_Cols)
 
             ' Construct TextFieldParser Object
-            Using MyReader = New Microsoft.VisualBasic.FileIO.TextFieldParser(strPN)
+            Using MyReader = New Microsoft.VisualBasic.FileIO.TextFieldParser(strCsvFile)
 
                 MyReader.TextFieldType = FieldType.Delimited
                 MyReader.SetDelimiters(",")
@@ -94,40 +94,40 @@ Partial Public Class frmMainMenu
             End Using
         Catch ex As Exception
             Beep()
-            MsgBox("Error reading IC part numbers File: " & strPN & vbCrLf & "Will abort!", MsgBoxStyle.Critical)
+            MsgBox("Error reading IC part numbers File: " & strCsvFile & vbCrLf & "Will abort!", MsgBoxStyle.Critical)
             strICPartNumber = ""
             Exit Sub
         End Try
 
-        If strPN = "PSX500-Ver4_1-Device_Upload.csv" Then
-            frmDevice_ID_Search.lstChipID.Items.Add("*Mostly from " & strPN & ":")
+        If strCsvFile = "PSX500-Ver4_1-Device_Upload.csv" Then
+            frmDevice_ID_Search.lstChipID.Items.Add("*Mostly from " & strCsvFile & ":")
         Else
-            If strPN = "GQ-4X-Ver6_38_ChipID.csv" Then
-                frmDevice_ID_Search.lstChipID.Items.Add("*From " & strPN & ":")
+            If strCsvFile = "GQ-4X-Ver6_38_ChipID.csv" Then
+                frmDevice_ID_Search.lstChipID.Items.Add("*From " & strCsvFile & ":")
             Else
-                If strPN = "212-V5.3-Mem-upload.csv" Then
-                    frmDevice_ID_Search.lstChipID.Items.Add("*From " & strPN & ":")
+                If strCsvFile = "212-V5.3-Mem-upload.csv" Then
+                    frmDevice_ID_Search.lstChipID.Items.Add("*From " & strCsvFile & ":")
                 End If
             End If
         End If
 
         frmDevice_ID_Search.lstChipID.Items.Add("Find P/N   - Mfg           - Mfg P/N    - Elect ID")
-        For iX = 1 To wD
+        For iX = 1 To nRows
             ' InStr matches anywhere in the field, so a short P/N also lists longer part numbers
             ' that contain it.
             If InStr(ArrFile(iX, Part_Num), strICPartNumber) <> 0 Then
 
-                ' The column held in Manufacturer is the one shown under "Elect ID". Rows whose
+                ' The column held in Elect_ID is the one shown under "Elect ID". Rows whose
                 ' value there is "0000" or "XXXX" are never listed.
-                If ArrFile(iX, Manufacturer) <> "0000" And ArrFile(iX, Manufacturer) <> "XXXX" Then
+                If ArrFile(iX, Elect_ID) <> "0000" And ArrFile(iX, Elect_ID) <> "XXXX" Then
                     ' Pads to 10- and 15-character columns so the rows line up under the heading
                     ' added above.
                     strOutput = strICPartNumber & Space(Math.Max(10 - Len(strICPartNumber), 0)) & " - " & ArrFile(iX, 2) & Space(Math.Max(15 - Len(ArrFile(iX, 2)), 0)) & " - "
                     ' Longer part numbers are cut to 10 characters to keep the ID column aligned.
                     If Len(ArrFile(iX, Part_Num)) > 10 Then
-                        strOutput &= Mid(ArrFile(iX, Part_Num), 1, 10) & " - " & ArrFile(iX, Manufacturer)
+                        strOutput &= Mid(ArrFile(iX, Part_Num), 1, 10) & " - " & ArrFile(iX, Elect_ID)
                     Else
-                        strOutput &= ArrFile(iX, Part_Num) & Space(10 - Len(ArrFile(iX, Part_Num))) & " - " & ArrFile(iX, Manufacturer)
+                        strOutput &= ArrFile(iX, Part_Num) & Space(10 - Len(ArrFile(iX, Part_Num))) & " - " & ArrFile(iX, Elect_ID)
                     End If
                     frmDevice_ID_Search.lstChipID.Items.Add(strOutput)
                 End If
