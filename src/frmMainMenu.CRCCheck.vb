@@ -23,8 +23,8 @@ Partial Public Class frmMainMenu
         Dim b As Integer                            'to increment through columns of the items() array
         Dim SearchString As String = ""             'The string that is being searched for.
         Dim Searchresults As String                 'The Initial Search String with all spaces removed.
-        Dim bytInstr As String = ""                 'If the string is found, then this will contain the line data.
-        Dim bBlnFlag As Boolean = False             'Simple Boolean flag.
+        Dim strOriginalSearch As String = ""        'If the string is found, then this will contain the line data.
+        Dim bMatchFound As Boolean = False          'Simple Boolean flag.
 
         frmCRC32.txtCRC32.Text = ""                 'Clears frmCRC32.txtCrc32.Text area.
         ' An empty field or the literal "CRC32B" is treated as no input.
@@ -37,7 +37,7 @@ Partial Public Class frmMainMenu
 
         ' The search string is kept as typed, for the result header, before it is upper-cased and
         ' reformatted.
-        bytInstr = SearchString                     'Stores the original search string.
+        strOriginalSearch = SearchString            'Stores the original search string.
         SearchString = UCase(SearchString)          'converts the search string to Upper Case.
         Dim CRC32FileName As String = "crc32Mame-1st-Half.txt"      'Default search file.
 
@@ -74,7 +74,7 @@ Partial Public Class frmMainMenu
         Application.DoEvents()
 
         'BTW: Spent over two hours getting the following line below to work properly.
-        frmCRC32.txtCRC32.Text = "CRC SEARCH PARAMETER: " & bytInstr & vbCrLf & vbCrLf
+        frmCRC32.txtCRC32.Text = "CRC SEARCH PARAMETER: " & strOriginalSearch & vbCrLf & vbCrLf
 
         If chkTitle.Checked = False Then
             frmCRC32.txtCRC32.Text &= "Source: " & CRC32FileName & vbCrLf
@@ -92,7 +92,7 @@ Partial Public Class frmMainMenu
 
         ' Title-mode match numbers continue across both files, so this counter sits outside the Do
         ' loop.
-        Dim a As Integer = 1
+        Dim intMatchNo As Integer = 1
         Do
             line = File.ReadAllLines(CRC32FileName)       'loades file into line()
 
@@ -154,7 +154,7 @@ Partial Public Class frmMainMenu
                                         ' In checksum mode the row index doubles as the match
                                         ' number and restarts at 1 for each file.
                                         frmCRC32.txtCRC32.Text &= i & ": " & items(i, 2).padleft(17) & " ; " & items(i, 3) & vbCrLf
-                                        bBlnFlag = True 'Flips Boolean flag to indicate a match has been made.
+                                        bMatchFound = True 'Flips Boolean flag to indicate a match has been made.
                                         i = i + 1       'increments global parameter.
                                         b = 1           'resets inner parameter.
                                     End If
@@ -163,10 +163,10 @@ Partial Public Class frmMainMenu
                                     If UCase(items(i, 1)) > SearchString Then Exit While 'no point in continuing search.
                                 Else
                                     If InStr(Searchresults, SearchString) <> 0 Then
-                                        frmCRC32.txtCRC32.Text &= a & ": " & items(i, 2).padleft(17) & " ; " & items(i, 3).padright(29) & " ; " & items(i, 1) & vbCrLf
+                                        frmCRC32.txtCRC32.Text &= intMatchNo & ": " & items(i, 2).padleft(17) & " ; " & items(i, 3).padright(29) & " ; " & items(i, 1) & vbCrLf
 
-                                        a = a + 1       'reset out-of-the-loop parameter counter
-                                        bBlnFlag = True 'Flips Boolean flag to indicate a match has been made.
+                                        intMatchNo = intMatchNo + 1       'reset out-of-the-loop parameter counter
+                                        bMatchFound = True 'Flips Boolean flag to indicate a match has been made.
                                         Searchresults = "" 'reset initial string search parameters.
                                         i = i + 1       'increments global parameter.
                                         b = 1           'resets inner parameter.
@@ -201,7 +201,7 @@ Partial Public Class frmMainMenu
                 Exit Do
             End If
         Loop
-        If bBlnFlag = False Then
+        If bMatchFound = False Then
             frmCRC32.txtCRC32.Text &= "Match Not Found in above Source file!" & vbCrLf
         End If
 

@@ -11,13 +11,13 @@ Partial Public Class frmMainMenu
         Dim strInput As String = ""
         Dim intReadIndex As Integer
         Dim intIndex As Integer
-        Dim intStart As Integer
+        Dim intElapsed As Integer
         Dim strTemp As String
-        Dim strTemp1 As String
-        Dim strTemp2 As String
-        Dim strTemp3 As String
-        Dim strTemp4 As String
-        Dim strTemp5 As String
+        Dim strMfg As String
+        Dim strPart As String
+        Dim strFamily As String
+        Dim strPinout As String
+        Dim strElectID As String
         Dim strSingleLine As String
         Dim strOutput() As String
         Dim intOutIndex As Integer
@@ -26,11 +26,11 @@ Partial Public Class frmMainMenu
         Dim outputfile As System.IO.StreamWriter
         Dim intPath As Integer
         Dim intPosition As Integer
-        Dim intSuccess As Integer
+        Dim intBytesRead As Integer
         Dim bytOneByte As Byte
-        Dim intLoop As Integer
+        Dim intUpperBound As Integer
         Dim sw As Stopwatch
-        Dim strPins() As String
+        Dim strLines() As String
         Dim CommPort As String
 
         CommPort = lbxCOMMPort.SelectedItem
@@ -73,13 +73,13 @@ Partial Public Class frmMainMenu
 
             Try
                 SerialPort1.Write(strCmd)
-            Catch exclsOpen As Exception
+            Catch exWrite As Exception
 
                 SerialPort1.Close()
                 Beep()
                 MsgBox("Unable to send command to Programmer!" & vbCrLf &
                         "Check connections, baud rate, Programmer in Remote mode." & vbCrLf &
-                        exclsOpen.Message, CriticalOKOnly, "Upload to Computer")
+                        exWrite.Message, CriticalOKOnly, "Upload to Computer")
                 strCmdStatus = "Fail"
                 Exit Sub
             End Try
@@ -87,13 +87,13 @@ Partial Public Class frmMainMenu
 
 
         intIndex = 0
-        intLoop = 0
-        intSuccess = 0
+        intUpperBound = 0
+        intBytesRead = 0
 
-        intLoop = 5000
+        intUpperBound = 5000
         txtBytesFromRam.Text = ""
         ' The buffer starts at 5001 bytes and is grown while reading.
-        ReDim bytFromRam(intLoop)
+        ReDim bytFromRam(intUpperBound)
         wait(200)
 
         If SerialPort1.IsOpen Then
@@ -110,8 +110,8 @@ Partial Public Class frmMainMenu
             Try
                 ' Polls for up to about 7 s for the first byte before giving up.
                 Do While SerialPort1.BytesToRead <= 0
-                    intStart = sw.ElapsedMilliseconds
-                    If intStart > 7000 Then
+                    intElapsed = sw.ElapsedMilliseconds
+                    If intElapsed > 7000 Then
                         MsgBox("Approx 7 seconds has elapsed; No Bytes received. Will Abort!", vbCritical, "Upload to Computer")
                         SerialPort1.Close()
                         Exit Sub
@@ -126,31 +126,31 @@ Partial Public Class frmMainMenu
             End Try
 
             sw.Start()
-            intStart = 0
+            intElapsed = 0
 
             Try
                 ' A pass ends only when no bytes arrived during the 500 ms wait, so a quiet gap of
                 ' about half a second ends the upload.
-                Do While SerialPort1.BytesToRead > 0 And intStart < 20000
+                Do While SerialPort1.BytesToRead > 0 And intElapsed < 20000
                     intReadIndex = SerialPort1.BytesToRead
                     If intReadIndex > 0 Then
 
                         ' Grows the buffer before a read that would end within 1000 bytes of its
                         ' end, e.g. 4100 bytes waiting at the start of the 5001-byte start buffer
                         ' extend it to 6101 bytes.
-                        If intIndex + intReadIndex > intLoop - 1000 Then
-                            intLoop = intIndex + intReadIndex + 2000
-                            ReDim Preserve bytFromRam(intLoop)
+                        If intIndex + intReadIndex > intUpperBound - 1000 Then
+                            intUpperBound = intIndex + intReadIndex + 2000
+                            ReDim Preserve bytFromRam(intUpperBound)
                         End If
-                        intSuccess = SerialPort1.Read(bytFromRam, intIndex, intReadIndex)
-                        intIndex += intSuccess
+                        intBytesRead = SerialPort1.Read(bytFromRam, intIndex, intReadIndex)
+                        intIndex += intBytesRead
                         txtBytesFromRam.Text = intIndex - 1
                         Application.DoEvents()
                         sw.Restart()
                     End If
-                    intStart = sw.ElapsedMilliseconds
+                    intElapsed = sw.ElapsedMilliseconds
                     wait(500)
-                    Debug.Print(intStart)
+                    Debug.Print(intElapsed)
                     Beep()
                 Loop
 
@@ -170,25 +170,25 @@ Partial Public Class frmMainMenu
             SerialPort1.ReadTimeout = Val(1000 * CType(frmSerMon.mtxtSerReadTimeout.Text, Double))
         End If
         SerialPort1.Close()
-        ' intIndex is the byte count, so intLoop becomes the last valid index; 120 bytes received
+        ' intIndex is the byte count, so intUpperBound becomes the last valid index; 120 bytes received
         ' trims the array to indexes 0..119.
-        intLoop = intIndex - 1
-        ReDim Preserve bytFromRam(intLoop)
+        intUpperBound = intIndex - 1
+        ReDim Preserve bytFromRam(intUpperBound)
         txtBytesFromRam.Text = intIndex
 
         ' A trailing ">" CR LF is the programmer's prompt; it is only echoed to the monitor and is
         ' still saved with the data.
-        If intLoop >= 2 AndAlso (bytFromRam(intLoop - 2) = &H3E And bytFromRam(intLoop - 1) = &HD And bytFromRam(intLoop) = &HA) Then
+        If intUpperBound >= 2 AndAlso (bytFromRam(intUpperBound - 2) = &H3E And bytFromRam(intUpperBound - 1) = &HD And bytFromRam(intUpperBound) = &HA) Then
             strInput = ">" & Cr & Lf
             frmSerMon.rtbReceive.Text = strInput & vbCrLf & frmSerMon.rtbReceive.Text
         End If
 
         ' Eleven bytes or fewer are treated as a status message rather than data, so they are
         ' shown with control bytes spelled out and nothing is saved.
-        If intLoop < 10 Then
+        If intUpperBound < 10 Then
             strInput = ""
 
-            For intIndex = 0 To intLoop
+            For intIndex = 0 To intUpperBound
                 bytOneByte = bytFromRam(intIndex)
 
                 Select Case bytOneByte
@@ -208,7 +208,7 @@ Partial Public Class frmMainMenu
             Exit Sub
         End If
 
-        ReDim Preserve bytFromRam(intLoop)
+        ReDim Preserve bytFromRam(intUpperBound)
 
         strInput = MsgBox("Received " & intIndex & " bytes." & vbCrLf & vbCrLf &
         "Will now save as a file.", vbOKCancel, "Upload to Computer")
@@ -255,45 +255,45 @@ Partial Public Class frmMainMenu
                           "NOTE: Will overwrite existing file of same name!", vbYesNoCancel, "Upload to Computer")
         If strInput <> vbYes Then Exit Sub
 
-        strPins = IO.File.ReadAllLines(strFileName)
+        strLines = IO.File.ReadAllLines(strFileName)
 
         strSingleLine = ""
         intPosition = 0
         intOutIndex = 0
         ' The first line holds the device count, so this is the line count minus two.
-        intStringLen = strPins.GetUpperBound(0) - 1
+        intStringLen = strLines.GetUpperBound(0) - 1
 
         ' Slot 0 holds the CSV header row.
         ReDim strOutput(intStringLen + 1)
         strOutput(0) = "Index, Mfg, PN, Fam/Pin,ID"
 
-        intDevices = Val(strPins(intPosition)) 'this is the number of devices in the list
+        intDevices = Val(strLines(intPosition)) 'this is the number of devices in the list
         intPosition += 1
         For intPosition = 1 To intStringLen
-            intPath = InStr(strPins(intPosition), ":")
+            intPath = InStr(strLines(intPosition), ":")
 
             ' A group line is "maker:count", with the count in hex, e.g. "0A" gives 10 device
             ' lines following it.
-            strTemp1 = Mid(strPins(intPosition), 1, intPath - 1)
-            strInput = Mid(strPins(intPosition), (intPath + 1), Len(strPins(intPosition)) - intPath)
+            strMfg = Mid(strLines(intPosition), 1, intPath - 1)
+            strInput = Mid(strLines(intPosition), (intPath + 1), Len(strLines(intPosition)) - intPath)
             intDevice = Convert.ToInt32(strInput, 16) ' from Hex to decimal
 
             For i = 1 To intDevice
-                strSingleLine = strPins(intPosition + i)
+                strSingleLine = strLines(intPosition + i)
                 intPath = InStr(strSingleLine, ":")
                 ' A device line is "part:" then 4 hex family, 4 hex pinout and 8 hex ID.
-                strTemp2 = Mid(strSingleLine, 1, intPath - 1)
-                strTemp3 = Mid(strSingleLine, (intPath + 1), 4)
-                strTemp4 = Mid(strSingleLine, (intPath + 5), 4)
-                strTemp5 = Mid(strSingleLine, (intPath + 9), 8)
+                strPart = Mid(strSingleLine, 1, intPath - 1)
+                strFamily = Mid(strSingleLine, (intPath + 1), 4)
+                strPinout = Mid(strSingleLine, (intPath + 5), 4)
+                strElectID = Mid(strSingleLine, (intPath + 9), 8)
 
-                If strTemp2 = "27C202" Then strTemp2 = "27C202"
+                If strPart = "27C202" Then strPart = "27C202"
 
                 ' An ID like "00AB00CD" with both high bytes zero is shortened to "ABCD".
-                If Mid(strTemp5, 1, 2) = "00" And Mid(strTemp5, 5, 2) = "00" Then strTemp5 = Mid(strTemp5, 3, 2) & Mid(strTemp5, 7, 2)
+                If Mid(strElectID, 1, 2) = "00" And Mid(strElectID, 5, 2) = "00" Then strElectID = Mid(strElectID, 3, 2) & Mid(strElectID, 7, 2)
 
                 ' The ID is written as a quoted field so it is kept as text.
-                strOutput(intOutIndex + i) = CType(intOutIndex + i, String) & ", " & strTemp1 & "," & strTemp2 & "," & strTemp3 & "/" & strTemp4 & ",""" & strTemp5 & """"
+                strOutput(intOutIndex + i) = CType(intOutIndex + i, String) & ", " & strMfg & "," & strPart & "," & strFamily & "/" & strPinout & ",""" & strElectID & """"
 
             Next
             intPosition += i - 1
