@@ -17,7 +17,6 @@ Partial Public Class frmMainMenu
     Private Sub btnCRC_Chk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCRC_Chk.Click
         Dim i As Integer                            'one to increment through rows
         Dim line() As String                        'an array to hold all lines of the text file
-        Dim fields() As String                      'an array to hold doubles extracted from each line of the text file
         Dim items(,) As Object                      'a two dimentional array to store data of the text file
         Dim rows As Integer                         'stores the count of items contained within the line() array
         Dim b As Integer                            'to increment through columns of the items() array

@@ -650,8 +650,6 @@ Dim X2 As Integer
                 ProgressBar1.Minimum = 0
                 ProgressBar1.Maximum = iLenSize
                 ProgressBar1.Visible = True
-                Dim iCntr As Integer = 0
-                Dim X3 As Integer = 0
                 For X2 = 0 To iLenSize - 1 - iBytesLeftOver Step iBytesPerWrite
 
                     'xmits data from file 2 bytes at a time (determined by value of "iBytesPerWrite")

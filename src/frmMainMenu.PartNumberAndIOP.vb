@@ -11,14 +11,13 @@ Partial Public Class frmMainMenu
     ''' which is not cleared here.
     ''' </summary>
     Private Sub PN2ID(ByVal strSource)             'Get IC Device name, mfg, ID
-        Dim XferFP As Integer, iX As Integer, iY As Integer
+        Dim iX As Integer, iY As Integer
         Dim ArrFile(,) As Object
         Dim HoldArr() As String
         Dim nRows As Integer
         Dim Elect_ID As Integer, IC_Type As Integer, Part_Num As Integer, Num_Cols As Integer
-        Dim strCsvFile As String, StgLine As String
-        Dim strDevice As String
-        Dim Arr() As String, i As Integer, C As Integer
+        Dim strCsvFile As String
+        Dim Arr() As String
         Dim strICPartNumber As String, strOutput As String
         Dim Currentfield As String
 
@@ -165,11 +164,11 @@ Partial Public Class frmMainMenu
             strFileName = frmXlateFormat.txtSourceFile.Text
         End If
 
-        Dim strCheck As String, strNulls As String, x() As Object
-        Dim y() As Byte, xBytes() As Byte, wSize As Integer, wSize1 As Integer
-        Dim i As Integer, wLeading As Integer, wEnding As Integer, w As Integer
-        Dim vSpecial As Byte, strStatus As String, z() As Byte
-        Dim wNull As Integer, q As Integer, wOffset As Integer, wMax As Integer
+        Dim strCheck As String, x() As Object
+        Dim y() As Byte, xBytes() As Byte, wSize As Integer
+        Dim i As Integer, wEnding As Integer
+        Dim z() As Byte
+        Dim wNull As Integer, wOffset As Integer, wMax As Integer
 
         strCheck = ""
         ' xBytes keeps this untrimmed array. Each ReDim below gives z a new array, so xBytes still

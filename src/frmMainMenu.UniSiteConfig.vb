@@ -319,7 +319,6 @@ Bailout:
         OpenFile("0")   'get the input file name
         If strFileStatus = "Cancel" Then Exit Sub   'Quit if user cancels
 
-        Dim mystr = strFileName
         Dim fileNameOnly = strNameOnly
         Dim fileExtension = strExtension
         ' Reads the whole file into memory.
