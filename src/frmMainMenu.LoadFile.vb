@@ -327,7 +327,7 @@ Private Sub btnLoadFile_Click(ByVal sender As System.Object, ByVal e As System.E
                 Exit Sub
             End Try
 
-            'Verify strFileStuff has Jed file stuff.'
+            'Verify strInfo has Jed file stuff.'
             'If so, no need to read the entire file if size is greater
             ' than 1k (1000) bytes.
 
