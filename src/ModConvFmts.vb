@@ -3,41 +3,41 @@ Module ModConvFmts
     Public Function Remove_LeadingEndingChars(ByVal sdata As Byte())
         Dim datlen As Integer             'last index of the data that is kept
         Dim strippedDatablocks As Integer 'count of stripped bytes
-        Dim hd As Integer                 'first index checked for the 50 start nulls
-        Dim leadingbrs As String
-        Dim lftS As String
-        Dim rStt50 As Integer
-        Dim imi_2 As Integer
+        Dim startNullsPos As Integer      'first index checked for the 50 start nulls
+        Dim strSummary As String
+        Dim strFmtPrefix As String
+        Dim startNullIdx As Integer
+        Dim endNullIdx As Integer
 
         ' Shorter input is returned unchanged. The scans below read up to 51 bytes from the start
         ' and 53 from the end.
         If sdata.Length < 51 Then Return sdata
 
-        Dim bbl As String = ""
+        Dim strInitialChar As String = ""
         Dim strippedRecs As String = "Removed "  'strings to document stripped or removed data
         datlen = sdata.Length - 1
         strippedDatablocks = 0
-        lftS = Left(frmMainMenu.txtIOFormat.Text, 2)
-        hd = 0       'starting is zero!
-        hd = 0
+        strFmtPrefix = Left(frmMainMenu.txtIOFormat.Text, 2)
+        startNullsPos = 0       'starting is zero!
+        startNullsPos = 0
         ' A single leading LF or CR moves the 50-null check on by one byte.
         If sdata(0) = 10 Then
-            hd = 1
-            bbl = "initial LF, "
+            startNullsPos = 1
+            strInitialChar = "initial LF, "
         ElseIf sdata(0) = 13 Then
-            hd = 1
-            bbl = "initial CR, "
+            startNullsPos = 1
+            strInitialChar = "initial CR, "
         End If
-        strInitialNulls50 = bbl & "50 Start Nulls, CR, LF, "
+        strInitialNulls50 = strInitialChar & "50 Start Nulls, CR, LF, "
         ' The marker text doubles as the found flag: any nonzero byte clears it, and empty means
         ' not found.
-        For rStt50 = hd To hd + 49
-            If sdata(rStt50) <> 0 Then strInitialNulls50 = ""
-        Next rStt50
+        For startNullIdx = startNullsPos To startNullsPos + 49
+            If sdata(startNullIdx) <> 0 Then strInitialNulls50 = ""
+        Next startNullIdx
         If strInitialNulls50 <> "" Then
             ' Start nulls are reported as removed only when the I/O format text begins with "16".
             ' Otherwise the flag is cleared and they are kept.
-            If lftS <> "16" Then
+            If strFmtPrefix <> "16" Then
                 frmStrtEndNulls.txtStartNulls.Text = frmStrtEndNulls.txtStartNulls.Text & " Yes, kept!"
                 strInitialNulls50 = ""
             Else
@@ -74,9 +74,9 @@ Module ModConvFmts
         strEnding50Nulls = "50 Nulls, "
         ' This checks the 50 bytes ending at datlen, which already sits before the terminator when
         ' one was found.
-        For imi_2 = datlen - 49 To datlen
-            If sdata(imi_2) <> 0 Then strEnding50Nulls = ""
-        Next imi_2
+        For endNullIdx = datlen - 49 To datlen
+            If sdata(endNullIdx) <> 0 Then strEnding50Nulls = ""
+        Next endNullIdx
         ' End nulls are dropped only together with a found terminator.
         If strEnding50Nulls <> "" And strEndingTerm <> "" Then
             ' ending 50 removed, a gap within the remaining data is not checked!
@@ -88,7 +88,7 @@ Module ModConvFmts
             frmStrtEndNulls.txtEndNulls.Text = frmStrtEndNulls.txtEndNulls.Text & " None!"
         End If
 
-        leadingbrs = frmStrtEndNulls.txtStartNulls.Text & ", " & frmStrtEndNulls.txtEndNulls.Text & ", " & frmStrtEndNulls.txtTerm.Text
+        strSummary = frmStrtEndNulls.txtStartNulls.Text & ", " & frmStrtEndNulls.txtEndNulls.Text & ", " & frmStrtEndNulls.txtTerm.Text
         ' This lets the form text updates above repaint.
         Application.DoEvents()
         ' Indexes 0 to datlen are kept. Example: 1000 bytes with the terminator and end nulls give
