@@ -104,40 +104,40 @@ Module ModConvFmts
         Dim i As String = ""
         Dim strs As String = ""
 
-        Dim stuffwb As Byte()
-        Dim sdatlenz As Integer = 0
+        Dim dataCopy As Byte()
+        Dim sdataLen As Integer = 0
         Dim intarrdim1 As Integer = 0
         Dim strippedDatablocks As Integer = 0
-        Dim bytesInAddy As Integer    'leading nulls, LF and CR
-        Dim tstr As Integer           'header length ahead of the data
-        Dim slLha As Integer          'trailing bytes after the data
-        Dim ssda As Integer
-        Dim bfb6 As Integer           'data LESS start and END bytes
-        Dim ida6 As Integer           'loop controller
+        Dim leadingBytes As Integer   'leading nulls, LF and CR
+        Dim headerLen As Integer      'header length ahead of the data
+        Dim trailerLen As Integer     'trailing bytes after the data
+        Dim leadIdx As Integer
+        Dim dataLen As Integer        'data LESS start and END bytes
+        Dim idx As Integer            'loop controller
 
-        sdatlenz = sdata.Length
-        bytesInAddy = 0
+        sdataLen = sdata.Length
+        leadingBytes = 0
         ' This counts leading 0, LF and CR bytes up to the first other byte.
-        For ssda = 0 To sdatlenz - 1
-            If sdata(ssda) = 0 Or sdata(ssda) = 10 Or sdata(ssda) = 13 Then bytesInAddy = bytesInAddy + 1 Else Exit For
-        Next ssda
-        If sdatlenz >= (65536 + bytesInAddy) Then tstr = 15 : strippedDatablocks = strippedDatablocks + 15 Else tstr = 11 : strippedDatablocks = strippedDatablocks + 11
+        For leadIdx = 0 To sdataLen - 1
+            If sdata(leadIdx) = 0 Or sdata(leadIdx) = 10 Or sdata(leadIdx) = 13 Then leadingBytes = leadingBytes + 1 Else Exit For
+        Next leadIdx
+        If sdataLen >= (65536 + leadingBytes) Then headerLen = 15 : strippedDatablocks = strippedDatablocks + 15 Else headerLen = 11 : strippedDatablocks = strippedDatablocks + 11
         'header is 15 if the hex addy is > 65536 due to 4b rather than 2b addys
-        slLha = 4
+        trailerLen = 4
         ' Example: 100 bytes with 3 leading bytes, an 11-byte header and a 4-byte trailer give 82
         ' bytes, copied from index 14 to 95.
-        bfb6 = sdatlenz - bytesInAddy - tstr - slLha
+        dataLen = sdataLen - leadingBytes - headerLen - trailerLen
 
-        ' stuffwb gets one spare element, and sdata is resized to exactly bfb6 bytes. Input of
+        ' dataCopy gets one spare element, and sdata is resized to exactly dataLen bytes. Input of
         ' exactly the leading, header and trailer bytes gives an empty result.
-        ReDim stuffwb(bfb6)
-        For ida6 = 0 To bfb6 - 1
-            stuffwb(ida6) = sdata(ida6 + bytesInAddy + tstr)   'index to hex data after the header
-        Next ida6
-        ReDim sdata(bfb6 - 1)
-        For ida6 = 0 To bfb6 - 1
-            sdata(ida6) = stuffwb(ida6)
-        Next ida6
+        ReDim dataCopy(dataLen)
+        For idx = 0 To dataLen - 1
+            dataCopy(idx) = sdata(idx + leadingBytes + headerLen)   'index to hex data after the header
+        Next idx
+        ReDim sdata(dataLen - 1)
+        For idx = 0 To dataLen - 1
+            sdata(idx) = dataCopy(idx)
+        Next idx
 
         Return sdata
 
