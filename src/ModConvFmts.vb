@@ -145,90 +145,90 @@ Module ModConvFmts
 
     Public Function Convert16_TO_10(ByVal returnValue As Byte())
         Dim i As Integer
-        Dim rLa As Byte()
+        Dim lenBlock As Byte()
         Dim rLb(7) As String
         Dim rLc As Byte()
         ReDim rLc(1)
         rLc(0) = 0
         rLc(1) = 0
 
-        Dim rLdd As Byte()
-        ReDim rLdd(5)
-        rLdd(0) = &H8
-        rLdd(1) = &H1C
-        rLdd(2) = &H2A
-        rLdd(3) = &H49
-        rLdd(4) = &H8
-        rLdd(5) = &H0
+        Dim startSeqShort As Byte()
+        ReDim startSeqShort(5)
+        startSeqShort(0) = &H8
+        startSeqShort(1) = &H1C
+        startSeqShort(2) = &H2A
+        startSeqShort(3) = &H49
+        startSeqShort(4) = &H8
+        startSeqShort(5) = &H0
 
-        Dim bcsrt As Byte()
-        ReDim bcsrt(5)       'Array values start at 0
-        bcsrt(0) = &H8
-        bcsrt(1) = &H1C
-        bcsrt(2) = &H3E
-        bcsrt(3) = &H6B
-        bcsrt(4) = &H8
-        bcsrt(5) = &H0
-        Dim rstnum As Byte()
-        ReDim rstnum(5)
+        Dim startSeqLong As Byte()
+        ReDim startSeqLong(5)       'Array values start at 0
+        startSeqLong(0) = &H8
+        startSeqLong(1) = &H1C
+        startSeqLong(2) = &H3E
+        startSeqLong(3) = &H6B
+        startSeqLong(4) = &H8
+        startSeqLong(5) = &H0
+        Dim startSeq As Byte()
+        ReDim startSeq(5)
         Dim lenhex As String     'data length as 8 hex digits
-        Dim sdl2 As Integer      'data length
-        Dim rnum As Integer      'length of the length block
+        Dim dataLen As Integer   'data length
+        Dim lenBytes As Integer  'length of the length block
         Dim chckSumStr As String
 
-        sdl2 = returnValue.Length
+        dataLen = returnValue.Length
         ' The length becomes eight hex digits, and each digit is stored as its value in one byte.
         ' Example: 300 bytes give "0000012C", and the short form keeps the last four as 0, 1, 2,
         ' 12, then 255.
-        lenhex = Hex(sdl2)
+        lenhex = Hex(dataLen)
         lenhex = lenhex.PadLeft(8, "0")
-        ReDim rLa(8)
+        ReDim lenBlock(8)
         ' Below 65536 the length fits four digits, so the block is 4 digits plus the 255 marker;
         ' otherwise it is 8 digits plus 255. The 6-byte start sequence differs between the two
         ' forms.
-        If sdl2 < 65536 Then
-            rnum = 5
-            rstnum = rLdd
+        If dataLen < 65536 Then
+            lenBytes = 5
+            startSeq = startSeqShort
             For i = 0 To 3
-                rLa(i) = Convert.ToByte(Mid(lenhex, i + 5, 1), 16)
+                lenBlock(i) = Convert.ToByte(Mid(lenhex, i + 5, 1), 16)
             Next i
-            rLa(4) = 255
+            lenBlock(4) = 255
         Else
-            rnum = 9
-            rstnum = bcsrt
+            lenBytes = 9
+            startSeq = startSeqLong
             For i = 0 To 7
-                rLa(i) = Convert.ToByte(Mid(lenhex, i + 1, 1), 16)
+                lenBlock(i) = Convert.ToByte(Mid(lenhex, i + 1, 1), 16)
             Next i
-            rLa(8) = 255
+            lenBlock(8) = 255
         End If
         ' The last two characters of the checksum text go to the final byte, and the two before
         ' them to the byte ahead of it. Each pair is read as hex.
         chckSumStr = CStr(Sumcheck(returnValue))
-        ' The output is the data plus 6 start bytes, rnum length bytes, 2 zero bytes and 2
-        ' checksum bytes. Example: 300 data bytes with rnum 5 give 315 bytes, last index 314.
-        ReDim Preserve returnValue(sdl2 - 1 + 6 + rnum + 4)
-        returnValue(sdl2 - 1 + 6 + rnum + 4) = Convert.ToInt32(Right(chckSumStr, 2), 16)
+        ' The output is the data plus 6 start bytes, lenBytes length bytes, 2 zero bytes and 2
+        ' checksum bytes. Example: 300 data bytes with lenBytes 5 give 315 bytes, last index 314.
+        ReDim Preserve returnValue(dataLen - 1 + 6 + lenBytes + 4)
+        returnValue(dataLen - 1 + 6 + lenBytes + 4) = Convert.ToInt32(Right(chckSumStr, 2), 16)
 
         If Len(chckSumStr) = 4 Then
-            returnValue(sdl2 - 1 + 6 + rnum + 3) = Convert.ToInt32(Left(chckSumStr, 2), 16)
+            returnValue(dataLen - 1 + 6 + lenBytes + 3) = Convert.ToInt32(Left(chckSumStr, 2), 16)
         Else
-            returnValue(sdl2 - 1 + 6 + rnum + 3) = Convert.ToInt32(Mid(chckSumStr, (Len(chckSumStr) - 3), 2), 16)
+            returnValue(dataLen - 1 + 6 + lenBytes + 3) = Convert.ToInt32(Mid(chckSumStr, (Len(chckSumStr) - 3), 2), 16)
         End If
-        returnValue(sdl2 - 1 + 6 + rnum + 2) = 0
-        returnValue(sdl2 - 1 + 6 + rnum + 1) = 0
-        ' The data moves right by 6 + rnum to make room for the start sequence and length block.
+        returnValue(dataLen - 1 + 6 + lenBytes + 2) = 0
+        returnValue(dataLen - 1 + 6 + lenBytes + 1) = 0
+        ' The data moves right by 6 + lenBytes to make room for the start sequence and length block.
         ' Stepping downward reads each byte before the overlapping move overwrites it, so this
         ' must run before anything is written to the front.
-        For i = sdl2 - 1 + 6 + rnum To 6 + rnum Step -1
-            returnValue(i) = returnValue(i - (6 + rnum))
+        For i = dataLen - 1 + 6 + lenBytes To 6 + lenBytes Step -1
+            returnValue(i) = returnValue(i - (6 + lenBytes))
         Next i
-        For i = 6 To (6 + rnum) - 1
-            returnValue(i) = rLa(i - 6)
+        For i = 6 To (6 + lenBytes) - 1
+            returnValue(i) = lenBlock(i - 6)
         Next i
 
         ' The start sequence goes in last, once the data has moved clear of indexes 0 to 5.
         For i = 0 To 5
-            returnValue(i) = rstnum(i)
+            returnValue(i) = startSeq(i)
         Next i
         Return returnValue
 
