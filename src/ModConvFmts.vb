@@ -235,120 +235,120 @@ Module ModConvFmts
     End Function
 
     Public Function Convert87_TO_16(ByVal sdata As Byte())
-        Dim imi_3a As Integer        'position of the end record
-        Dim imi2 As Integer          'output counter
-        Dim imifire87 As Integer     'data bytes in the record
-        Dim imi_11 As Integer
-        Dim imi5 As Integer          'address chars of the record type
-        Dim imi_18 As Object         'leading nulls, LF and CR
+        Dim endRecPos As Integer     'position of the end record
+        Dim outCnt As Integer        'output counter
+        Dim dataBytes As Integer     'data bytes in the record
+        Dim pos As Integer
+        Dim addrChars As Integer     'address chars of the record type
+        Dim leadingBytes As Object   'leading nulls, LF and CR
         Dim s0Pos As Integer
-        Dim imi_14 As Integer
-        Dim sdatlenz As Integer
-        Dim foundSt87 As Boolean
-        Dim stuffi8 As Byte()
-        Dim imi8 As Integer
+        Dim dataOfs As Integer
+        Dim sdataLen As Integer
+        Dim foundHeader As Boolean
+        Dim binData As Byte()
+        Dim startPos As Integer
         Dim downersn8 As String
         Dim srchEnd_16, srchEnd_S8, srchEnd_24 As String
         Dim strx As String
-        Dim scs87 As String = "S00B00004441544120492F4FF3" & vbCrLf
+        Dim strHeader As String = "S00B00004441544120492F4FF3" & vbCrLf
 
         srchEnd_16 = "S9030000FC" & vbCrLf
         srchEnd_S8 = "S804000000FB" & vbCrLf
         srchEnd_24 = "S70500000000FA" & vbCrLf
-        sdatlenz = sdata.Length
+        sdataLen = sdata.Length
         ' Each output byte uses two input characters, so the input length bounds the output.
-        ReDim stuffi8(sdatlenz)
-        imi_18 = 0
-        For imi_11 = 0 To sdatlenz - 1
-            If sdata(imi_11) = 0 Or sdata(imi_11) = 10 Or sdata(imi_11) = 13 Then imi_18 = imi_18 + 1 Else Exit For
-        Next imi_11
+        ReDim binData(sdataLen)
+        leadingBytes = 0
+        For pos = 0 To sdataLen - 1
+            If sdata(pos) = 0 Or sdata(pos) = 10 Or sdata(pos) = 13 Then leadingBytes = leadingBytes + 1 Else Exit For
+        Next pos
 
-        foundSt87 = False
+        foundHeader = False
         strx = ""
         ' The 28 characters after the leading bytes are compared with the expected S0 record and
         ' CR LF, so the input must hold at least that many.
-        For imi_11 = 0 To 27
-            strx = strx & Chr(sdata(CInt(imi_11 + imi_18)))
-        Next imi_11
-        If strx = scs87 Then foundSt87 = True
-        If Not foundSt87 Then
+        For pos = 0 To 27
+            strx = strx & Chr(sdata(CInt(pos + leadingBytes)))
+        Next pos
+        If strx = strHeader Then foundHeader = True
+        If Not foundHeader Then
             'look for any other S0 header record
-            For imi_11 = 0 To 50
-                If Chr(sdata(imi_11)) & Chr(sdata(imi_11 + 1)) = "S0" Then
-                    foundSt87 = True
-                    scs87 = "S0"
-                    s0Pos = imi_11 + 2
+            For pos = 0 To 50
+                If Chr(sdata(pos)) & Chr(sdata(pos + 1)) = "S0" Then
+                    foundHeader = True
+                    strHeader = "S0"
+                    s0Pos = pos + 2
                     Do
-                        scs87 = scs87 & Chr(sdata(s0Pos))
+                        strHeader = strHeader & Chr(sdata(s0Pos))
                         s0Pos = s0Pos + 1
                     Loop While sdata(s0Pos) <> 10
-                    scs87 = scs87 & Chr(sdata(s0Pos))
+                    strHeader = strHeader & Chr(sdata(s0Pos))
                     Exit For
                 End If
-            Next imi_11
+            Next pos
         End If
         strx = ""
         ' Only the last 112 bytes are searched for the end record, so the input must be at least
         ' that long.
-        For imi_11 = 112 To 1 Step -1
-            strx = strx & Chr(sdata(sdatlenz - imi_11))
-        Next imi_11
+        For pos = 112 To 1 Step -1
+            strx = strx & Chr(sdata(sdataLen - pos))
+        Next pos
 
         If InStr(strx, srchEnd_16) <> 0 Then '16 bit address type end
             ' InStr is 1-based, so 1 is taken off and the start of the 112-byte window is added to
             ' get an absolute index. Example: 1000 bytes and a match at 50 give index 937.
-            imi_3a = InStr(strx, srchEnd_16) - 1 + sdatlenz - 112
+            endRecPos = InStr(strx, srchEnd_16) - 1 + sdataLen - 112
         ElseIf InStr(strx, srchEnd_S8) <> 0 Then
-            imi_3a = InStr(strx, srchEnd_S8) - 1 + sdatlenz - 112
+            endRecPos = InStr(strx, srchEnd_S8) - 1 + sdataLen - 112
         ElseIf InStr(strx, srchEnd_24) <> 0 Then
-            imi_3a = InStr(strx, srchEnd_24) - 1 + sdatlenz - 112
+            endRecPos = InStr(strx, srchEnd_24) - 1 + sdataLen - 112
         Else
             Beep()
             MsgBox("End File record not found", CriticalOKOnly)
             End
         End If
 
-        imi8 = 0 + imi_18
+        startPos = 0 + leadingBytes
         'skip extra start bytes
-        If foundSt87 Then imi8 = imi8 + Len(scs87)
+        If foundHeader Then startPos = startPos + Len(strHeader)
         downersn8 = ""
         ' Records are read in file order and their address fields are never used, so data bytes
         ' are packed back to back.
-        For imi_11 = imi8 To imi_3a
-            strx = Convert.ToChar(sdata(imi_11)) & Convert.ToChar(sdata(imi_11 + 1))
+        For pos = startPos To endRecPos
+            strx = Convert.ToChar(sdata(pos)) & Convert.ToChar(sdata(pos + 1))
             ' The address is 4 characters for S1, 6 for S2 and 8 for S3; any other type is read
             ' with 4.
-            imi5 = 4
+            addrChars = 4
 
-            If strx = "S2" Then imi5 = 6
-            If strx = "S3" Then imi5 = 8
+            If strx = "S2" Then addrChars = 6
+            If strx = "S3" Then addrChars = 8
 
-            strx = Convert.ToChar(sdata(imi_11 + 2)) & Convert.ToChar(sdata(imi_11 + 3))
+            strx = Convert.ToChar(sdata(pos + 2)) & Convert.ToChar(sdata(pos + 3))
             ' The count field covers the address bytes and the checksum byte, so both are
             ' subtracted. Example: S1 count 13 hex (19) gives 19 - 2 - 1 = 16 data bytes.
-            imifire87 = Convert.ToInt32(strx, 16) - imi5 / 2 - 1
-            For imi_14 = 0 To (2 * imifire87) - 2 Step 2
-                strx = Convert.ToChar(sdata(imi_11 + 4 + imi5 + imi_14))
-                strx = strx & Convert.ToChar(sdata(imi_11 + 4 + imi5 + 1 + imi_14))
-                stuffi8(imi2) = Convert.ToInt32(strx, 16)
-                imi2 = imi2 + 1
-            Next imi_14
+            dataBytes = Convert.ToInt32(strx, 16) - addrChars / 2 - 1
+            For dataOfs = 0 To (2 * dataBytes) - 2 Step 2
+                strx = Convert.ToChar(sdata(pos + 4 + addrChars + dataOfs))
+                strx = strx & Convert.ToChar(sdata(pos + 4 + addrChars + 1 + dataOfs))
+                binData(outCnt) = Convert.ToInt32(strx, 16)
+                outCnt = outCnt + 1
+            Next dataOfs
             ' This skips type 2, count 2, the address, the data characters, checksum 2 and CR LF
             ' 2, minus 1 because Next adds 1. Example: an S1 record with 16 data bytes advances 44
             ' characters.
-            imi_11 = imi_11 + 2 + 2 + imi5 + (2 * imifire87) + 2 + 2 - 1
+            pos = pos + 2 + 2 + addrChars + (2 * dataBytes) + 2 + 2 - 1
             ' Once the next record would start at or past the end record, the counter is parked
             ' there. Next then ends the walk without parsing the end record.
-            If imi_11 + 2 > imi_3a Then imi_11 = imi_3a
-        Next imi_11
-        ' imi2 becomes the last used index. With no data records it is -1, and both arrays come
+            If pos + 2 > endRecPos Then pos = endRecPos
+        Next pos
+        ' outCnt becomes the last used index. With no data records it is -1, and both arrays come
         ' back empty.
-        imi2 = imi2 - 1
-        ReDim Preserve stuffi8(imi2)
-        ReDim sdata(imi2)
-        For imi_11 = 0 To imi2
-            sdata(imi_11) = stuffi8(imi_11)
-        Next imi_11
+        outCnt = outCnt - 1
+        ReDim Preserve binData(outCnt)
+        ReDim sdata(outCnt)
+        For pos = 0 To outCnt
+            sdata(pos) = binData(pos)
+        Next pos
         Return sdata
 
     End Function
