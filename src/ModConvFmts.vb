@@ -354,50 +354,50 @@ Module ModConvFmts
     End Function
 
     Public Function Convert81_TO_16(ByVal sdata As Byte())
-        Dim imi_11, imi_14, imi5, imi_12a, imi_6 As Integer
+        Dim outCnt, dataOfs, addrChars, startPos, pos As Integer
         Dim strx As String = ""
-        Dim n8Enudat As Integer = 0
-        Dim s8sdatlenz81 As Integer
-        Dim stuffi8 As Byte()
+        Dim dataBytes As Integer = 0
+        Dim sdataLen As Integer
+        Dim binData As Byte()
 
-        s8sdatlenz81 = sdata.Length
-        ReDim stuffi8(s8sdatlenz81)
-        imi5 = 4
-        imi_14 = 0
-        imi_11 = 0
-        imi_12a = 0
+        sdataLen = sdata.Length
+        ReDim binData(sdataLen)
+        addrChars = 4
+        dataOfs = 0
+        outCnt = 0
+        startPos = 0
         'ignore header data up to the first semicolon
-        Do While Chr(sdata(imi_12a)) <> ";"
-            imi_12a = imi_12a + 1
+        Do While Chr(sdata(startPos)) <> ";"
+            startPos = startPos + 1
         Loop
-        For imi_6 = imi_12a To sdata.Length - 1
+        For pos = startPos To sdata.Length - 1
             ' A count of 00 marks the end record written by Convert16_TO_81 and ends the walk.
-            If Chr(sdata(imi_6 + 1)) & Chr(sdata(imi_6 + 2)) = "00" Then Exit For
-            strx = Convert.ToChar(sdata(imi_6 + 1)) & Convert.ToChar(sdata(imi_6 + 2))
-            n8Enudat = Convert.ToInt32(strx, 16)
+            If Chr(sdata(pos + 1)) & Chr(sdata(pos + 2)) = "00" Then Exit For
+            strx = Convert.ToChar(sdata(pos + 1)) & Convert.ToChar(sdata(pos + 2))
+            dataBytes = Convert.ToInt32(strx, 16)
             ' From the semicolon, the count sits at +1 and +2, then come four offset characters,
             ' and the data starts at +7.
-            For imi_14 = 1 To (2 * n8Enudat) Step 2
-                strx = Convert.ToChar(sdata(imi_6 + 2 + imi5 + imi_14))
-                strx = strx & Convert.ToChar(sdata(imi_6 + 2 + imi5 + imi_14 + 1))
-                stuffi8(imi_11) = Convert.ToInt32(strx, 16)  'hexnumber
-                imi_11 = imi_11 + 1
-            Next imi_14
+            For dataOfs = 1 To (2 * dataBytes) Step 2
+                strx = Convert.ToChar(sdata(pos + 2 + addrChars + dataOfs))
+                strx = strx & Convert.ToChar(sdata(pos + 2 + addrChars + dataOfs + 1))
+                binData(outCnt) = Convert.ToInt32(strx, 16)  'hexnumber
+                outCnt = outCnt + 1
+            Next dataOfs
             ' This lands inside the checksum, then the scan finds the next semicolon, so the
             ' checksum width and line ends need not be known. The input must reach a 00 record, or
             ' the scan runs past the end.
-            imi_6 = imi_6 + 2 + imi5 + 2 + (2 * n8Enudat) - 1
-            'n8Enudat = data bytes of the record
-            Do While Chr(sdata(imi_6 + 1)) <> ";"
-                imi_6 = imi_6 + 1
+            pos = pos + 2 + addrChars + 2 + (2 * dataBytes) - 1
+            'dataBytes = data bytes of the record
+            Do While Chr(sdata(pos + 1)) <> ";"
+                pos = pos + 1
             Loop
-        Next imi_6
-        imi_11 = imi_11 - 1
-        ReDim Preserve stuffi8(imi_11)
-        ReDim sdata(imi_11)   'set to equal file length marked by ;00
-        For imi_6 = 0 To imi_11
-            sdata(imi_6) = stuffi8(imi_6)
-        Next imi_6
+        Next pos
+        outCnt = outCnt - 1
+        ReDim Preserve binData(outCnt)
+        ReDim sdata(outCnt)   'set to equal file length marked by ;00
+        For pos = 0 To outCnt
+            sdata(pos) = binData(pos)
+        Next pos
 
         Return sdata
     End Function
