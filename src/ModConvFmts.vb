@@ -403,71 +403,71 @@ Module ModConvFmts
     End Function
 
     Public Function Convert83_TO_16(ByVal sdata As Byte())
-        Dim imi_6, imdl_14, imi_12, imi_3, imi3_28 As Integer
-        Dim stuffi8 As Byte()
-        Dim s8sdatlenz83 As Integer
+        Dim pos, dataPos, outCnt, addrChars, startPos As Integer
+        Dim binData As Byte()
+        Dim sdataLen As Integer
         Dim dataMarker As String = ":"
         Dim endMarker As String
         endMarker = ":00000001FF"
         Dim strx As String = ""
-        Dim crf87 As Integer = 0
+        Dim dataBytes As Integer = 0
 
-        s8sdatlenz83 = sdata.Length
-        ReDim stuffi8(s8sdatlenz83)
-        imi_3 = 4
-        imdl_14 = 0
-        imi_12 = 0   'output counter
-        imi3_28 = 0
+        sdataLen = sdata.Length
+        ReDim binData(sdataLen)
+        addrChars = 4
+        dataPos = 0
+        outCnt = 0   'output counter
+        startPos = 0
         'ignore header data up to the first colon
-        Do While Chr(sdata(imi3_28)) <> ":"
-            imi3_28 = imi3_28 + 1
+        Do While Chr(sdata(startPos)) <> ":"
+            startPos = startPos + 1
         Loop
-        For imi_6 = imi3_28 To sdata.Length - 1
-            If Chr(sdata(imi_6 + 7)) & Chr(sdata(imi_6 + 8)) = "01" Then Exit For  'end of file record
+        For pos = startPos To sdata.Length - 1
+            If Chr(sdata(pos + 7)) & Chr(sdata(pos + 8)) = "01" Then Exit For  'end of file record
             ' Types 02, 03 and 04 carry no data and are skipped. Their address values are not
             ' applied, so data is packed in file order.
-            If Chr(sdata(imi_6 + 7)) & Chr(sdata(imi_6 + 8)) = "02" Then
+            If Chr(sdata(pos + 7)) & Chr(sdata(pos + 8)) = "02" Then
                 ' The 16-character jump stays inside or just past these short records, and the
                 ' colon scan then finds the next one.
-                imi_6 = imi_6 + 8 * 2
-                Do While Chr(sdata(imi_6 + 1)) <> ":"
-                    imi_6 = imi_6 + 1
+                pos = pos + 8 * 2
+                Do While Chr(sdata(pos + 1)) <> ":"
+                    pos = pos + 1
                 Loop
-            ElseIf Chr(sdata(imi_6 + 7)) & Chr(sdata(imi_6 + 8)) = "03" Then
-                imi_6 = imi_6 + 8 * 2
-                Do While Chr(sdata(imi_6 + 1)) <> ":"
-                    imi_6 = imi_6 + 1
+            ElseIf Chr(sdata(pos + 7)) & Chr(sdata(pos + 8)) = "03" Then
+                pos = pos + 8 * 2
+                Do While Chr(sdata(pos + 1)) <> ":"
+                    pos = pos + 1
                 Loop
-            ElseIf Chr(sdata(imi_6 + 7)) & Chr(sdata(imi_6 + 8)) = "04" Then
-                imi_6 = imi_6 + 8 * 2
-                Do While Chr(sdata(imi_6 + 1)) <> ":"
-                    imi_6 = imi_6 + 1
+            ElseIf Chr(sdata(pos + 7)) & Chr(sdata(pos + 8)) = "04" Then
+                pos = pos + 8 * 2
+                Do While Chr(sdata(pos + 1)) <> ":"
+                    pos = pos + 1
                 Loop
             Else
-                strx = Convert.ToChar(sdata(imi_6 + 1)) & Convert.ToChar(sdata(imi_6 + 2))
-                crf87 = Convert.ToInt32(strx, 16)
+                strx = Convert.ToChar(sdata(pos + 1)) & Convert.ToChar(sdata(pos + 2))
+                dataBytes = Convert.ToInt32(strx, 16)
                 ' Data starts 9 characters after the colon: count 2, address 4, type 2.
-                For imdl_14 = imi_6 To imi_6 + (2 * crf87) - 2 Step 2
-                    strx = Convert.ToChar(sdata(imdl_14 + 1 + 2 + imi_3 + 2))
-                    strx = strx & Convert.ToChar(sdata(imdl_14 + 1 + 2 + imi_3 + 2 + 1))  'hexnumber
+                For dataPos = pos To pos + (2 * dataBytes) - 2 Step 2
+                    strx = Convert.ToChar(sdata(dataPos + 1 + 2 + addrChars + 2))
+                    strx = strx & Convert.ToChar(sdata(dataPos + 1 + 2 + addrChars + 2 + 1))  'hexnumber
 
-                    stuffi8(imi_12) = Convert.ToInt32(strx, 16)  'hexnumber
-                    imi_12 = imi_12 + 1
-                Next imdl_14
-                ' This lands on the last checksum character, and the scan leaves imi_6 + 1 on the
+                    binData(outCnt) = Convert.ToInt32(strx, 16)  'hexnumber
+                    outCnt = outCnt + 1
+                Next dataPos
+                ' This lands on the last checksum character, and the scan leaves pos + 1 on the
                 ' next colon so Next lands on it. The input must end with a 01 record.
-                imi_6 = imi_6 + 2 + imi_3 + 2 + (2 * crf87) + 2
-                Do While Chr(sdata(imi_6 + 1)) <> ":"
-                    imi_6 = imi_6 + 1
+                pos = pos + 2 + addrChars + 2 + (2 * dataBytes) + 2
+                Do While Chr(sdata(pos + 1)) <> ":"
+                    pos = pos + 1
                 Loop
             End If
-        Next imi_6
-        imi_12 = imi_12 - 1
-        ReDim Preserve stuffi8(imi_12)
-        ReDim sdata(imi_12)
-        For imi_6 = 0 To imi_12
-            sdata(imi_6) = stuffi8(imi_6)
-        Next imi_6
+        Next pos
+        outCnt = outCnt - 1
+        ReDim Preserve binData(outCnt)
+        ReDim sdata(outCnt)
+        For pos = 0 To outCnt
+            sdata(pos) = binData(pos)
+        Next pos
 
         Return sdata
     End Function
