@@ -473,78 +473,78 @@ Module ModConvFmts
     End Function
 
     Public Function Convert82_TO_16(ByVal sdata As Byte())
-        Dim imi2 As Integer          'output counter
-        Dim crf87b As Integer        'data bytes in the record
-        Dim imMa As Integer          'last position of the data records
-        Dim imi_11 As Integer
-        Dim nbytyad As Object        'offset of the data after the leading nulls
-        Dim imi_14 As Integer
-        Dim s8sdatlenz82 As Integer
-        Dim nullsFound As Boolean
-        Dim stuffi8 As Byte()
-        Dim imi8 As Integer
+        Dim outCnt As Integer        'output counter
+        Dim dataBytes As Integer     'data bytes in the record
+        Dim lastPos As Integer       'last position of the data records
+        Dim pos As Integer
+        Dim leadingBytes As Object   'offset of the data after the leading nulls
+        Dim dataOfs As Integer
+        Dim sdataLen As Integer
+        Dim foundHeader As Boolean
+        Dim binData As Byte()
+        Dim startPos As Integer
         Dim downersn8 As String
-        Dim nsds As String
+        Dim strNullsFound As String
         Dim strx As String
-        Dim scs82 As String = "S00B00004441544120492F4FF3" & vbCrLf
+        Dim strHeader As String = "S00B00004441544120492F4FF3" & vbCrLf
         Dim endStr82 As String = "S9030000FC" & vbCrLf
 
-        s8sdatlenz82 = sdata.Length
-        ReDim stuffi8(s8sdatlenz82)
-        nsds = "True"
+        sdataLen = sdata.Length
+        ReDim binData(sdataLen)
+        strNullsFound = "True"
         ' The offset 52 skips 50 nulls plus CR and LF when all of the first 50 bytes are zero. Any
         ' nonzero byte there sets it to 0.
-        nbytyad = 52
+        leadingBytes = 52
         'check for the 50 leading nulls
-        For imi_11 = 0 To 49
-            If sdata(imi_11) <> 0 Then nsds = "False" : nbytyad = 0
-        Next imi_11
-        nullsFound = False
+        For pos = 0 To 49
+            If sdata(pos) <> 0 Then strNullsFound = "False" : leadingBytes = 0
+        Next pos
+        foundHeader = False
         strx = ""
         ' The expected header is 26 characters plus CR LF, 28 in all, and it is skipped only on an
         ' exact match.
-        For imi_11 = 0 To 27
-            strx = strx & Chr(sdata(CInt(imi_11 + nbytyad)))
-        Next imi_11
-        If strx = scs82 Then nullsFound = True
+        For pos = 0 To 27
+            strx = strx & Chr(sdata(CInt(pos + leadingBytes)))
+        Next pos
+        If strx = strHeader Then foundHeader = True
 
         strx = ""
         ' The last 12 bytes must be exactly the S9 record and CR LF. Anything else, trailing
         ' padding included, stops the whole application through End.
-        For imi_11 = 12 To 1 Step -1
-            strx = strx & Chr(sdata(s8sdatlenz82 - imi_11))
-        Next imi_11
+        For pos = 12 To 1 Step -1
+            strx = strx & Chr(sdata(sdataLen - pos))
+        Next pos
         If strx <> endStr82 Then
             Beep()
             MsgBox("End File record not found", CriticalOKOnly)
             End
         End If
 
-        imi8 = 0 + nbytyad 'byte offset of line
-        If nullsFound Then imi8 = imi8 + 28
-        imMa = s8sdatlenz82 - 1 - 12
+        startPos = 0 + leadingBytes 'byte offset of line
+        If foundHeader Then startPos = startPos + 28
+        lastPos = sdataLen - 1 - 12
         downersn8 = ""
-        For imi_11 = imi8 To imMa
-            strx = Convert.ToChar(sdata(imi_11 + 2)) & Convert.ToChar(sdata(imi_11 + 3))
+        For pos = startPos To lastPos
+            strx = Convert.ToChar(sdata(pos + 2)) & Convert.ToChar(sdata(pos + 3))
             ' Only the S1 layout is handled: the count minus 2 address bytes and 1 checksum byte.
             ' Data starts 8 characters into the record.
-            crf87b = Convert.ToInt32(strx, 16) - 3
-            For imi_14 = 0 To (2 * crf87b) - 2 Step 2
-                strx = Convert.ToChar(sdata(imi_11 + 8 + imi_14))
-                strx = strx & Convert.ToChar(sdata(imi_11 + 9 + imi_14))
-                stuffi8(imi2) = Convert.ToInt32(strx, 16)
-                imi2 = imi2 + 1
-            Next imi_14
+            dataBytes = Convert.ToInt32(strx, 16) - 3
+            For dataOfs = 0 To (2 * dataBytes) - 2 Step 2
+                strx = Convert.ToChar(sdata(pos + 8 + dataOfs))
+                strx = strx & Convert.ToChar(sdata(pos + 9 + dataOfs))
+                binData(outCnt) = Convert.ToInt32(strx, 16)
+                outCnt = outCnt + 1
+            Next dataOfs
             ' The stride is 12 + 2 × the data bytes, minus 1 for Next.
-            imi_11 = imi_11 + 2 + 2 + 4 + (2 * crf87b) + 2 + 2 - 1
-            If imi_11 + 2 > imMa Then imi_11 = imMa
-        Next imi_11
-        imi2 = imi2 - 1
-        ReDim Preserve stuffi8(imi2)
-        ReDim sdata(imi2)
-        For imi_11 = 0 To imi2
-            sdata(imi_11) = stuffi8(imi_11)
-        Next imi_11
+            pos = pos + 2 + 2 + 4 + (2 * dataBytes) + 2 + 2 - 1
+            If pos + 2 > lastPos Then pos = lastPos
+        Next pos
+        outCnt = outCnt - 1
+        ReDim Preserve binData(outCnt)
+        ReDim sdata(outCnt)
+        For pos = 0 To outCnt
+            sdata(pos) = binData(pos)
+        Next pos
 
         Return sdata
     End Function
