@@ -552,124 +552,124 @@ Module ModConvFmts
 
     Public Function ConvertD_TO_7(ByVal returnValue As Byte())
         Dim segment As Integer = 0
-        Dim rcud As Integer = 0
+        Dim digitIdx As Integer = 0
         Dim packetsize As Integer = 26 'data bytes per line
-        Dim Byte2 As Integer = 4
-        Dim timeLine As Integer = 0
-        Dim rLb As Integer = 0
-        Dim ctz As Integer
-        Dim cJk As Integer
+        Dim addrDigits As Integer = 4
+        Dim lineAddr As Integer = 0
+        Dim addrVal As Integer = 0
+        Dim idx As Integer
+        Dim charCode As Integer
         Dim checksum As Integer
         Dim locPointer As Integer
         Dim hexz As String
-        Dim asciiz As String
-        Dim asciize As String
+        Dim hexDigit As String
+        Dim strEndRec As String
 
         'converts binary data to ascii hex lines with <cr><lf>
 
-        Dim l16byt As Integer = returnValue.Length
-        If l16byt < packetsize Then packetsize = l16byt
+        Dim dataLen As Integer = returnValue.Length
+        If dataLen < packetsize Then packetsize = dataLen
 
-        Dim bytenum As String = Hex(l16byt - 1)
-        Byte2 = Len(bytenum)
+        Dim lastAddrHex As String = Hex(dataLen - 1)
+        addrDigits = Len(lastAddrHex)
         ' After the percent sign come 2 length characters, '6', 2 checksum characters, 1
         ' address-length digit, the address and the data. Example: 1000 bytes give Hex(999) =
         ' "3E7", so 3 address digits and 6 + 3 + 52 = 61 = "3D".
-        Dim rnum As Integer = 6 + Byte2 + (2 * packetsize)
-        Dim hexnum As String = Hex(rnum).PadLeft(2, "0"c)
-        Dim Byte0 As String = Mid(hexnum, 1, 1)
-        Dim Byte87z As String = Mid(hexnum, 2, 1)
-        Dim rc77(l16byt * 10 + 11) As Byte 'room for the 11 end-record characters after an image of one or two bytes
-        For ctz = 0 To l16byt - 1
+        Dim lineLen As Integer = 6 + addrDigits + (2 * packetsize)
+        Dim lineLenHex As String = Hex(lineLen).PadLeft(2, "0"c)
+        Dim lenChar1 As String = Mid(lineLenHex, 1, 1)
+        Dim lenChar2 As String = Mid(lineLenHex, 2, 1)
+        Dim outBytes(dataLen * 10 + 11) As Byte 'room for the 11 end-record characters after an image of one or two bytes
+        For idx = 0 To dataLen - 1
             ' &H25 is '%' and &H36 is '6'. The two zero bytes hold the place of the checksum
             ' filled in below.
-            rc77(locPointer) = &H25
-            rc77(locPointer + 1) = Asc(Byte0)
-            rc77(locPointer + 2) = Asc(Byte87z)
-            rc77(locPointer + 3) = &H36
-            rc77(locPointer + 4) = &H0
-            rc77(locPointer + 5) = &H0
-            rc77(locPointer + 6) = Asc(CStr(Byte2))
-            For rcud = 1 To Byte2
-                ' rLb is written as Byte2 hex digits, most significant first, taking each digit's
-                ' place value off. Example: rLb 26 with 3 digits gives 0, 1, A.
-                rc77(rcud + locPointer + 6) = Asc(Hex(rLb \ (16 ^ (Byte2 - rcud))))
-                rLb = rLb - ((rLb \ (16 ^ (Byte2 - rcud))) * 16 ^ (Byte2 - rcud))
-            Next rcud
+            outBytes(locPointer) = &H25
+            outBytes(locPointer + 1) = Asc(lenChar1)
+            outBytes(locPointer + 2) = Asc(lenChar2)
+            outBytes(locPointer + 3) = &H36
+            outBytes(locPointer + 4) = &H0
+            outBytes(locPointer + 5) = &H0
+            outBytes(locPointer + 6) = Asc(CStr(addrDigits))
+            For digitIdx = 1 To addrDigits
+                ' addrVal is written as addrDigits hex digits, most significant first, taking each
+                ' digit's place value off. Example: addrVal 26 with 3 digits gives 0, 1, A.
+                outBytes(digitIdx + locPointer + 6) = Asc(Hex(addrVal \ (16 ^ (addrDigits - digitIdx))))
+                addrVal = addrVal - ((addrVal \ (16 ^ (addrDigits - digitIdx))) * 16 ^ (addrDigits - digitIdx))
+            Next digitIdx
 
-            For segment = locPointer + 7 + Byte2 To locPointer + 7 + Byte2 + (packetsize * 2) - 1 Step 2
+            For segment = locPointer + 7 + addrDigits To locPointer + 7 + addrDigits + (packetsize * 2) - 1 Step 2
 
-                hexz = Hex(returnValue(ctz))
+                hexz = Hex(returnValue(idx))
                 If Len(hexz) < 2 Then
-                    rc77(segment) = &H30
-                    rc77(segment + 1) = Asc(hexz)
+                    outBytes(segment) = &H30
+                    outBytes(segment + 1) = Asc(hexz)
                 Else
 
-                    rc77(segment) = Asc(Mid(hexz, 1, 1))
-                    rc77(segment + 1) = Asc(Mid(hexz, 2, 1))
+                    outBytes(segment) = Asc(Mid(hexz, 1, 1))
+                    outBytes(segment + 1) = Asc(Mid(hexz, 2, 1))
                 End If
-                ' ctz advances inside the line, and the -1 after the loop undoes the last step so
+                ' idx advances inside the line, and the -1 after the loop undoes the last step so
                 ' Next moves to the first unread byte.
-                ctz = ctz + 1
+                idx = idx + 1
             Next segment
-            ctz = ctz - 1
+            idx = idx - 1
             checksum = 0
             ' The checksum adds the hex-digit values of characters, not byte values. It takes the
             ' length characters and '6', then everything from the address-length digit through the
             ' data, skipping the checksum slots. Only the last two hex digits are stored. Example:
             ' a sum of 1F3 hex stores "F3".
             For segment = locPointer + 1 To locPointer + 3
-                cJk = rc77(segment)
-                asciiz = Chr(cJk)
-                checksum = checksum + Convert.ToInt32(asciiz, 16)
+                charCode = outBytes(segment)
+                hexDigit = Chr(charCode)
+                checksum = checksum + Convert.ToInt32(hexDigit, 16)
 
             Next segment
-            For segment = locPointer + 6 To locPointer + 6 + Byte2 + (2 * packetsize)
-                cJk = rc77(segment)
-                asciiz = Chr(cJk)
-                checksum = checksum + Convert.ToInt32(asciiz, 16)
+            For segment = locPointer + 6 To locPointer + 6 + addrDigits + (2 * packetsize)
+                charCode = outBytes(segment)
+                hexDigit = Chr(charCode)
+                checksum = checksum + Convert.ToInt32(hexDigit, 16)
             Next segment
             hexz = Hex(checksum)
-            rc77(locPointer + 4) = Asc(Mid(hexz, Len(hexz) - 1, 1))
-            rc77(locPointer + 5) = Asc(Mid(hexz, Len(hexz), 1))
+            outBytes(locPointer + 4) = Asc(Mid(hexz, Len(hexz) - 1, 1))
+            outBytes(locPointer + 5) = Asc(Mid(hexz, Len(hexz), 1))
 
-            locPointer = locPointer + 7 + Byte2 + (2 * packetsize) 'the next line starts right after this one
+            locPointer = locPointer + 7 + addrDigits + (2 * packetsize) 'the next line starts right after this one
             ' The next line's address counts data bytes, not characters.
-            timeLine = timeLine + packetsize
-            rLb = timeLine
+            lineAddr = lineAddr + packetsize
+            addrVal = lineAddr
             ' A short last line gets a smaller packet size and a recomputed length field, padded
             ' to two digits.
-            If (l16byt - (ctz + 1)) < packetsize Then
-                packetsize = (l16byt - (ctz + 1))
-                rnum = 6 + Byte2 + (2 * (packetsize))
-                hexnum = Hex(rnum)
-                If Len(hexnum) < 2 Then hexnum = "0" & hexnum
-                Byte0 = Mid(hexnum, 1, 1)
-                Byte87z = Mid(hexnum, 2, 1)
+            If (dataLen - (idx + 1)) < packetsize Then
+                packetsize = (dataLen - (idx + 1))
+                lineLen = 6 + addrDigits + (2 * (packetsize))
+                lineLenHex = Hex(lineLen)
+                If Len(lineLenHex) < 2 Then lineLenHex = "0" & lineLenHex
+                lenChar1 = Mid(lineLenHex, 1, 1)
+                lenChar2 = Mid(lineLenHex, 2, 1)
 
             End If
-        Next ctz
-        asciize = "%0A81640000"
+        Next idx
+        strEndRec = "%0A81640000"
         For segment = 0 To 10
-            rc77(segment + locPointer) = Asc(Mid(asciize, segment + 1, 1))
+            outBytes(segment + locPointer) = Asc(Mid(strEndRec, segment + 1, 1))
         Next segment
 
-        ' segment is 11 after its loop, so ctz is the total length.
-        ctz = locPointer + segment
-        ReDim Preserve rc77(ctz - 1)
-        ReDim returnValue(ctz - 1)
-        ' The To bound is evaluated once, so reusing ctz as the counter works, and afterwards ctz
+        ' segment is 11 after its loop, so idx is the total length.
+        idx = locPointer + segment
+        ReDim Preserve outBytes(idx - 1)
+        ReDim returnValue(idx - 1)
+        ' The To bound is evaluated once, so reusing idx as the counter works, and afterwards idx
         ' equals the total length.
-        For ctz = 0 To ctz - 1
-            returnValue(ctz) = rc77(ctz)
-        Next ctz
+        For idx = 0 To idx - 1
+            returnValue(idx) = outBytes(idx)
+        Next idx
 
         My.Computer.FileSystem.WriteAllBytes(IO.Path.Combine(IO.Path.GetTempPath(), "test.bin"), returnValue, False)
-        ' Two extra bytes at ctz and ctz + 1 take the final CR LF. The file copy above is written
+        ' Two extra bytes at idx and idx + 1 take the final CR LF. The file copy above is written
         ' without them.
-        ReDim Preserve returnValue(ctz + 1)
-        returnValue(ctz) = &HD     '13
-        returnValue(ctz + 1) = &HA '10
+        ReDim Preserve returnValue(idx + 1)
+        returnValue(idx) = &HD     '13
+        returnValue(idx + 1) = &HA '10
         Return returnValue
 
     End Function
