@@ -678,141 +678,141 @@ Module ModConvFmts
         Dim recLen81 As Integer
         Dim strChars() As Char
         Dim asciiToHex() As Byte
-        Dim rsultBytes5, headlength, rsltData81 As Integer
-        Dim recLength81 As Integer
-        Dim overHead81 As Integer
-        Dim reClen5 As Integer
-        Dim rsultData81 As Integer
-        Dim seps87 As String
+        Dim recBytes, totalLen, dataLen As Integer
+        Dim recOffset As Integer
+        Dim fullRecLen As Integer
+        Dim offsetChars As Integer
+        Dim recPos As Integer
+        Dim strSep As String
         Dim strVal(7) As String
-        Dim quot81 As Integer
+        Dim fullRecords As Integer
         Dim partlyFilld As Integer
-        Dim addess16 As String
-        Dim addyAmt As String
-        Dim AsciiAddy As String
-        Dim strAddy As String
-        Dim imi_2, lomdl5, hexLast3Bytes, totRecords, par5, chkSum81, rstripSav As Integer
+        Dim hexPair As String
+        Dim recStart As String
+        Dim strEndHex As String
+        Dim recCountHex As String
+        Dim i, pairIdx, byteIdx, totRecords, recIdx, chkSum81, recSum As Integer
 
         recLen81 = 128
-        ' The count is two hex digits and overHead81 assumes a 3-character record start, so the
+        ' The count is two hex digits and fullRecLen assumes a 3-character record start, so the
         ' record length must be 1 to 255.
         If frmIOFormat.mtxtRecLength.Text <> "" Then
             recLen81 = Val(frmIOFormat.mtxtRecLength.Text)
         End If
-        rsltData81 = returnValue.Length
-        reClen5 = 4
-        seps87 = ";"
+        dataLen = returnValue.Length
+        offsetChars = 4
+        strSep = ";"
         ' A full line is the semicolon and 2 count characters, 4 offset characters, the data, 4
         ' checksum characters, and CR LF. Example: 128 data bytes give 3 + 4 + 256 + 4 + 2 = 269.
-        overHead81 = 3 + reClen5 + (2 * recLen81) + 4 + 2
+        fullRecLen = 3 + offsetChars + (2 * recLen81) + 4 + 2
         totRecords = 0
         ' Example: 300 bytes at 128 give 2 full records, a 44-byte remainder and 3 records in all.
-        If (rsltData81 / recLen81) >= 1 Then
-            quot81 = Int(rsltData81 / recLen81)
-            partlyFilld = rsltData81 - (quot81 * recLen81)
-            totRecords = quot81
+        If (dataLen / recLen81) >= 1 Then
+            fullRecords = Int(dataLen / recLen81)
+            partlyFilld = dataLen - (fullRecords * recLen81)
+            totRecords = fullRecords
         Else
-            partlyFilld = rsltData81
+            partlyFilld = dataLen
         End If
         If partlyFilld > 0 Then totRecords = totRecords + 1
         ReDim asciiToHex(3)
-        addyAmt = seps87 & Hex(recLen81).PadLeft(2, "0")
-        strChars = addyAmt.ToCharArray
-        For imi_2 = 0 To Len(addyAmt) - 1
-            asciiToHex(imi_2) = Convert.ToByte(strChars(imi_2))
-        Next imi_2
+        recStart = strSep & Hex(recLen81).PadLeft(2, "0")
+        strChars = recStart.ToCharArray
+        For i = 0 To Len(recStart) - 1
+            asciiToHex(i) = Convert.ToByte(strChars(i))
+        Next i
 
-        headlength = headlength + (overHead81 * quot81)
-        If partlyFilld > 0 Then headlength = headlength + 3 + reClen5 + (2 * partlyFilld) + 4 + 2
+        totalLen = totalLen + (fullRecLen * fullRecords)
+        If partlyFilld > 0 Then totalLen = totalLen + 3 + offsetChars + (2 * partlyFilld) + 4 + 2
         ' This adds the 13-byte end record. Example: 300 bytes at 128 give 2 × 269 + 101 + 13 =
         ' 652.
-        headlength = headlength + 13
-        Dim all81Records(headlength - 1) As Byte
-        rsultData81 = 0
-        For par5 = 0 To totRecords - 1
-            If par5 <= quot81 - 1 Then          'is partlyFilld part record or lastrecord
-                rsultBytes5 = recLen81
-                rsultData81 = par5 * overHead81
+        totalLen = totalLen + 13
+        Dim all81Records(totalLen - 1) As Byte
+        recPos = 0
+        For recIdx = 0 To totRecords - 1
+            If recIdx <= fullRecords - 1 Then          'is partlyFilld part record or lastrecord
+                recBytes = recLen81
+                recPos = recIdx * fullRecLen
             Else
-                rsultBytes5 = partlyFilld    'record length, last record
-                rsultData81 = quot81 * overHead81       'location of last record
-                addyAmt = Hex(rsultBytes5).PadLeft(2, "0")
-                addyAmt = seps87 & addyAmt
-                strChars = addyAmt.ToCharArray
-                For imi_2 = 0 To Len(addyAmt) - 1
-                    asciiToHex(imi_2) = Convert.ToByte(strChars(imi_2))
-                Next imi_2
+                recBytes = partlyFilld    'record length, last record
+                recPos = fullRecords * fullRecLen       'location of last record
+                recStart = Hex(recBytes).PadLeft(2, "0")
+                recStart = strSep & recStart
+                strChars = recStart.ToCharArray
+                For i = 0 To Len(recStart) - 1
+                    asciiToHex(i) = Convert.ToByte(strChars(i))
+                Next i
             End If
-            For hexLast3Bytes = 0 To Len(addyAmt) - 1
-                all81Records(rsultData81 + hexLast3Bytes) = asciiToHex(hexLast3Bytes)
-            Next hexLast3Bytes
+            For byteIdx = 0 To Len(recStart) - 1
+                all81Records(recPos + byteIdx) = asciiToHex(byteIdx)
+            Next byteIdx
             ' The offset is the record index × the record length. Only the first four hex
             ' characters are stored, so offsets must stay below 65536.
-            recLength81 = par5 * recLen81
-            byteOffset = Hex(recLength81)
+            recOffset = recIdx * recLen81
+            byteOffset = Hex(recOffset)
             byteOffset = byteOffset.PadLeft(4, "0")
-            all81Records(rsultData81 + 0 + Len(addyAmt)) = Asc(Mid(byteOffset, 1, 1))
-            all81Records(rsultData81 + 1 + Len(addyAmt)) = Asc(Mid(byteOffset, 2, 1))
-            all81Records(rsultData81 + 2 + Len(addyAmt)) = Asc(Mid(byteOffset, 3, 1))
-            all81Records(rsultData81 + 3 + Len(addyAmt)) = Asc(Mid(byteOffset, 4, 1))
-            For hexLast3Bytes = 0 To rsultBytes5 - 1
-                addess16 = Hex(returnValue(hexLast3Bytes + (par5 * recLen81))).PadLeft(2, "0")
-                all81Records(rsultData81 + 4 + Len(addyAmt) + (hexLast3Bytes * 2)) = Asc(Left(addess16, 1))
-                all81Records(rsultData81 + 4 + Len(addyAmt) + (hexLast3Bytes * 2) + 1) = Asc(Right(addess16, 1))
-            Next hexLast3Bytes
+            all81Records(recPos + 0 + Len(recStart)) = Asc(Mid(byteOffset, 1, 1))
+            all81Records(recPos + 1 + Len(recStart)) = Asc(Mid(byteOffset, 2, 1))
+            all81Records(recPos + 2 + Len(recStart)) = Asc(Mid(byteOffset, 3, 1))
+            all81Records(recPos + 3 + Len(recStart)) = Asc(Mid(byteOffset, 4, 1))
+            For byteIdx = 0 To recBytes - 1
+                hexPair = Hex(returnValue(byteIdx + (recIdx * recLen81))).PadLeft(2, "0")
+                all81Records(recPos + 4 + Len(recStart) + (byteIdx * 2)) = Asc(Left(hexPair, 1))
+                all81Records(recPos + 4 + Len(recStart) + (byteIdx * 2) + 1) = Asc(Right(hexPair, 1))
+            Next byteIdx
 
-            rstripSav = 0
+            recSum = 0
             ' This sums the byte values of the count, the two offset bytes and the data, which is
             ' n + 3 pairs starting after the semicolon. The sum is not complemented, and its low
             ' 16 bits go out as 4 hex digits. Example: count 02, offset 0000 and data 10 20 give
             ' 0032.
-            For lomdl5 = 0 To rsultBytes5 + 3 - 1
-                addess16 = Chr(all81Records(rsultData81 + 1 + (2 * lomdl5))) & Chr(all81Records(rsultData81 + 1 + (2 * lomdl5) + 1))
-                rstripSav = rstripSav + Convert.ToInt32(addess16, 16)
-            Next lomdl5
-            addess16 = Right(Hex(rstripSav), 4).PadLeft(4, "0")
-            ' hexLast3Bytes now holds rsultBytes5, its value after the data loop, so the checksum
+            For pairIdx = 0 To recBytes + 3 - 1
+                hexPair = Chr(all81Records(recPos + 1 + (2 * pairIdx))) & Chr(all81Records(recPos + 1 + (2 * pairIdx) + 1))
+                recSum = recSum + Convert.ToInt32(hexPair, 16)
+            Next pairIdx
+            hexPair = Right(Hex(recSum), 4).PadLeft(4, "0")
+            ' byteIdx now holds recBytes, its value after the data loop, so the checksum
             ' lands right after the data.
-            all81Records(rsultData81 + 4 + Len(addyAmt) + (hexLast3Bytes * 2)) = Asc(Mid(addess16, 1, 1))
-            all81Records(rsultData81 + 5 + Len(addyAmt) + (hexLast3Bytes * 2)) = Asc(Mid(addess16, 2, 1))
-            all81Records(rsultData81 + 6 + Len(addyAmt) + (hexLast3Bytes * 2)) = Asc(Mid(addess16, 3, 1))
-            all81Records(rsultData81 + 7 + Len(addyAmt) + (hexLast3Bytes * 2)) = Asc(Mid(addess16, 4, 1))
-            all81Records(rsultData81 + 8 + Len(addyAmt) + (hexLast3Bytes * 2)) = 13
-            all81Records(rsultData81 + 9 + Len(addyAmt) + (hexLast3Bytes * 2)) = 10
+            all81Records(recPos + 4 + Len(recStart) + (byteIdx * 2)) = Asc(Mid(hexPair, 1, 1))
+            all81Records(recPos + 5 + Len(recStart) + (byteIdx * 2)) = Asc(Mid(hexPair, 2, 1))
+            all81Records(recPos + 6 + Len(recStart) + (byteIdx * 2)) = Asc(Mid(hexPair, 3, 1))
+            all81Records(recPos + 7 + Len(recStart) + (byteIdx * 2)) = Asc(Mid(hexPair, 4, 1))
+            all81Records(recPos + 8 + Len(recStart) + (byteIdx * 2)) = 13
+            all81Records(recPos + 9 + Len(recStart) + (byteIdx * 2)) = 10
 
-        Next par5
+        Next recIdx
         'last record
-        rsultData81 = rsultData81 + 9 + Len(addyAmt) + (hexLast3Bytes * 2) + 1
-        ' rsultData81 now points just past the last record (its start + 13 + 2n). The end record
+        recPos = recPos + 9 + Len(recStart) + (byteIdx * 2) + 1
+        ' recPos now points just past the last record (its start + 13 + 2n). The end record
         ' is a semicolon, "00", the record count in 4 hex digits, a 4-digit sum of those two
         ' bytes, and CR LF: 13 bytes. Example: 3 records give ";0000030003".
-        strAddy = Hex(totRecords).PadLeft(4, "0")
-        all81Records(rsultData81) = Asc(seps87)
-        all81Records(rsultData81 + 1) = &H30
-        all81Records(rsultData81 + 2) = &H30
-        all81Records(rsultData81 + 3) = Asc(Mid(strAddy, 1, 1))
-        all81Records(rsultData81 + 4) = Asc(Mid(strAddy, 2, 1))
-        all81Records(rsultData81 + 5) = Asc(Mid(strAddy, 3, 1))
-        all81Records(rsultData81 + 6) = Asc(Mid(strAddy, 4, 1))
+        recCountHex = Hex(totRecords).PadLeft(4, "0")
+        all81Records(recPos) = Asc(strSep)
+        all81Records(recPos + 1) = &H30
+        all81Records(recPos + 2) = &H30
+        all81Records(recPos + 3) = Asc(Mid(recCountHex, 1, 1))
+        all81Records(recPos + 4) = Asc(Mid(recCountHex, 2, 1))
+        all81Records(recPos + 5) = Asc(Mid(recCountHex, 3, 1))
+        all81Records(recPos + 6) = Asc(Mid(recCountHex, 4, 1))
         chkSum81 = 0
 
-        For imi_2 = 3 To 6 Step 2
-            AsciiAddy = Chr(all81Records(rsultData81 + imi_2)) & Chr(all81Records(rsultData81 + imi_2 + 1))
-            chkSum81 = chkSum81 + Convert.ToInt32(AsciiAddy, 16)
-        Next imi_2
-        AsciiAddy = Right(Hex(chkSum81), 4).PadLeft(4, "0")
-        all81Records(rsultData81 + 7) = Asc(Mid(AsciiAddy, 1, 1))
-        all81Records(rsultData81 + 8) = Asc(Mid(AsciiAddy, 2, 1))
-        all81Records(rsultData81 + 9) = Asc(Mid(AsciiAddy, 3, 1))
-        all81Records(rsultData81 + 10) = Asc(Mid(AsciiAddy, 4, 1))
+        For i = 3 To 6 Step 2
+            strEndHex = Chr(all81Records(recPos + i)) & Chr(all81Records(recPos + i + 1))
+            chkSum81 = chkSum81 + Convert.ToInt32(strEndHex, 16)
+        Next i
+        strEndHex = Right(Hex(chkSum81), 4).PadLeft(4, "0")
+        all81Records(recPos + 7) = Asc(Mid(strEndHex, 1, 1))
+        all81Records(recPos + 8) = Asc(Mid(strEndHex, 2, 1))
+        all81Records(recPos + 9) = Asc(Mid(strEndHex, 3, 1))
+        all81Records(recPos + 10) = Asc(Mid(strEndHex, 4, 1))
 
-        all81Records(rsultData81 + 11) = 13
-        all81Records(rsultData81 + 12) = 10
+        all81Records(recPos + 11) = 13
+        all81Records(recPos + 12) = 10
 
-        ReDim returnValue(headlength - 1)
-        For par5 = 0 To headlength - 1
-            returnValue(par5) = all81Records(par5)
-        Next par5
+        ReDim returnValue(totalLen - 1)
+        For recIdx = 0 To totalLen - 1
+            returnValue(recIdx) = all81Records(recIdx)
+        Next recIdx
 
         Return returnValue
     End Function
