@@ -817,124 +817,124 @@ Module ModConvFmts
         Return returnValue
     End Function
     Public Function Convert16_TO_83(ByVal returnValue As Byte())
-        Dim pl2260BAddyByte As Integer    'length of a full record line
-        Dim ldeck1b As Integer
+        Dim fullRecLen As Integer         'length of a full record line
+        Dim totalLen As Integer
         Dim rsltData51 As Integer
-        Dim reClen5 As Integer
-        Dim quot51 As Integer
+        Dim addrChars As Integer
+        Dim fullRecords As Integer
         Dim partlyFilld As Integer
         Dim strList As Char()
-        Dim redLen As Integer
+        Dim recLen As Integer
         Dim strDis(7) As String
         Dim asciiToHex() As Byte
-        Dim rsultBytes5 As Integer
-        Dim recLength83 As Integer
+        Dim recBytes As Integer
+        Dim recOffset As Integer
         Dim byteOffset As String
-        Dim addess16 As String
-        Dim strEnudats As String
+        Dim hexPair As String
+        Dim strSumHex As String
         Dim chkSum16 As Integer
-        Dim imi_2, imi_3, hexLast3Bytes, totRecords, par5 As Integer
-        Dim sep83, seps87 As String
-        Dim AsciiStrtSeq As String
+        Dim i, pairIdx, byteIdx, totRecords, recIdx As Integer
+        Dim strSep, recStart As String
+        Dim asciiEndSeq As String
 
-        redLen = 128
+        recLen = 128
         If frmIOFormat.mtxtRecLength.Text <> "" Then
-            redLen = Val(frmIOFormat.mtxtRecLength.Text)
+            recLen = Val(frmIOFormat.mtxtRecLength.Text)
         End If
         rsltData51 = returnValue.Length
-        reClen5 = 4
-        sep83 = ":"
+        addrChars = 4
+        strSep = ":"
         ' A full line is the colon and 2 count characters, 4 address, 2 type, the data, 2
         ' checksum, and CR LF. Example: 128 data bytes give 269.
-        pl2260BAddyByte = 3 + reClen5 + 2 + (2 * redLen) + 2 + 2
+        fullRecLen = 3 + addrChars + 2 + (2 * recLen) + 2 + 2
         totRecords = 0
-        If (rsltData51 / redLen) >= 1 Then
-            quot51 = Int(rsltData51 / redLen)
-            partlyFilld = rsltData51 - (quot51 * redLen)
-            totRecords = quot51
+        If (rsltData51 / recLen) >= 1 Then
+            fullRecords = Int(rsltData51 / recLen)
+            partlyFilld = rsltData51 - (fullRecords * recLen)
+            totRecords = fullRecords
         Else
             partlyFilld = rsltData51
         End If
         If partlyFilld > 0 Then totRecords = totRecords + 1
         ' This end-of-file record is copied after the data records.
-        AsciiStrtSeq = ":00000001FF" & vbCrLf
-        strList = AsciiStrtSeq.ToCharArray
-        Dim seps83(Len(AsciiStrtSeq) - 1) As Object
-        For imi_2 = 0 To Len(AsciiStrtSeq) - 1
-            seps83(imi_2) = Convert.ToByte(strList(imi_2))
-        Next imi_2
+        asciiEndSeq = ":00000001FF" & vbCrLf
+        strList = asciiEndSeq.ToCharArray
+        Dim endRecBytes(Len(asciiEndSeq) - 1) As Object
+        For i = 0 To Len(asciiEndSeq) - 1
+            endRecBytes(i) = Convert.ToByte(strList(i))
+        Next i
 
         ReDim asciiToHex(3)
-        seps87 = sep83 & Hex(redLen).PadLeft(2, "0")
-        strList = seps87.ToCharArray
-        For imi_2 = 0 To Len(seps87) - 1
-            asciiToHex(imi_2) = Convert.ToByte(strList(imi_2))
-        Next imi_2
+        recStart = strSep & Hex(recLen).PadLeft(2, "0")
+        strList = recStart.ToCharArray
+        For i = 0 To Len(recStart) - 1
+            asciiToHex(i) = Convert.ToByte(strList(i))
+        Next i
 
-        ldeck1b = ldeck1b + pl2260BAddyByte * quot51
-        If partlyFilld > 0 Then ldeck1b = ldeck1b + 1 + 2 + reClen5 + 2 + (2 * partlyFilld) + 2 + 2
-        ldeck1b = ldeck1b + Len(AsciiStrtSeq)
-        Dim all83Records(ldeck1b - 1) As Byte
+        totalLen = totalLen + fullRecLen * fullRecords
+        If partlyFilld > 0 Then totalLen = totalLen + 1 + 2 + addrChars + 2 + (2 * partlyFilld) + 2 + 2
+        totalLen = totalLen + Len(asciiEndSeq)
+        Dim all83Records(totalLen - 1) As Byte
         rsltData51 = 0
-        For par5 = 0 To totRecords - 1
-            If par5 <= quot51 - 1 Then          'is partlyFilld part record or lastrecord
-                rsultBytes5 = redLen
-                rsltData51 = par5 * pl2260BAddyByte
+        For recIdx = 0 To totRecords - 1
+            If recIdx <= fullRecords - 1 Then          'is partlyFilld part record or lastrecord
+                recBytes = recLen
+                rsltData51 = recIdx * fullRecLen
             Else
-                rsultBytes5 = partlyFilld    'record length, last record
-                rsltData51 = quot51 * pl2260BAddyByte       'location of last record
-                seps87 = Hex(rsultBytes5).PadLeft(2, "0")
-                seps87 = sep83 & seps87
-                strList = seps87.ToCharArray
-                For imi_2 = 0 To Len(seps87) - 1
-                    asciiToHex(imi_2) = Convert.ToByte(strList(imi_2))
-                Next imi_2
+                recBytes = partlyFilld    'record length, last record
+                rsltData51 = fullRecords * fullRecLen       'location of last record
+                recStart = Hex(recBytes).PadLeft(2, "0")
+                recStart = strSep & recStart
+                strList = recStart.ToCharArray
+                For i = 0 To Len(recStart) - 1
+                    asciiToHex(i) = Convert.ToByte(strList(i))
+                Next i
             End If
-            For hexLast3Bytes = 0 To Len(seps87) - 1 'copy the record start chars
-                all83Records(rsltData51 + hexLast3Bytes) = asciiToHex(hexLast3Bytes)
-            Next hexLast3Bytes
-            recLength83 = par5 * redLen
+            For byteIdx = 0 To Len(recStart) - 1 'copy the record start chars
+                all83Records(rsltData51 + byteIdx) = asciiToHex(byteIdx)
+            Next byteIdx
+            recOffset = recIdx * recLen
             ' Only four hex characters are stored and no extended address records are written, so
             ' offsets must stay below 65536.
-            byteOffset = Hex(recLength83)
+            byteOffset = Hex(recOffset)
             byteOffset = byteOffset.PadLeft(4, "0")
 
-            all83Records(rsltData51 + 0 + Len(seps87)) = Asc(Mid(byteOffset, 1, 1))
-            all83Records(rsltData51 + 1 + Len(seps87)) = Asc(Mid(byteOffset, 2, 1))
-            all83Records(rsltData51 + 2 + Len(seps87)) = Asc(Mid(byteOffset, 3, 1))
-            all83Records(rsltData51 + 3 + Len(seps87)) = Asc(Mid(byteOffset, 4, 1))
-            all83Records(rsltData51 + 4 + Len(seps87)) = &H30
-            all83Records(rsltData51 + 5 + Len(seps87)) = &H30
-            For hexLast3Bytes = 0 To rsultBytes5 - 1
-                addess16 = Hex(returnValue(hexLast3Bytes + (par5 * redLen))).PadLeft(2, "0")
-                all83Records(rsltData51 + 6 + Len(seps87) + (hexLast3Bytes * 2)) = Asc(Left(addess16, 1))
-                all83Records(rsltData51 + 6 + Len(seps87) + (hexLast3Bytes * 2) + 1) = Asc(Right(addess16, 1))
-            Next hexLast3Bytes
+            all83Records(rsltData51 + 0 + Len(recStart)) = Asc(Mid(byteOffset, 1, 1))
+            all83Records(rsltData51 + 1 + Len(recStart)) = Asc(Mid(byteOffset, 2, 1))
+            all83Records(rsltData51 + 2 + Len(recStart)) = Asc(Mid(byteOffset, 3, 1))
+            all83Records(rsltData51 + 3 + Len(recStart)) = Asc(Mid(byteOffset, 4, 1))
+            all83Records(rsltData51 + 4 + Len(recStart)) = &H30
+            all83Records(rsltData51 + 5 + Len(recStart)) = &H30
+            For byteIdx = 0 To recBytes - 1
+                hexPair = Hex(returnValue(byteIdx + (recIdx * recLen))).PadLeft(2, "0")
+                all83Records(rsltData51 + 6 + Len(recStart) + (byteIdx * 2)) = Asc(Left(hexPair, 1))
+                all83Records(rsltData51 + 6 + Len(recStart) + (byteIdx * 2) + 1) = Asc(Right(hexPair, 1))
+            Next byteIdx
             chkSum16 = 0
             ' This sums the count, the two address bytes, the type and the data, which is n + 4
             ' bytes. Not (sum - 1) is the two's complement, whose low byte brings the record total
             ' to zero modulo 256. Example: 02 0000 00 10 20 sums to 32 hex, so the checksum is CE.
-            For imi_3 = 0 To rsultBytes5 + 5 - 2
-                strEnudats = Chr(all83Records(rsltData51 + 1 + (2 * imi_3))) & Chr(all83Records(rsltData51 + 1 + (2 * imi_3) + 1))
-                chkSum16 = chkSum16 + Convert.ToInt32(strEnudats, 16)
-            Next imi_3
+            For pairIdx = 0 To recBytes + 5 - 2
+                strSumHex = Chr(all83Records(rsltData51 + 1 + (2 * pairIdx))) & Chr(all83Records(rsltData51 + 1 + (2 * pairIdx) + 1))
+                chkSum16 = chkSum16 + Convert.ToInt32(strSumHex, 16)
+            Next pairIdx
             chkSum16 = Not (chkSum16 - 1)
-            strEnudats = Right(Hex(chkSum16), 2)
-            all83Records(rsltData51 + 6 + Len(seps87) + (hexLast3Bytes * 2)) = Asc(Left(strEnudats, 1))
-            all83Records(rsltData51 + 7 + Len(seps87) + (hexLast3Bytes * 2)) = Asc(Right(strEnudats, 1))
-            all83Records(rsltData51 + 8 + Len(seps87) + (hexLast3Bytes * 2)) = 13
-            all83Records(rsltData51 + 9 + Len(seps87) + (hexLast3Bytes * 2)) = 10
-        Next par5
+            strSumHex = Right(Hex(chkSum16), 2)
+            all83Records(rsltData51 + 6 + Len(recStart) + (byteIdx * 2)) = Asc(Left(strSumHex, 1))
+            all83Records(rsltData51 + 7 + Len(recStart) + (byteIdx * 2)) = Asc(Right(strSumHex, 1))
+            all83Records(rsltData51 + 8 + Len(recStart) + (byteIdx * 2)) = 13
+            all83Records(rsltData51 + 9 + Len(recStart) + (byteIdx * 2)) = 10
+        Next recIdx
         ' This points just past the last record, where the end-of-file record goes.
-        rsltData51 = rsltData51 + 9 + Len(seps87) + (hexLast3Bytes * 2) + 1
-        For imi_2 = 0 To Len(AsciiStrtSeq) - 1 'moves the seps83 to the end of the data
-            all83Records(rsltData51 + imi_2) = seps83(imi_2)
-        Next imi_2
+        rsltData51 = rsltData51 + 9 + Len(recStart) + (byteIdx * 2) + 1
+        For i = 0 To Len(asciiEndSeq) - 1 'moves the endRecBytes to the end of the data
+            all83Records(rsltData51 + i) = endRecBytes(i)
+        Next i
 
-        ReDim returnValue(ldeck1b - 1)
-        For par5 = 0 To ldeck1b - 1
-            returnValue(par5) = all83Records(par5)
-        Next par5
+        ReDim returnValue(totalLen - 1)
+        For recIdx = 0 To totalLen - 1
+            returnValue(recIdx) = all83Records(recIdx)
+        Next recIdx
         Return returnValue
     End Function
 
