@@ -940,160 +940,160 @@ Module ModConvFmts
 
     Public Function Convert16_TO_87(ByVal returnValue As Byte())
         Dim byteOffset As String
-        Dim asciiToHex() As Object
-        Dim rsultBytes5 As Integer
-        Dim seps87() As Object
+        Dim endRecBytes() As Object
+        Dim recBytes As Integer
+        Dim hdrBytes() As Object
         Dim lineStrt87() As Byte
         Dim all87Records() As Byte
-        Dim redLen As Integer
-        Dim listG5 As Char()
-        Dim quot5 As Integer
-        Dim par5, par6 As Integer
-        Dim rdata5 As Integer 'offset bytes
-        Dim recLength87 As Integer
-        Dim pl2260BAddyByte As Integer
-        Dim rsltData81 As Integer
+        Dim recLen As Integer
+        Dim endChars As Char()
+        Dim fullRecords As Integer
+        Dim idx, recIdx As Integer
+        Dim recPos As Integer 'offset bytes
+        Dim recOffset As Integer
+        Dim addrChars As Integer
+        Dim dataLen As Integer
         Dim partlyFilld As Integer
-        Dim seqHead As Integer
-        Dim eds As Integer
-        Dim rsltData53 As Integer
-        Dim strTwosWord As Integer
-        Dim hexLast3Bytes As Integer
-        Dim rsTopcnt5 As Integer
+        Dim hdrLen As Integer
+        Dim pos As Integer
+        Dim totalLen As Integer
+        Dim totRecords As Integer
+        Dim byteIdx As Integer
+        Dim fieldOfs As Integer
         Dim chkSum16 As Integer
-        Dim sepsAsciiLnStrt, list87 As Char()
+        Dim hdrChars, recStartChars As Char()
         Dim hdr87(7) As String
-        Dim asciiStrtSeq, strEnudats, addyHex, hexy As String
+        Dim asciiStrtSeq, recType, recStart, hexPair As String
         Dim asciiEndSeq As String
-        Dim headymds5, imi_2, imi_3 As Integer
+        Dim fullRecLen, i, j As Integer
 
-        redLen = 128
+        recLen = 128
         If frmIOFormat.mtxtRecLength.Text <> "" Then
-            redLen = Val(frmIOFormat.mtxtRecLength.Text)
+            recLen = Val(frmIOFormat.mtxtRecLength.Text)
         End If
-        rsltData81 = returnValue.Length
-        pl2260BAddyByte = 4
-        strEnudats = "S1"
+        dataLen = returnValue.Length
+        addrChars = 4
+        recType = "S1"
         ' The address width grows with size: 4 characters (S1) up to 65536 bytes, 6 (S2) up to
         ' 16777216, and 8 (S3) above that.
-        If rsltData81 > 65536 Then
-            pl2260BAddyByte = 6
-            strEnudats = "S2"
+        If dataLen > 65536 Then
+            addrChars = 6
+            recType = "S2"
         End If
-        If rsltData81 > 16777216 Then
-            pl2260BAddyByte = 8
-            strEnudats = "S3"
+        If dataLen > 16777216 Then
+            addrChars = 8
+            recType = "S3"
         End If
 
         ' A full line is type and count (4), the address, the data, checksum 2 and CR LF 2.
         ' Example: S1 with 128 bytes gives 4 + 4 + 256 + 4 = 268.
-        headymds5 = 4 + pl2260BAddyByte + (2 * redLen) + 2 + 2
-        strTwosWord = 0
-        If (rsltData81 / redLen) >= 1 Then
-            quot5 = Int(rsltData81 / redLen)
-            partlyFilld = rsltData81 - (quot5 * redLen)
-            strTwosWord = quot5
+        fullRecLen = 4 + addrChars + (2 * recLen) + 2 + 2
+        totRecords = 0
+        If (dataLen / recLen) >= 1 Then
+            fullRecords = Int(dataLen / recLen)
+            partlyFilld = dataLen - (fullRecords * recLen)
+            totRecords = fullRecords
         Else
-            partlyFilld = rsltData81
+            partlyFilld = dataLen
         End If
-        If partlyFilld > 0 Then strTwosWord = strTwosWord + 1
+        If partlyFilld > 0 Then totRecords = totRecords + 1
         'header record
         asciiStrtSeq = "S00A0000504C323236302B64" & vbCrLf
         ' The header record is 24 characters plus CR LF, 26 bytes, and every record follows it.
-        seqHead = Len(asciiStrtSeq)
-        sepsAsciiLnStrt = asciiStrtSeq.ToCharArray
-        ReDim seps87(seqHead - 1)
-        For imi_2 = 0 To seqHead - 1
-            seps87(imi_2) = Convert.ToByte(sepsAsciiLnStrt(imi_2))
-        Next imi_2
+        hdrLen = Len(asciiStrtSeq)
+        hdrChars = asciiStrtSeq.ToCharArray
+        ReDim hdrBytes(hdrLen - 1)
+        For i = 0 To hdrLen - 1
+            hdrBytes(i) = Convert.ToByte(hdrChars(i))
+        Next i
         'termination record
         asciiEndSeq = "S9030000FC" & vbCrLf
-        If strEnudats = "S3" Then asciiEndSeq = "S70500000000" & "FA" & vbCrLf
-        listG5 = asciiEndSeq.ToCharArray
-        ReDim asciiToHex(Len(asciiEndSeq) - 1)
-        For imi_2 = 0 To Len(asciiEndSeq) - 1
-            asciiToHex(imi_2) = Convert.ToByte(listG5(imi_2))
-        Next imi_2
+        If recType = "S3" Then asciiEndSeq = "S70500000000" & "FA" & vbCrLf
+        endChars = asciiEndSeq.ToCharArray
+        ReDim endRecBytes(Len(asciiEndSeq) - 1)
+        For i = 0 To Len(asciiEndSeq) - 1
+            endRecBytes(i) = Convert.ToByte(endChars(i))
+        Next i
         ReDim lineStrt87(3)
         ' The count covers the data, the address bytes and the checksum byte. Example: S1 with 128
         ' data bytes gives 128 + 2 + 1 = 131 = "83".
-        addyHex = strEnudats & Hex(redLen + pl2260BAddyByte / 2 + 1).PadLeft(2, "0")
-        list87 = addyHex.ToCharArray
-        For imi_2 = 0 To Len(addyHex) - 1
-            lineStrt87(imi_2) = Convert.ToByte(list87(imi_2))
-        Next imi_2
+        recStart = recType & Hex(recLen + addrChars / 2 + 1).PadLeft(2, "0")
+        recStartChars = recStart.ToCharArray
+        For i = 0 To Len(recStart) - 1
+            lineStrt87(i) = Convert.ToByte(recStartChars(i))
+        Next i
 
-        rsltData53 = seqHead
-        rsltData53 = rsltData53 + (headymds5 * quot5)
+        totalLen = hdrLen
+        totalLen = totalLen + (fullRecLen * fullRecords)
         If partlyFilld > 0 Then  'adds in remaining data length
-            rsltData53 = rsltData53 + (4 + pl2260BAddyByte + (2 * partlyFilld) + 2 + 2)
+            totalLen = totalLen + (4 + addrChars + (2 * partlyFilld) + 2 + 2)
         End If
-        rsltData53 = rsltData53 + Len(asciiEndSeq)
+        totalLen = totalLen + Len(asciiEndSeq)
 
-        ReDim all87Records(rsltData53 - 1)
-        For imi_2 = 0 To seqHead - 1
-            all87Records(imi_2) = seps87(imi_2)
-        Next imi_2
-        rdata5 = 0
-        For par6 = 0 To strTwosWord - 1
-            If par6 <= quot5 - 1 Then          'is partlyFilld part record or lastrecord
-                rsultBytes5 = redLen
-                rdata5 = par6 * headymds5
+        ReDim all87Records(totalLen - 1)
+        For i = 0 To hdrLen - 1
+            all87Records(i) = hdrBytes(i)
+        Next i
+        recPos = 0
+        For recIdx = 0 To totRecords - 1
+            If recIdx <= fullRecords - 1 Then          'is partlyFilld part record or lastrecord
+                recBytes = recLen
+                recPos = recIdx * fullRecLen
             Else
-                rsultBytes5 = partlyFilld    'record length, last record
-                rdata5 = quot5 * headymds5       'location of last record
-                addyHex = Hex(rsultBytes5 + pl2260BAddyByte / 2 + 1).PadLeft(2, "0")
-                addyHex = strEnudats & addyHex
-                list87 = addyHex.ToCharArray
-                For imi_3 = 0 To Len(addyHex) - 1
-                    lineStrt87(imi_3) = Convert.ToByte(list87(imi_3))
-                Next imi_3
+                recBytes = partlyFilld    'record length, last record
+                recPos = fullRecords * fullRecLen       'location of last record
+                recStart = Hex(recBytes + addrChars / 2 + 1).PadLeft(2, "0")
+                recStart = recType & recStart
+                recStartChars = recStart.ToCharArray
+                For j = 0 To Len(recStart) - 1
+                    lineStrt87(j) = Convert.ToByte(recStartChars(j))
+                Next j
             End If
-            For hexLast3Bytes = 0 To Len(addyHex) - 1 'copy the record start chars
-                all87Records(rdata5 + seqHead + hexLast3Bytes) = lineStrt87(hexLast3Bytes)
-            Next hexLast3Bytes
-            ' Record positions are relative to the end of the header, so seqHead is added to every
+            For byteIdx = 0 To Len(recStart) - 1 'copy the record start chars
+                all87Records(recPos + hdrLen + byteIdx) = lineStrt87(byteIdx)
+            Next byteIdx
+            ' Record positions are relative to the end of the header, so hdrLen is added to every
             ' index.
-            rsTopcnt5 = seqHead  'this is start of the record, after the header
-            recLength87 = par6 * redLen
-            byteOffset = Hex(recLength87)
-            byteOffset = byteOffset.PadLeft(pl2260BAddyByte, "0")
-            For hexLast3Bytes = 0 To pl2260BAddyByte - 1    'inserts ascii of the ram address
-                eds = rdata5 + rsTopcnt5 + Len(addyHex)
-                all87Records(eds) = Asc(Mid(byteOffset, hexLast3Bytes + 1, 1))
-                rsTopcnt5 = rsTopcnt5 + 1
-            Next hexLast3Bytes
-            For hexLast3Bytes = 0 To rsultBytes5 - 1
-                hexy = Hex(returnValue(hexLast3Bytes + (par6 * redLen))).PadLeft(2, "0")
-                eds = rdata5 + rsTopcnt5 + Len(addyHex) + (hexLast3Bytes * 2)
-                all87Records(eds) = Asc(Left(hexy, 1))
-                all87Records(eds + 1) = Asc(Right(hexy, 1))
-            Next hexLast3Bytes
+            fieldOfs = hdrLen  'this is start of the record, after the header
+            recOffset = recIdx * recLen
+            byteOffset = Hex(recOffset)
+            byteOffset = byteOffset.PadLeft(addrChars, "0")
+            For byteIdx = 0 To addrChars - 1    'inserts ascii of the ram address
+                pos = recPos + fieldOfs + Len(recStart)
+                all87Records(pos) = Asc(Mid(byteOffset, byteIdx + 1, 1))
+                fieldOfs = fieldOfs + 1
+            Next byteIdx
+            For byteIdx = 0 To recBytes - 1
+                hexPair = Hex(returnValue(byteIdx + (recIdx * recLen))).PadLeft(2, "0")
+                pos = recPos + fieldOfs + Len(recStart) + (byteIdx * 2)
+                all87Records(pos) = Asc(Left(hexPair, 1))
+                all87Records(pos + 1) = Asc(Right(hexPair, 1))
+            Next byteIdx
             chkSum16 = 0
             'sum the count, address and data bytes
-            For imi_3 = 0 To 1 + (pl2260BAddyByte / 2) + rsultBytes5 - 1
-                eds = seqHead + 2 + rdata5 + (2 * imi_3)
-                hexy = Chr(all87Records(eds)) & Chr(all87Records(eds + 1))
-                chkSum16 = chkSum16 + Convert.ToInt32(hexy, 16)
-            Next imi_3
+            For j = 0 To 1 + (addrChars / 2) + recBytes - 1
+                pos = hdrLen + 2 + recPos + (2 * j)
+                hexPair = Chr(all87Records(pos)) & Chr(all87Records(pos + 1))
+                chkSum16 = chkSum16 + Convert.ToInt32(hexPair, 16)
+            Next j
             chkSum16 = Not chkSum16
-            hexy = Right(Hex(chkSum16), 2)
-            all87Records(rdata5 + rsTopcnt5 + Len(addyHex) + (hexLast3Bytes * 2)) = Asc(Left(hexy, 1))
-            all87Records(rdata5 + rsTopcnt5 + 1 + Len(addyHex) + (hexLast3Bytes * 2)) = Asc(Right(hexy, 1))
-            all87Records(rdata5 + rsTopcnt5 + 2 + Len(addyHex) + (hexLast3Bytes * 2)) = 13
-            all87Records(rdata5 + rsTopcnt5 + 3 + Len(addyHex) + (hexLast3Bytes * 2)) = 10
-        Next par6
-        ' rsTopcnt5 still includes seqHead and the address width, so this lands just past the last
+            hexPair = Right(Hex(chkSum16), 2)
+            all87Records(recPos + fieldOfs + Len(recStart) + (byteIdx * 2)) = Asc(Left(hexPair, 1))
+            all87Records(recPos + fieldOfs + 1 + Len(recStart) + (byteIdx * 2)) = Asc(Right(hexPair, 1))
+            all87Records(recPos + fieldOfs + 2 + Len(recStart) + (byteIdx * 2)) = 13
+            all87Records(recPos + fieldOfs + 3 + Len(recStart) + (byteIdx * 2)) = 10
+        Next recIdx
+        ' fieldOfs still includes hdrLen and the address width, so this lands just past the last
         ' record.
-        rdata5 = rdata5 + rsTopcnt5 + 4 + Len(addyHex) + (hexLast3Bytes * 2)
-        For par5 = 0 To Len(asciiEndSeq) - 1 'moves the termination record to the end
-            all87Records(rdata5 + par5) = asciiToHex(par5)
-        Next par5
+        recPos = recPos + fieldOfs + 4 + Len(recStart) + (byteIdx * 2)
+        For idx = 0 To Len(asciiEndSeq) - 1 'moves the termination record to the end
+            all87Records(recPos + idx) = endRecBytes(idx)
+        Next idx
 
-        ReDim returnValue(rsltData53 - 1)
-        For par5 = 0 To rsltData53 - 1
-            returnValue(par5) = all87Records(par5)
-        Next par5
+        ReDim returnValue(totalLen - 1)
+        For idx = 0 To totalLen - 1
+            returnValue(idx) = all87Records(idx)
+        Next idx
         Return returnValue
     End Function
 
