@@ -1098,129 +1098,129 @@ Module ModConvFmts
     End Function
 
     Public Function Convert16_TO_82(ByVal returnValue As Byte())
-        Dim quot5 As Integer
+        Dim fullRecords As Integer
         Dim asciiEndHex() As Object
-        Dim rsultBytes5 As Integer
+        Dim recBytes As Integer
         Dim asciiHdrHex() As Object
         Dim lineStrt82() As Byte
         Dim all82Records() As Byte
-        Dim redLen As Integer
-        Dim par5, hexLast3Bytes, rsultData81, recLength82, rsltData81, partlyFilld, ldeck5, totRecords, lenOfRec82, rstripSav, imi_2, imi_3 As Integer
-        Dim sepsAsciiLnStrt, sepsAsciiEndln, list82 As Char()
+        Dim recLen As Integer
+        Dim recIdx, byteIdx, recPos, recOffset, dataLen, partlyFilld, totalLen, totRecords, lenOfRec82, chkSum, i, j As Integer
+        Dim hdrChars, endChars, recStartChars As Char()
         Dim strTom2(7) As String
-        Dim asciiStrtSeq, asciiEndSeq, addyAmt, byteOffset, strEnudats As String
-        Dim headymds5 As Integer
+        Dim asciiStrtSeq, asciiEndSeq, recStart, byteOffset, hexPair As String
+        Dim fullRecLen As Integer
 
-        redLen = 128
+        recLen = 128
         If frmIOFormat.mtxtRecLength.Text <> "" Then
-            redLen = Val(frmIOFormat.mtxtRecLength.Text)
+            recLen = Val(frmIOFormat.mtxtRecLength.Text)
         End If
         ' A full S1 line is type, count and 4 address characters (8), the data, the checksum and
         ' CR LF. Example: 128 bytes give 268.
-        headymds5 = 8 + (2 * redLen) + 2 + 2
-        rsltData81 = returnValue.Length
+        fullRecLen = 8 + (2 * recLen) + 2 + 2
+        dataLen = returnValue.Length
         totRecords = 0
-        If (rsltData81 / redLen) >= 1 Then
-            quot5 = Int(rsltData81 / redLen)
-            partlyFilld = rsltData81 - (quot5 * redLen)
-            totRecords = quot5
+        If (dataLen / recLen) >= 1 Then
+            fullRecords = Int(dataLen / recLen)
+            partlyFilld = dataLen - (fullRecords * recLen)
+            totRecords = fullRecords
         Else
-            partlyFilld = rsltData81
+            partlyFilld = dataLen
         End If
         If partlyFilld > 0 Then totRecords = totRecords + 1
         'header record
         asciiStrtSeq = "S00B00004441544120492F4FF3" & vbCrLf
-        sepsAsciiLnStrt = asciiStrtSeq.ToCharArray
+        hdrChars = asciiStrtSeq.ToCharArray
         ReDim asciiHdrHex(Len(asciiStrtSeq) - 1)
-        For imi_2 = 0 To Len(asciiStrtSeq) - 1
-            asciiHdrHex(imi_2) = Convert.ToByte(sepsAsciiLnStrt(imi_2))
-        Next imi_2
+        For i = 0 To Len(asciiStrtSeq) - 1
+            asciiHdrHex(i) = Convert.ToByte(hdrChars(i))
+        Next i
         'termination record
         asciiEndSeq = "S9030000FC" & vbCrLf
-        sepsAsciiEndln = asciiEndSeq.ToCharArray
+        endChars = asciiEndSeq.ToCharArray
         ReDim asciiEndHex(Len(asciiEndSeq) - 1)
-        For imi_2 = 0 To Len(asciiEndSeq) - 1
-            asciiEndHex(imi_2) = Convert.ToByte(sepsAsciiEndln(imi_2))
-        Next imi_2
+        For i = 0 To Len(asciiEndSeq) - 1
+            asciiEndHex(i) = Convert.ToByte(endChars(i))
+        Next i
         ReDim lineStrt82(3)
         ' The S1 count is the data bytes + 2 address bytes + 1 checksum byte. Example: 128 gives
         ' 131 = "83".
-        addyAmt = "S1" & Hex(redLen + 3).PadLeft(2, "0")
-        list82 = addyAmt.ToCharArray
-        For imi_2 = 0 To Len(addyAmt) - 1
-            lineStrt82(imi_2) = Convert.ToByte(list82(imi_2))
-        Next imi_2
+        recStart = "S1" & Hex(recLen + 3).PadLeft(2, "0")
+        recStartChars = recStart.ToCharArray
+        For i = 0 To Len(recStart) - 1
+            lineStrt82(i) = Convert.ToByte(recStartChars(i))
+        Next i
 
         ' The total is 28 for the header, then the full records, the remainder line (2n + 12) and
         ' the 12-byte end record.
-        ldeck5 = 28
-        ldeck5 = ldeck5 + headymds5 * quot5
-        If partlyFilld > 0 Then ldeck5 = ldeck5 + (2 * partlyFilld + 12)
-        ldeck5 = ldeck5 + 12
-        ReDim all82Records(ldeck5 - 1)
-        For imi_2 = 0 To Len(asciiStrtSeq) - 1
-            all82Records(imi_2) = asciiHdrHex(imi_2)
-        Next imi_2
-        rsultData81 = 0
-        For par5 = 0 To totRecords - 1
-            If par5 <= quot5 - 1 Then          'is partlyFilld part record or lastrecord
-                rsultBytes5 = redLen
-                ' lenOfRec82 still holds the previous full record's length, 12 + 2 × redLen, which
-                ' equals headymds5. For the first record it is 0.
-                rsultData81 = par5 * lenOfRec82
+        totalLen = 28
+        totalLen = totalLen + fullRecLen * fullRecords
+        If partlyFilld > 0 Then totalLen = totalLen + (2 * partlyFilld + 12)
+        totalLen = totalLen + 12
+        ReDim all82Records(totalLen - 1)
+        For i = 0 To Len(asciiStrtSeq) - 1
+            all82Records(i) = asciiHdrHex(i)
+        Next i
+        recPos = 0
+        For recIdx = 0 To totRecords - 1
+            If recIdx <= fullRecords - 1 Then          'is partlyFilld part record or lastrecord
+                recBytes = recLen
+                ' lenOfRec82 still holds the previous full record's length, 12 + 2 × recLen, which
+                ' equals fullRecLen. For the first record it is 0.
+                recPos = recIdx * lenOfRec82
             Else
-                rsultBytes5 = partlyFilld    'record length of last record
-                rsultData81 = quot5 * headymds5       'location of last record
-                addyAmt = Hex(rsultBytes5 + 3).PadLeft(2, "0")
-                addyAmt = "S1" & addyAmt
-                list82 = addyAmt.ToCharArray
-                For imi_3 = 0 To Len(addyAmt) - 1
-                    lineStrt82(imi_3) = Convert.ToByte(list82(imi_3))
-                Next imi_3
+                recBytes = partlyFilld    'record length of last record
+                recPos = fullRecords * fullRecLen       'location of last record
+                recStart = Hex(recBytes + 3).PadLeft(2, "0")
+                recStart = "S1" & recStart
+                recStartChars = recStart.ToCharArray
+                For j = 0 To Len(recStart) - 1
+                    lineStrt82(j) = Convert.ToByte(recStartChars(j))
+                Next j
             End If
-            lenOfRec82 = 12 + 2 * rsultBytes5
-            For hexLast3Bytes = 0 To Len(addyAmt) - 1 'copy the record start chars
+            lenOfRec82 = 12 + 2 * recBytes
+            For byteIdx = 0 To Len(recStart) - 1 'copy the record start chars
                 ' Records sit after the 28-byte header, hence the 28 in each index.
-                all82Records(rsultData81 + 28 + hexLast3Bytes) = lineStrt82(hexLast3Bytes)
-            Next hexLast3Bytes
-            recLength82 = par5 * redLen
+                all82Records(recPos + 28 + byteIdx) = lineStrt82(byteIdx)
+            Next byteIdx
+            recOffset = recIdx * recLen
 
-            byteOffset = Hex(recLength82)        'ram address in ascii
+            byteOffset = Hex(recOffset)        'ram address in ascii
             byteOffset = byteOffset.PadLeft(4, "0")
 
-            all82Records(rsultData81 + 28 + Len(addyAmt)) = Asc(Mid(byteOffset, 1, 1))
-            all82Records(rsultData81 + 29 + Len(addyAmt)) = Asc(Mid(byteOffset, 2, 1))
-            all82Records(rsultData81 + 30 + Len(addyAmt)) = Asc(Mid(byteOffset, 3, 1))
-            all82Records(rsultData81 + 31 + Len(addyAmt)) = Asc(Mid(byteOffset, 4, 1))
-            For hexLast3Bytes = 0 To rsultBytes5 - 1
-                strEnudats = Hex(returnValue(hexLast3Bytes + (par5 * redLen))).PadLeft(2, "0")
-                all82Records(rsultData81 + 32 + Len(addyAmt) + (hexLast3Bytes * 2)) = Asc(Left(strEnudats, 1))
-                all82Records(rsultData81 + 32 + Len(addyAmt) + (hexLast3Bytes * 2) + 1) = Asc(Right(strEnudats, 1))
-            Next hexLast3Bytes
-            rstripSav = 0
+            all82Records(recPos + 28 + Len(recStart)) = Asc(Mid(byteOffset, 1, 1))
+            all82Records(recPos + 29 + Len(recStart)) = Asc(Mid(byteOffset, 2, 1))
+            all82Records(recPos + 30 + Len(recStart)) = Asc(Mid(byteOffset, 3, 1))
+            all82Records(recPos + 31 + Len(recStart)) = Asc(Mid(byteOffset, 4, 1))
+            For byteIdx = 0 To recBytes - 1
+                hexPair = Hex(returnValue(byteIdx + (recIdx * recLen))).PadLeft(2, "0")
+                all82Records(recPos + 32 + Len(recStart) + (byteIdx * 2)) = Asc(Left(hexPair, 1))
+                all82Records(recPos + 32 + Len(recStart) + (byteIdx * 2) + 1) = Asc(Right(hexPair, 1))
+            Next byteIdx
+            chkSum = 0
             ' This starts at 30, after the 28-byte header and the "S1" type, and sums the count,
             ' address and data bytes. The ones' complement's low byte is stored.
-            For imi_3 = 0 To rsultBytes5 + 3 - 1
-                strEnudats = Chr(all82Records(rsultData81 + 30 + (2 * imi_3))) & Chr(all82Records(rsultData81 + 30 + (2 * imi_3) + 1))
-                rstripSav = rstripSav + Convert.ToInt32(strEnudats, 16)
-            Next imi_3
-            rstripSav = Not rstripSav
-            strEnudats = Right(Hex(rstripSav), 2)
-            all82Records(rsultData81 + 32 + Len(addyAmt) + (hexLast3Bytes * 2)) = Asc(Left(strEnudats, 1))
-            all82Records(rsultData81 + 33 + Len(addyAmt) + (hexLast3Bytes * 2)) = Asc(Right(strEnudats, 1))
-            all82Records(rsultData81 + 34 + Len(addyAmt) + (hexLast3Bytes * 2)) = 13
-            all82Records(rsultData81 + 35 + Len(addyAmt) + (hexLast3Bytes * 2)) = 10
-        Next par5
+            For j = 0 To recBytes + 3 - 1
+                hexPair = Chr(all82Records(recPos + 30 + (2 * j))) & Chr(all82Records(recPos + 30 + (2 * j) + 1))
+                chkSum = chkSum + Convert.ToInt32(hexPair, 16)
+            Next j
+            chkSum = Not chkSum
+            hexPair = Right(Hex(chkSum), 2)
+            all82Records(recPos + 32 + Len(recStart) + (byteIdx * 2)) = Asc(Left(hexPair, 1))
+            all82Records(recPos + 33 + Len(recStart) + (byteIdx * 2)) = Asc(Right(hexPair, 1))
+            all82Records(recPos + 34 + Len(recStart) + (byteIdx * 2)) = 13
+            all82Records(recPos + 35 + Len(recStart) + (byteIdx * 2)) = 10
+        Next recIdx
         ' This points just past the last record: its start + 28 + 12 + 2n.
-        rsultData81 = rsultData81 + 35 + Len(addyAmt) + (hexLast3Bytes * 2) + 1
-        For par5 = 0 To 11
-            all82Records(rsultData81 + par5) = asciiEndHex(par5)
-        Next par5
+        recPos = recPos + 35 + Len(recStart) + (byteIdx * 2) + 1
+        For recIdx = 0 To 11
+            all82Records(recPos + recIdx) = asciiEndHex(recIdx)
+        Next recIdx
 
-        ReDim returnValue(ldeck5 - 1)
-        For par5 = 0 To ldeck5 - 1
-            returnValue(par5) = all82Records(par5)
-        Next par5
+        ReDim returnValue(totalLen - 1)
+        For recIdx = 0 To totalLen - 1
+            returnValue(recIdx) = all82Records(recIdx)
+        Next recIdx
         Return returnValue
 
     End Function
