@@ -98,7 +98,6 @@ Module GetSaveSettings
     Public Sub SaveSettings()
         Dim arrWorksheet As String()
         Dim strOutputFile As String = "Settings.txt"
-        Dim intRow As Integer
         Dim intCount As Integer
 
         intCount = 43 'The number of settings (last line-1)

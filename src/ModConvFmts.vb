@@ -99,14 +99,8 @@ Module ModConvFmts
     End Function
 
     Public Function Convert10_To_16(ByVal sdata As Byte())
-        Dim ld As String = ""
-        Dim sTrg As String = ""
-        Dim i As String = ""
-        Dim strs As String = ""
-
         Dim dataCopy As Byte()
         Dim sdataLen As Integer = 0
-        Dim intarrdim1 As Integer = 0
         Dim strippedDatablocks As Integer = 0
         Dim leadingBytes As Integer   'leading nulls, LF and CR
         Dim headerLen As Integer      'header length ahead of the data
@@ -146,11 +140,6 @@ Module ModConvFmts
     Public Function Convert16_TO_10(ByVal returnValue As Byte())
         Dim i As Integer
         Dim lenBlock As Byte()
-        Dim rLb(7) As String
-        Dim rLc As Byte()
-        ReDim rLc(1)
-        rLc(0) = 0
-        rLc(1) = 0
 
         Dim startSeqShort As Byte()
         ReDim startSeqShort(5)
@@ -247,7 +236,6 @@ Module ModConvFmts
         Dim foundHeader As Boolean
         Dim binData As Byte()
         Dim startPos As Integer
-        Dim downersn8 As String
         Dim srchEnd_16, srchEnd_S8, srchEnd_24 As String
         Dim strx As String
         Dim strHeader As String = "S00B00004441544120492F4FF3" & vbCrLf
@@ -311,7 +299,6 @@ Module ModConvFmts
         startPos = 0 + leadingBytes
         'skip extra start bytes
         If foundHeader Then startPos = startPos + Len(strHeader)
-        downersn8 = ""
         ' Records are read in file order and their address fields are never used, so data bytes
         ' are packed back to back.
         For pos = startPos To endRecPos
@@ -483,7 +470,6 @@ Module ModConvFmts
         Dim foundHeader As Boolean
         Dim binData As Byte()
         Dim startPos As Integer
-        Dim downersn8 As String
         Dim strNullsFound As String
         Dim strx As String
         Dim strHeader As String = "S00B00004441544120492F4FF3" & vbCrLf
@@ -523,7 +509,6 @@ Module ModConvFmts
         startPos = 0 + leadingBytes 'byte offset of line
         If foundHeader Then startPos = startPos + 28
         lastPos = sdataLen - 1 - 12
-        downersn8 = ""
         For pos = startPos To lastPos
             strx = Convert.ToChar(sdata(pos + 2)) & Convert.ToChar(sdata(pos + 3))
             ' Only the S1 layout is handled: the count minus 2 address bytes and 1 checksum byte.
@@ -684,7 +669,6 @@ Module ModConvFmts
         Dim offsetChars As Integer
         Dim recPos As Integer
         Dim strSep As String
-        Dim strVal(7) As String
         Dim fullRecords As Integer
         Dim partlyFilld As Integer
         Dim hexPair As String
@@ -825,7 +809,6 @@ Module ModConvFmts
         Dim partlyFilld As Integer
         Dim strList As Char()
         Dim recLen As Integer
-        Dim strDis(7) As String
         Dim asciiToHex() As Byte
         Dim recBytes As Integer
         Dim recOffset As Integer
@@ -962,7 +945,6 @@ Module ModConvFmts
         Dim fieldOfs As Integer
         Dim chkSum16 As Integer
         Dim hdrChars, recStartChars As Char()
-        Dim hdr87(7) As String
         Dim asciiStrtSeq, recType, recStart, hexPair As String
         Dim asciiEndSeq As String
         Dim fullRecLen, i, j As Integer
@@ -1107,7 +1089,6 @@ Module ModConvFmts
         Dim recLen As Integer
         Dim recIdx, byteIdx, recPos, recOffset, dataLen, partlyFilld, totalLen, totRecords, lenOfRec82, chkSum, i, j As Integer
         Dim hdrChars, endChars, recStartChars As Char()
-        Dim strTom2(7) As String
         Dim asciiStrtSeq, asciiEndSeq, recStart, byteOffset, hexPair As String
         Dim fullRecLen As Integer
 

@@ -8,7 +8,6 @@ Module Mod_FileFmt
         Dim intCnt As Integer
         Dim i As Integer
         Dim intCharCnt As Integer
-        Dim intBlockSize As Integer
         Dim strBlockSize As String
         Dim strFileFormat As String
         strFileFormat = ""
@@ -68,15 +67,10 @@ Module Mod_FileFmt
 
     Sub Check_JEDEC_Format(ByVal intFileLength, ByVal returnvalue)
         Dim intCnt As Integer
-        Dim i As Integer
-        Dim j As Integer
-        Dim strBlockSize As String
         Dim strFileFormat As String = ""
         Dim offset As Integer
 
         Dim k As Integer
-        Dim intSpace As Integer
-        Dim intspaceCnt As Integer
 
         offset = 5
 
@@ -153,14 +147,8 @@ Module Mod_FileFmt
 
     Sub Check_ASCIIOctal_Format(ByVal intFileLength, ByVal returnvalue)
         Dim intCnt As Integer
-        Dim intTmp1 As Integer
-        Dim intTmp2 As Integer
-        Dim intTmp3 As Integer
-        Dim i As Integer
-        Dim j As Integer
         Dim k As Integer
         Dim ptrLstRecStart As Integer
-        Dim LstRecStatus As Integer
         Dim deccharCnt As Integer
         Dim octtoDec As Integer
         Dim intsizetoBytes As Integer
@@ -175,8 +163,6 @@ Module Mod_FileFmt
         Dim ptrEndMark As Integer
         Dim tmpCode As Integer
         Dim ptrStartChar As Integer
-        Dim staAddrPart As String
-        Dim chkAddr As String
         strSpecChar(0) = "Space [30]"
         strSpecChar(1) = "Percent [31]"
         strSpecChar(2) = "Apostrophe [32]"
@@ -321,15 +307,12 @@ Module Mod_FileFmt
         Dim intCnt As Integer
         Dim intCharCnt As Integer
         Dim intBlockSize As Integer
-        Dim intOffsetAf As Integer
         Dim intGapSize As Integer
         Dim ptrFirstX As Integer
-        Dim j As Integer
         Dim ptrEndStar As Integer
         Dim strBlockSize As String
         Dim strFileFormat As String = ""
         Dim SIXxx() As Integer = {&H53, &H30, &H30, &H30, &H30}
-        Dim tmpCode As Integer
         strBlockSize = ""
         ' The Else exits on the first position that fails, so only index 0 is ever tested.
         For intCnt = 0 To intFileLength - 1
@@ -393,7 +376,6 @@ Module Mod_FileFmt
         Dim intCnt As Integer
         Dim i As Integer
         Dim intCharCnt As Integer
-        Dim intBlockSize As Integer
         Dim strBlockSize As String
         Dim strFileFormat As String = ""
         Dim strStartChar As String = ""
@@ -490,13 +472,8 @@ Module Mod_FileFmt
     Sub Check_ASCIIHex_Format(ByVal intFileLength, ByVal returnvalue)
         Dim intCnt As Integer
         Dim ptrSavedStart As Integer
-        Dim intTmp2 As Integer
-        Dim intTmp3 As Integer
-        Dim i As Integer
-        Dim j As Integer
         Dim k As Integer
         Dim ptrLstRecStart As Integer
-        Dim LstRecStatus As Integer
         Dim deccharCnt As Integer
         Dim hexCnt2 As Integer
         Dim intCharCnt As Integer
@@ -511,8 +488,6 @@ Module Mod_FileFmt
         Dim ptrEndMark As Integer
         Dim tmpCode As Integer
         Dim ptrStartChar As Integer
-        Dim staAddrPart As String
-        Dim chkAddr As String
         Dim AddrValue As Integer
 
         strSpecChar(0) = "Space [50]"
@@ -729,7 +704,6 @@ Module Mod_FileFmt
 
     Sub Check_ExtTEKHEx_Format(ByVal intFileLength, ByVal returnvalue)
         Dim intCnt As Integer
-        Dim intCharCnt As Integer
         Dim intBlockSize As Integer
         Dim intLastCount As Integer
         Dim intLastAddr As Integer
@@ -810,7 +784,6 @@ Module Mod_FileFmt
     Sub Check_TEKHEx_Format(ByVal intFileLength, ByVal returnvalue)
         Dim intCnt As Integer
         Dim intBlockSize As Integer
-        Dim intGapSize As Integer
         Dim intRecSize As Integer
         Dim intLastCount As Integer
         Dim intLastAddr As Integer
@@ -870,7 +843,6 @@ Module Mod_FileFmt
     Sub Check_MOSTech_Format(ByVal intFileLength, ByVal returnvalue)
         Dim intCnt As Integer
         Dim intBlockSize As Integer
-        Dim intGapSize As Integer
         Dim intRecSize As Integer
         Dim intLastCount As Integer
         Dim intLastAddr As Integer
@@ -930,8 +902,6 @@ Module Mod_FileFmt
         Dim intLastCount As Integer
         Dim intLastAddr As Integer
         Dim intBlockSize As Integer
-        Dim strphyPartB As String
-        Dim strphyPartA As String
         Dim strLastAddr As String
         Dim strLastCount As String
         Dim strBlockSize As String
@@ -988,14 +958,8 @@ Module Mod_FileFmt
         Dim intCnt As Integer
         Dim intLastCount As Integer
         Dim intLastAddr As Integer
-        Dim intphyPartX As Integer
-        Dim intphyPartY As Integer
         Dim intBlockSize As Integer
         Dim intRecSize As Integer
-        Dim strphyPartA As String
-        Dim strphyPartB As String
-        Dim strphyPartY As String
-        Dim strphyPartX As String
         Dim strBlockSize As String
         Dim strLastAddr As String
         Dim strLastCount As String
@@ -1148,8 +1112,6 @@ Module Mod_FileFmt
 
     Sub Check_Spectrum_Format(ByVal intFileLength As Integer, ByVal returnvalue() As Byte)
         Dim intCnt As Integer
-        Dim intphyPartA As Integer
-        Dim intphyPartB As Integer
         Dim intBlockSize As Integer
         Dim ptrStart As Integer = 0
         Dim strFileFormat As String
@@ -1248,9 +1210,6 @@ Module Mod_FileFmt
         Dim intSecondAddr As Integer = 0
         Dim strLastRec As String = ""
         Dim intSizeLastAddrRec As Integer = 0
-        Dim ptrStart As Integer
-        Dim ptrEnd As Integer
-        Dim strGapSize As String
         Dim myfoundIndex As Integer
 
         strCmdStatus = "Not Found"
@@ -1335,11 +1294,8 @@ Module Mod_FileFmt
 
     Sub Check_Motorola_Format(ByVal intFileLength As Integer, ByVal returnvalue() As Byte)
         Dim intCnt As Integer
-        Dim intregA As Integer
         Dim intLastAddr As Integer
         Dim intmemoryByte As Integer
-        Dim intrecordLength As Integer
-        Dim intRecSize As Integer
         Dim intLastRecBytes As Integer
         Dim intcharCnt As Integer
         Dim intaddrType As Integer
@@ -1347,9 +1303,7 @@ Module Mod_FileFmt
         Dim ptrSignOff As Integer
         Dim blnS3Found As Boolean
         Dim blnS2Found As Boolean
-        Dim StrRecStartAddr As Integer
         Dim strBlockSize As String
-        Dim strGapSize As String
         Dim strphyPartA As String
         Dim strFileFormat As String = ""
         Dim StrRecCount As String
@@ -1358,15 +1312,10 @@ Module Mod_FileFmt
         Dim intBlockSize As Integer
         Dim tmpStr1 As String
         Dim StrAddr As String
-        Dim staAddrtoDec As String
-        Dim endAddrtoDec As String
-        Dim HexCnt As Integer
         Dim intCnt3 As Integer
         Dim Evidence() As Byte = {&H35, 30, 30, &H2A, 30, 30, 30, 30, &H22, _
         &H22, &H22, &H1F, &H23, &H22, &H22, &H1F, &H20, 30, _
         &H22, &H27, &H20, &H2E, &H22, &H2E, &H2E, &H21}
-        Dim EvidenceFound As Boolean
-        Dim cntEfound As Integer
         tmpStr = ""
         For intCnt = 0 To intFileLength - 2
             ' An S0 header has its count at +2..+3. It is accepted only when CR LF follows

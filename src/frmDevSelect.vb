@@ -82,7 +82,7 @@ Public Class frmDevSelect
         Dim bnSVcalc As Boolean = False
         Dim bDupls As Boolean = True
         Dim CurLine As String()
-        Dim i, j, k, l As Integer
+        Dim j, k, l As Integer
         Dim Lines() As String = System.IO.File.ReadAllLines(DevFileName)
         FileLength = Lines.Length
         ' Rows and columns start at 1, and row and column 0 stay unused. Columns: 2 maker, 4 P/N,

@@ -170,7 +170,7 @@ Public Class frmFindDevice
             Using objReader As New StreamReader(strFileName)
                 ' Set before the scan so it remains when no line matches.
                 txtArraySize.Text = "Not Found in Wall Chart"
-                Dim strLine, strArraybyte, strPart As String
+                Dim strLine, strPart As String
                 Do While objReader.EndOfStream = False
                     'Read a line of the file
                     strLine = objReader.ReadLine

@@ -110,8 +110,6 @@ Public Class frmHexEdit
     'Process any changes in presets and disallow any touch to "space" (caused by cursor movements).
     Private Sub rtbHexTbl_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles rtbHexTbl.KeyDown
         Dim strchar As String
-        Dim strCharBefore As String
-        Dim strCharAfter As String
         ' skip over any "space"
         If rtbHexTbl.SelectionStart < Len(rtbHexTbl.Text) - 2 And (e.KeyCode = Keys.Right Or e.KeyCode = Keys.Space Or e.KeyCode = Keys.Return) Then
             ' Looks at the character after the caret. If it is the separating space the caret

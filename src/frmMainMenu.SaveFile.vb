@@ -165,7 +165,6 @@ Partial Public Class frmMainMenu
         Dim bytesOfData As Integer
         Dim index As Integer
         Dim data() As Byte
-        Dim strBlockSize As String
         Dim strTail As String
         ' SaveFile sets strFileName and strPath. Cancelling there aborts before any command is
         ' sent to the programmer.

@@ -19,7 +19,6 @@ Public Class frmXlateFormat
     Private Sub btnConvert_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnConvert.Click
         Dim i As Integer
         Dim i16 As Integer
-        Dim buffer104 As Byte
         Dim MenuRecLen As String
 
         If (rbSrc10.Checked And rbCopy10.Checked) Or (rbSrc16.Checked And rbCopy16.Checked) Or _
