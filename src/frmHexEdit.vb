@@ -408,8 +408,8 @@ Public Class frmHexEdit
         ' btnSave.Enabled doubles as the unsaved-changes flag, here and in the paging handlers.
         If btnSave.Enabled Then
             Dim response As String = CStr(MsgBox("There are unsaved changes!" & vbNewLine & vbNewLine & "Ignore changes and exit now?", MsgBoxStyle.Question + vbYesNo))
-            ' CStr of the result gives its number, and 7 is MsgBoxResult.No.
-            If response = 7 Then Exit Sub       'Don't exit
+            ' CStr of the result gives its number, which compares with vbNo as a number.
+            If response = vbNo Then Exit Sub       'Don't exit
         End If
 
         Close() :               'End the dialog; the main menu then removes it from memory
@@ -431,7 +431,7 @@ Public Class frmHexEdit
         If btnSave.Enabled Then
             Dim response As String = CStr(MsgBox("There are unsaved changes!" & vbNewLine & vbNewLine & _
                                                   " Proceed to different block without saving", MsgBoxStyle.Question + vbYesNo))
-            If response = 7 Then Exit Sub
+            If response = vbNo Then Exit Sub
         End If
         SetButtonStates()
         bFirstEnabled = False : bNextEnabled = False : bBackEnabled = False : bLastEnabled = False
@@ -457,7 +457,7 @@ Public Class frmHexEdit
         btn = sender
         If btnSave.Enabled Then
             Dim response As String = CStr(MsgBox("Ignore changes and proceed to different block?", MsgBoxStyle.Question + vbYesNo))
-            If response = 7 Then Exit Sub
+            If response = vbNo Then Exit Sub
         End If
         bFirstEnabled = False : bNextEnabled = False : bBackEnabled = False : bLastEnabled = False
         bExitEnabled = False
@@ -487,7 +487,7 @@ Public Class frmHexEdit
     Private Sub btnBack_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBack.Click
         If btnSave.Enabled Then
             Dim response As String = CStr(MsgBox("Ignore changes and proceed to different block?", MsgBoxStyle.Question + vbYesNo))
-            If response = 7 Then Exit Sub
+            If response = vbNo Then Exit Sub
         End If
         bFirstEnabled = False : bNextEnabled = False : bBackEnabled = False : bLastEnabled = False
         bExitEnabled = False : bSaveEnabled = False
@@ -512,7 +512,7 @@ Public Class frmHexEdit
     Private Sub btnLast_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLast.Click
         If btnSave.Enabled Then
             Dim response As String = CStr(MsgBox("Ignore changes and proceed to different block?", MsgBoxStyle.Question + vbYesNo))
-            If response = 7 Then Exit Sub
+            If response = vbNo Then Exit Sub
         End If
         bFirstEnabled = False : bNextEnabled = False : bBackEnabled = False : bLastEnabled = False
         bExitEnabled = False : bSaveEnabled = False

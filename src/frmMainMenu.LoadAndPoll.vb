@@ -207,13 +207,13 @@ Partial Public Class frmMainMenu
 
         Beep()
         UserResponse = MsgBox("Do you wish to save current settings, or Cancel closing?", QuestionYNCancel, "Form Closing")
-        ' 6 is Yes, the only answer that saves.
-        If UserResponse = 6 Then
+        ' Yes is the only answer that saves.
+        If UserResponse = vbYes Then
             btnSaveSettings_Click(sender, e)
         End If
 
-        ' 2 is Cancel, which keeps the form open. No closes without saving.
-        If UserResponse = 2 Then
+        ' Cancel keeps the form open. No closes without saving.
+        If UserResponse = vbCancel Then
             e.Cancel = True
         Else
             bClosePL2260 = True
@@ -364,9 +364,9 @@ Partial Public Class frmMainMenu
                         Else
                             strModelCodeReceived = MsgBox("Yes = Keep displayed block size! " & strTemp & vbCrLf & vbCrLf _
                                                            & "No = Full Device block size is restored after current operation! " & strTemp2, vbQuestion + vbYesNo, "Block Size?")
-                            ' 7 is the No result, which replaces the user's block size with the
+                            ' No replaces the user's block size with the
                             ' full device size.
-                            If strModelCodeReceived = 7 Then txtBlockSize.Text = strTemp2
+                            If strModelCodeReceived = vbNo Then txtBlockSize.Text = strTemp2
                         End If
                     End If
 

@@ -286,8 +286,8 @@ Partial Public Class frmMainMenu
             Beep()
             UserResponse = MsgBox("Caution! This will enable the Security Fuse." & vbCrLf & vbCrLf & _
                                   "Click 'OK' to proceed, or 'Cancel' to abort.", CriticalOKCancel, "Security Fuse")
-            ' MsgBox returns 1 for OK; any other answer unchecks the fuse box again.
-            If UserResponse <> 1 Then chkSecFuse.Checked = False
+            ' Any answer but OK unchecks the fuse box again.
+            If UserResponse <> vbOK Then chkSecFuse.Checked = False
         End If
     End Sub
 
@@ -308,7 +308,7 @@ Partial Public Class frmMainMenu
                                   "Must click on 'Establish/Test Connection' again, " & vbCrLf & _
                                   "or Cancel to change back.", CriticalOKCancel)
             ' MsgBox returns 2 for Cancel.
-            If UserResponse = 2 Then
+            If UserResponse = vbCancel Then
                 Select Case SerialPort1.BaudRate
                     Case "9600" : rbtBaud9600.Checked = True
                     Case "19200" : rbtBaud19200.Checked = True
@@ -337,7 +337,7 @@ Partial Public Class frmMainMenu
         Beep()
         UserResponse = MsgBox("Selected Serial Port has changed or has been deselected." & vbCrLf & _
                               "Must click on 'Establish/Test Connection' again, or Cancel.", CriticalOKCancel)
-        If UserResponse = 2 Then
+        If UserResponse = vbCancel Then
             ' Restoring the selection fires this handler again, which then ends at the comport
             ' check because the selection matches.
             lbxCOMMPort.SelectedItem = comport
@@ -377,7 +377,7 @@ Partial Public Class frmMainMenu
         Beep()
         UserResponse = MsgBox("Makes composite, interleaved files from two user specified files." & vbCrLf & _
                               "Enter one File at a time, or Cancel to abort.", InfoOKCancel, "File + File")
-        If UserResponse = 2 Then Exit Sub
+        If UserResponse = vbCancel Then Exit Sub
         OpenFile("X")    'The X "forces the user to enter the name of a file to open
         If strFileStatus = "Cancel" Then Exit Sub
         Dim strFileName1, strNameOnly1, strNameOnly2, strExtension As String
@@ -405,7 +405,7 @@ Partial Public Class frmMainMenu
             Dim strNotEqual As String = "Number of bytes not same: " & intLen1 & " vs " & intLen2 & vbCrLf
             UserResponse = MsgBox(strNotEqual & "Continue?", QuestionYN)
             ' MsgBox returns 6 for Yes.
-            If UserResponse <> 6 Then Exit Sub
+            If UserResponse <> vbYes Then Exit Sub
             If intLen2 < intLen1 Then intLen1 = intLen2
         End If
         ' The full path and file name are compared, so the same name in two different folders
@@ -413,7 +413,7 @@ Partial Public Class frmMainMenu
         If strFileName1 = strFileName Then
             Beep()
             UserResponse = MsgBox("Same files were selected!" & vbCrLf & "Continue?", QuestionYN)
-            If UserResponse <> 6 Then Exit Sub
+            If UserResponse <> vbYes Then Exit Sub
         End If
         If chkShowInfo.Checked Then
             Beep()
@@ -422,7 +422,7 @@ Partial Public Class frmMainMenu
             UserResponse = MsgBox(strInfo & vbCrLf & _
                                  "Or Cancel to abort.", _
                                  InfoOKCancel, "File + File")
-            If UserResponse = 2 Then Exit Sub
+            If UserResponse = vbCancel Then Exit Sub
         End If
         Dim DataNew() As Byte
         ' The output is twice the shorter file's length (intLen1), and both loops take their count
