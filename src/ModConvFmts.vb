@@ -3,41 +3,41 @@ Module ModConvFmts
     Public Function Remove_LeadingEndingChars(ByVal sdata As Byte())
         Dim datlen As Integer             'last index of the data that is kept
         Dim strippedDatablocks As Integer 'count of stripped bytes
-        Dim hd As Integer                 'first index checked for the 50 start nulls
-        Dim leadingbrs As String
-        Dim lftS As String
-        Dim rStt50 As Integer
-        Dim imi_2 As Integer
+        Dim startNullsPos As Integer      'first index checked for the 50 start nulls
+        Dim strSummary As String
+        Dim strFmtPrefix As String
+        Dim startNullIdx As Integer
+        Dim endNullIdx As Integer
 
         ' Shorter input is returned unchanged. The scans below read up to 51 bytes from the start
         ' and 53 from the end.
         If sdata.Length < 51 Then Return sdata
 
-        Dim bbl As String = ""
+        Dim strInitialChar As String = ""
         Dim strippedRecs As String = "Removed "  'strings to document stripped or removed data
         datlen = sdata.Length - 1
         strippedDatablocks = 0
-        lftS = Left(frmMainMenu.txtIOFormat.Text, 2)
-        hd = 0       'starting is zero!
-        hd = 0
+        strFmtPrefix = Left(frmMainMenu.txtIOFormat.Text, 2)
+        startNullsPos = 0       'starting is zero!
+        startNullsPos = 0
         ' A single leading LF or CR moves the 50-null check on by one byte.
         If sdata(0) = 10 Then
-            hd = 1
-            bbl = "initial LF, "
+            startNullsPos = 1
+            strInitialChar = "initial LF, "
         ElseIf sdata(0) = 13 Then
-            hd = 1
-            bbl = "initial CR, "
+            startNullsPos = 1
+            strInitialChar = "initial CR, "
         End If
-        strInitialNulls50 = bbl & "50 Start Nulls, CR, LF, "
+        strInitialNulls50 = strInitialChar & "50 Start Nulls, CR, LF, "
         ' The marker text doubles as the found flag: any nonzero byte clears it, and empty means
         ' not found.
-        For rStt50 = hd To hd + 49
-            If sdata(rStt50) <> 0 Then strInitialNulls50 = ""
-        Next rStt50
+        For startNullIdx = startNullsPos To startNullsPos + 49
+            If sdata(startNullIdx) <> 0 Then strInitialNulls50 = ""
+        Next startNullIdx
         If strInitialNulls50 <> "" Then
             ' Start nulls are reported as removed only when the I/O format text begins with "16".
             ' Otherwise the flag is cleared and they are kept.
-            If lftS <> "16" Then
+            If strFmtPrefix <> "16" Then
                 frmStrtEndNulls.txtStartNulls.Text = frmStrtEndNulls.txtStartNulls.Text & " Yes, kept!"
                 strInitialNulls50 = ""
             Else
@@ -74,9 +74,9 @@ Module ModConvFmts
         strEnding50Nulls = "50 Nulls, "
         ' This checks the 50 bytes ending at datlen, which already sits before the terminator when
         ' one was found.
-        For imi_2 = datlen - 49 To datlen
-            If sdata(imi_2) <> 0 Then strEnding50Nulls = ""
-        Next imi_2
+        For endNullIdx = datlen - 49 To datlen
+            If sdata(endNullIdx) <> 0 Then strEnding50Nulls = ""
+        Next endNullIdx
         ' End nulls are dropped only together with a found terminator.
         If strEnding50Nulls <> "" And strEndingTerm <> "" Then
             ' ending 50 removed, a gap within the remaining data is not checked!
@@ -88,7 +88,7 @@ Module ModConvFmts
             frmStrtEndNulls.txtEndNulls.Text = frmStrtEndNulls.txtEndNulls.Text & " None!"
         End If
 
-        leadingbrs = frmStrtEndNulls.txtStartNulls.Text & ", " & frmStrtEndNulls.txtEndNulls.Text & ", " & frmStrtEndNulls.txtTerm.Text
+        strSummary = frmStrtEndNulls.txtStartNulls.Text & ", " & frmStrtEndNulls.txtEndNulls.Text & ", " & frmStrtEndNulls.txtTerm.Text
         ' This lets the form text updates above repaint.
         Application.DoEvents()
         ' Indexes 0 to datlen are kept. Example: 1000 bytes with the terminator and end nulls give
@@ -99,45 +99,39 @@ Module ModConvFmts
     End Function
 
     Public Function Convert10_To_16(ByVal sdata As Byte())
-        Dim ld As String = ""
-        Dim sTrg As String = ""
-        Dim i As String = ""
-        Dim strs As String = ""
-
-        Dim stuffwb As Byte()
-        Dim sdatlenz As Integer = 0
-        Dim intarrdim1 As Integer = 0
+        Dim dataCopy As Byte()
+        Dim sdataLen As Integer = 0
         Dim strippedDatablocks As Integer = 0
-        Dim bytesInAddy As Integer    'leading nulls, LF and CR
-        Dim tstr As Integer           'header length ahead of the data
-        Dim slLha As Integer          'trailing bytes after the data
-        Dim ssda As Integer
-        Dim bfb6 As Integer           'data LESS start and END bytes
-        Dim ida6 As Integer           'loop controller
+        Dim leadingBytes As Integer   'leading nulls, LF and CR
+        Dim headerLen As Integer      'header length ahead of the data
+        Dim trailerLen As Integer     'trailing bytes after the data
+        Dim leadIdx As Integer
+        Dim dataLen As Integer        'data LESS start and END bytes
+        Dim idx As Integer            'loop controller
 
-        sdatlenz = sdata.Length
-        bytesInAddy = 0
+        sdataLen = sdata.Length
+        leadingBytes = 0
         ' This counts leading 0, LF and CR bytes up to the first other byte.
-        For ssda = 0 To sdatlenz - 1
-            If sdata(ssda) = 0 Or sdata(ssda) = 10 Or sdata(ssda) = 13 Then bytesInAddy = bytesInAddy + 1 Else Exit For
-        Next ssda
-        If sdatlenz >= (65536 + bytesInAddy) Then tstr = 15 : strippedDatablocks = strippedDatablocks + 15 Else tstr = 11 : strippedDatablocks = strippedDatablocks + 11
+        For leadIdx = 0 To sdataLen - 1
+            If sdata(leadIdx) = 0 Or sdata(leadIdx) = 10 Or sdata(leadIdx) = 13 Then leadingBytes = leadingBytes + 1 Else Exit For
+        Next leadIdx
+        If sdataLen >= (65536 + leadingBytes) Then headerLen = 15 : strippedDatablocks = strippedDatablocks + 15 Else headerLen = 11 : strippedDatablocks = strippedDatablocks + 11
         'header is 15 if the hex addy is > 65536 due to 4b rather than 2b addys
-        slLha = 4
+        trailerLen = 4
         ' Example: 100 bytes with 3 leading bytes, an 11-byte header and a 4-byte trailer give 82
         ' bytes, copied from index 14 to 95.
-        bfb6 = sdatlenz - bytesInAddy - tstr - slLha
+        dataLen = sdataLen - leadingBytes - headerLen - trailerLen
 
-        ' stuffwb gets one spare element, and sdata is resized to exactly bfb6 bytes. Input of
+        ' dataCopy gets one spare element, and sdata is resized to exactly dataLen bytes. Input of
         ' exactly the leading, header and trailer bytes gives an empty result.
-        ReDim stuffwb(bfb6)
-        For ida6 = 0 To bfb6 - 1
-            stuffwb(ida6) = sdata(ida6 + bytesInAddy + tstr)   'index to hex data after the header
-        Next ida6
-        ReDim sdata(bfb6 - 1)
-        For ida6 = 0 To bfb6 - 1
-            sdata(ida6) = stuffwb(ida6)
-        Next ida6
+        ReDim dataCopy(dataLen)
+        For idx = 0 To dataLen - 1
+            dataCopy(idx) = sdata(idx + leadingBytes + headerLen)   'index to hex data after the header
+        Next idx
+        ReDim sdata(dataLen - 1)
+        For idx = 0 To dataLen - 1
+            sdata(idx) = dataCopy(idx)
+        Next idx
 
         Return sdata
 
@@ -145,406 +139,397 @@ Module ModConvFmts
 
     Public Function Convert16_TO_10(ByVal returnValue As Byte())
         Dim i As Integer
-        Dim rLa As Byte()
-        Dim rLb(7) As String
-        Dim rLc As Byte()
-        ReDim rLc(1)
-        rLc(0) = 0
-        rLc(1) = 0
+        Dim lenBlock As Byte()
 
-        Dim rLdd As Byte()
-        ReDim rLdd(5)
-        rLdd(0) = &H8
-        rLdd(1) = &H1C
-        rLdd(2) = &H2A
-        rLdd(3) = &H49
-        rLdd(4) = &H8
-        rLdd(5) = &H0
+        Dim startSeqShort As Byte()
+        ReDim startSeqShort(5)
+        startSeqShort(0) = &H8
+        startSeqShort(1) = &H1C
+        startSeqShort(2) = &H2A
+        startSeqShort(3) = &H49
+        startSeqShort(4) = &H8
+        startSeqShort(5) = &H0
 
-        Dim bcsrt As Byte()
-        ReDim bcsrt(5)       'Array values start at 0
-        bcsrt(0) = &H8
-        bcsrt(1) = &H1C
-        bcsrt(2) = &H3E
-        bcsrt(3) = &H6B
-        bcsrt(4) = &H8
-        bcsrt(5) = &H0
-        Dim rstnum As Byte()
-        ReDim rstnum(5)
+        Dim startSeqLong As Byte()
+        ReDim startSeqLong(5)       'Array values start at 0
+        startSeqLong(0) = &H8
+        startSeqLong(1) = &H1C
+        startSeqLong(2) = &H3E
+        startSeqLong(3) = &H6B
+        startSeqLong(4) = &H8
+        startSeqLong(5) = &H0
+        Dim startSeq As Byte()
+        ReDim startSeq(5)
         Dim lenhex As String     'data length as 8 hex digits
-        Dim sdl2 As Integer      'data length
-        Dim rnum As Integer      'length of the length block
+        Dim dataLen As Integer   'data length
+        Dim lenBytes As Integer  'length of the length block
         Dim chckSumStr As String
 
-        sdl2 = returnValue.Length
+        dataLen = returnValue.Length
         ' The length becomes eight hex digits, and each digit is stored as its value in one byte.
         ' Example: 300 bytes give "0000012C", and the short form keeps the last four as 0, 1, 2,
         ' 12, then 255.
-        lenhex = Hex(sdl2)
+        lenhex = Hex(dataLen)
         lenhex = lenhex.PadLeft(8, "0")
-        ReDim rLa(8)
+        ReDim lenBlock(8)
         ' Below 65536 the length fits four digits, so the block is 4 digits plus the 255 marker;
         ' otherwise it is 8 digits plus 255. The 6-byte start sequence differs between the two
         ' forms.
-        If sdl2 < 65536 Then
-            rnum = 5
-            rstnum = rLdd
+        If dataLen < 65536 Then
+            lenBytes = 5
+            startSeq = startSeqShort
             For i = 0 To 3
-                rLa(i) = Convert.ToByte(Mid(lenhex, i + 5, 1), 16)
+                lenBlock(i) = Convert.ToByte(Mid(lenhex, i + 5, 1), 16)
             Next i
-            rLa(4) = 255
+            lenBlock(4) = 255
         Else
-            rnum = 9
-            rstnum = bcsrt
+            lenBytes = 9
+            startSeq = startSeqLong
             For i = 0 To 7
-                rLa(i) = Convert.ToByte(Mid(lenhex, i + 1, 1), 16)
+                lenBlock(i) = Convert.ToByte(Mid(lenhex, i + 1, 1), 16)
             Next i
-            rLa(8) = 255
+            lenBlock(8) = 255
         End If
         ' The last two characters of the checksum text go to the final byte, and the two before
         ' them to the byte ahead of it. Each pair is read as hex.
         chckSumStr = CStr(Sumcheck(returnValue))
-        ' The output is the data plus 6 start bytes, rnum length bytes, 2 zero bytes and 2
-        ' checksum bytes. Example: 300 data bytes with rnum 5 give 315 bytes, last index 314.
-        ReDim Preserve returnValue(sdl2 - 1 + 6 + rnum + 4)
-        returnValue(sdl2 - 1 + 6 + rnum + 4) = Convert.ToInt32(Right(chckSumStr, 2), 16)
+        ' The output is the data plus 6 start bytes, lenBytes length bytes, 2 zero bytes and 2
+        ' checksum bytes. Example: 300 data bytes with lenBytes 5 give 315 bytes, last index 314.
+        ReDim Preserve returnValue(dataLen - 1 + 6 + lenBytes + 4)
+        returnValue(dataLen - 1 + 6 + lenBytes + 4) = Convert.ToInt32(Right(chckSumStr, 2), 16)
 
         If Len(chckSumStr) = 4 Then
-            returnValue(sdl2 - 1 + 6 + rnum + 3) = Convert.ToInt32(Left(chckSumStr, 2), 16)
+            returnValue(dataLen - 1 + 6 + lenBytes + 3) = Convert.ToInt32(Left(chckSumStr, 2), 16)
         Else
-            returnValue(sdl2 - 1 + 6 + rnum + 3) = Convert.ToInt32(Mid(chckSumStr, (Len(chckSumStr) - 3), 2), 16)
+            returnValue(dataLen - 1 + 6 + lenBytes + 3) = Convert.ToInt32(Mid(chckSumStr, (Len(chckSumStr) - 3), 2), 16)
         End If
-        returnValue(sdl2 - 1 + 6 + rnum + 2) = 0
-        returnValue(sdl2 - 1 + 6 + rnum + 1) = 0
-        ' The data moves right by 6 + rnum to make room for the start sequence and length block.
+        returnValue(dataLen - 1 + 6 + lenBytes + 2) = 0
+        returnValue(dataLen - 1 + 6 + lenBytes + 1) = 0
+        ' The data moves right by 6 + lenBytes to make room for the start sequence and length block.
         ' Stepping downward reads each byte before the overlapping move overwrites it, so this
         ' must run before anything is written to the front.
-        For i = sdl2 - 1 + 6 + rnum To 6 + rnum Step -1
-            returnValue(i) = returnValue(i - (6 + rnum))
+        For i = dataLen - 1 + 6 + lenBytes To 6 + lenBytes Step -1
+            returnValue(i) = returnValue(i - (6 + lenBytes))
         Next i
-        For i = 6 To (6 + rnum) - 1
-            returnValue(i) = rLa(i - 6)
+        For i = 6 To (6 + lenBytes) - 1
+            returnValue(i) = lenBlock(i - 6)
         Next i
 
         ' The start sequence goes in last, once the data has moved clear of indexes 0 to 5.
         For i = 0 To 5
-            returnValue(i) = rstnum(i)
+            returnValue(i) = startSeq(i)
         Next i
         Return returnValue
 
     End Function
 
     Public Function Convert87_TO_16(ByVal sdata As Byte())
-        Dim imi_3a As Integer        'position of the end record
-        Dim imi2 As Integer          'output counter
-        Dim imifire87 As Integer     'data bytes in the record
-        Dim imi_11 As Integer
-        Dim imi5 As Integer          'address chars of the record type
-        Dim imi_18 As Object         'leading nulls, LF and CR
+        Dim endRecPos As Integer     'position of the end record
+        Dim outCnt As Integer        'output counter
+        Dim dataBytes As Integer     'data bytes in the record
+        Dim pos As Integer
+        Dim addrChars As Integer     'address chars of the record type
+        Dim leadingBytes As Object   'leading nulls, LF and CR
         Dim s0Pos As Integer
-        Dim imi_14 As Integer
-        Dim sdatlenz As Integer
-        Dim foundSt87 As Boolean
-        Dim stuffi8 As Byte()
-        Dim imi8 As Integer
-        Dim downersn8 As String
+        Dim dataOfs As Integer
+        Dim sdataLen As Integer
+        Dim foundHeader As Boolean
+        Dim binData As Byte()
+        Dim startPos As Integer
         Dim srchEnd_16, srchEnd_S8, srchEnd_24 As String
         Dim strx As String
-        Dim scs87 As String = "S00B00004441544120492F4FF3" & vbCrLf
+        Dim strHeader As String = "S00B00004441544120492F4FF3" & vbCrLf
 
         srchEnd_16 = "S9030000FC" & vbCrLf
         srchEnd_S8 = "S804000000FB" & vbCrLf
         srchEnd_24 = "S70500000000FA" & vbCrLf
-        sdatlenz = sdata.Length
+        sdataLen = sdata.Length
         ' Each output byte uses two input characters, so the input length bounds the output.
-        ReDim stuffi8(sdatlenz)
-        imi_18 = 0
-        For imi_11 = 0 To sdatlenz - 1
-            If sdata(imi_11) = 0 Or sdata(imi_11) = 10 Or sdata(imi_11) = 13 Then imi_18 = imi_18 + 1 Else Exit For
-        Next imi_11
+        ReDim binData(sdataLen)
+        leadingBytes = 0
+        For pos = 0 To sdataLen - 1
+            If sdata(pos) = 0 Or sdata(pos) = 10 Or sdata(pos) = 13 Then leadingBytes = leadingBytes + 1 Else Exit For
+        Next pos
 
-        foundSt87 = False
+        foundHeader = False
         strx = ""
         ' The 28 characters after the leading bytes are compared with the expected S0 record and
         ' CR LF, so the input must hold at least that many.
-        For imi_11 = 0 To 27
-            strx = strx & Chr(sdata(CInt(imi_11 + imi_18)))
-        Next imi_11
-        If strx = scs87 Then foundSt87 = True
-        If Not foundSt87 Then
+        For pos = 0 To 27
+            strx = strx & Chr(sdata(CInt(pos + leadingBytes)))
+        Next pos
+        If strx = strHeader Then foundHeader = True
+        If Not foundHeader Then
             'look for any other S0 header record
-            For imi_11 = 0 To 50
-                If Chr(sdata(imi_11)) & Chr(sdata(imi_11 + 1)) = "S0" Then
-                    foundSt87 = True
-                    scs87 = "S0"
-                    s0Pos = imi_11 + 2
+            For pos = 0 To 50
+                If Chr(sdata(pos)) & Chr(sdata(pos + 1)) = "S0" Then
+                    foundHeader = True
+                    strHeader = "S0"
+                    s0Pos = pos + 2
                     Do
-                        scs87 = scs87 & Chr(sdata(s0Pos))
+                        strHeader = strHeader & Chr(sdata(s0Pos))
                         s0Pos = s0Pos + 1
                     Loop While sdata(s0Pos) <> 10
-                    scs87 = scs87 & Chr(sdata(s0Pos))
+                    strHeader = strHeader & Chr(sdata(s0Pos))
                     Exit For
                 End If
-            Next imi_11
+            Next pos
         End If
         strx = ""
         ' Only the last 112 bytes are searched for the end record, so the input must be at least
         ' that long.
-        For imi_11 = 112 To 1 Step -1
-            strx = strx & Chr(sdata(sdatlenz - imi_11))
-        Next imi_11
+        For pos = 112 To 1 Step -1
+            strx = strx & Chr(sdata(sdataLen - pos))
+        Next pos
 
         If InStr(strx, srchEnd_16) <> 0 Then '16 bit address type end
             ' InStr is 1-based, so 1 is taken off and the start of the 112-byte window is added to
             ' get an absolute index. Example: 1000 bytes and a match at 50 give index 937.
-            imi_3a = InStr(strx, srchEnd_16) - 1 + sdatlenz - 112
+            endRecPos = InStr(strx, srchEnd_16) - 1 + sdataLen - 112
         ElseIf InStr(strx, srchEnd_S8) <> 0 Then
-            imi_3a = InStr(strx, srchEnd_S8) - 1 + sdatlenz - 112
+            endRecPos = InStr(strx, srchEnd_S8) - 1 + sdataLen - 112
         ElseIf InStr(strx, srchEnd_24) <> 0 Then
-            imi_3a = InStr(strx, srchEnd_24) - 1 + sdatlenz - 112
+            endRecPos = InStr(strx, srchEnd_24) - 1 + sdataLen - 112
         Else
             Beep()
             MsgBox("End File record not found", CriticalOKOnly)
             End
         End If
 
-        imi8 = 0 + imi_18
+        startPos = 0 + leadingBytes
         'skip extra start bytes
-        If foundSt87 Then imi8 = imi8 + Len(scs87)
-        downersn8 = ""
+        If foundHeader Then startPos = startPos + Len(strHeader)
         ' Records are read in file order and their address fields are never used, so data bytes
         ' are packed back to back.
-        For imi_11 = imi8 To imi_3a
-            strx = Convert.ToChar(sdata(imi_11)) & Convert.ToChar(sdata(imi_11 + 1))
+        For pos = startPos To endRecPos
+            strx = Convert.ToChar(sdata(pos)) & Convert.ToChar(sdata(pos + 1))
             ' The address is 4 characters for S1, 6 for S2 and 8 for S3; any other type is read
             ' with 4.
-            imi5 = 4
+            addrChars = 4
 
-            If strx = "S2" Then imi5 = 6
-            If strx = "S3" Then imi5 = 8
+            If strx = "S2" Then addrChars = 6
+            If strx = "S3" Then addrChars = 8
 
-            strx = Convert.ToChar(sdata(imi_11 + 2)) & Convert.ToChar(sdata(imi_11 + 3))
+            strx = Convert.ToChar(sdata(pos + 2)) & Convert.ToChar(sdata(pos + 3))
             ' The count field covers the address bytes and the checksum byte, so both are
             ' subtracted. Example: S1 count 13 hex (19) gives 19 - 2 - 1 = 16 data bytes.
-            imifire87 = Convert.ToInt32(strx, 16) - imi5 / 2 - 1
-            For imi_14 = 0 To (2 * imifire87) - 2 Step 2
-                strx = Convert.ToChar(sdata(imi_11 + 4 + imi5 + imi_14))
-                strx = strx & Convert.ToChar(sdata(imi_11 + 4 + imi5 + 1 + imi_14))
-                stuffi8(imi2) = Convert.ToInt32(strx, 16)
-                imi2 = imi2 + 1
-            Next imi_14
+            dataBytes = Convert.ToInt32(strx, 16) - addrChars / 2 - 1
+            For dataOfs = 0 To (2 * dataBytes) - 2 Step 2
+                strx = Convert.ToChar(sdata(pos + 4 + addrChars + dataOfs))
+                strx = strx & Convert.ToChar(sdata(pos + 4 + addrChars + 1 + dataOfs))
+                binData(outCnt) = Convert.ToInt32(strx, 16)
+                outCnt = outCnt + 1
+            Next dataOfs
             ' This skips type 2, count 2, the address, the data characters, checksum 2 and CR LF
             ' 2, minus 1 because Next adds 1. Example: an S1 record with 16 data bytes advances 44
             ' characters.
-            imi_11 = imi_11 + 2 + 2 + imi5 + (2 * imifire87) + 2 + 2 - 1
+            pos = pos + 2 + 2 + addrChars + (2 * dataBytes) + 2 + 2 - 1
             ' Once the next record would start at or past the end record, the counter is parked
             ' there. Next then ends the walk without parsing the end record.
-            If imi_11 + 2 > imi_3a Then imi_11 = imi_3a
-        Next imi_11
-        ' imi2 becomes the last used index. With no data records it is -1, and both arrays come
+            If pos + 2 > endRecPos Then pos = endRecPos
+        Next pos
+        ' outCnt becomes the last used index. With no data records it is -1, and both arrays come
         ' back empty.
-        imi2 = imi2 - 1
-        ReDim Preserve stuffi8(imi2)
-        ReDim sdata(imi2)
-        For imi_11 = 0 To imi2
-            sdata(imi_11) = stuffi8(imi_11)
-        Next imi_11
+        outCnt = outCnt - 1
+        ReDim Preserve binData(outCnt)
+        ReDim sdata(outCnt)
+        For pos = 0 To outCnt
+            sdata(pos) = binData(pos)
+        Next pos
         Return sdata
 
     End Function
 
     Public Function Convert81_TO_16(ByVal sdata As Byte())
-        Dim imi_11, imi_14, imi5, imi_12a, imi_6 As Integer
+        Dim outCnt, dataOfs, addrChars, startPos, pos As Integer
         Dim strx As String = ""
-        Dim n8Enudat As Integer = 0
-        Dim s8sdatlenz81 As Integer
-        Dim stuffi8 As Byte()
+        Dim dataBytes As Integer = 0
+        Dim sdataLen As Integer
+        Dim binData As Byte()
 
-        s8sdatlenz81 = sdata.Length
-        ReDim stuffi8(s8sdatlenz81)
-        imi5 = 4
-        imi_14 = 0
-        imi_11 = 0
-        imi_12a = 0
+        sdataLen = sdata.Length
+        ReDim binData(sdataLen)
+        addrChars = 4
+        dataOfs = 0
+        outCnt = 0
+        startPos = 0
         'ignore header data up to the first semicolon
-        Do While Chr(sdata(imi_12a)) <> ";"
-            imi_12a = imi_12a + 1
+        Do While Chr(sdata(startPos)) <> ";"
+            startPos = startPos + 1
         Loop
-        For imi_6 = imi_12a To sdata.Length - 1
+        For pos = startPos To sdata.Length - 1
             ' A count of 00 marks the end record written by Convert16_TO_81 and ends the walk.
-            If Chr(sdata(imi_6 + 1)) & Chr(sdata(imi_6 + 2)) = "00" Then Exit For
-            strx = Convert.ToChar(sdata(imi_6 + 1)) & Convert.ToChar(sdata(imi_6 + 2))
-            n8Enudat = Convert.ToInt32(strx, 16)
+            If Chr(sdata(pos + 1)) & Chr(sdata(pos + 2)) = "00" Then Exit For
+            strx = Convert.ToChar(sdata(pos + 1)) & Convert.ToChar(sdata(pos + 2))
+            dataBytes = Convert.ToInt32(strx, 16)
             ' From the semicolon, the count sits at +1 and +2, then come four offset characters,
             ' and the data starts at +7.
-            For imi_14 = 1 To (2 * n8Enudat) Step 2
-                strx = Convert.ToChar(sdata(imi_6 + 2 + imi5 + imi_14))
-                strx = strx & Convert.ToChar(sdata(imi_6 + 2 + imi5 + imi_14 + 1))
-                stuffi8(imi_11) = Convert.ToInt32(strx, 16)  'hexnumber
-                imi_11 = imi_11 + 1
-            Next imi_14
+            For dataOfs = 1 To (2 * dataBytes) Step 2
+                strx = Convert.ToChar(sdata(pos + 2 + addrChars + dataOfs))
+                strx = strx & Convert.ToChar(sdata(pos + 2 + addrChars + dataOfs + 1))
+                binData(outCnt) = Convert.ToInt32(strx, 16)  'hexnumber
+                outCnt = outCnt + 1
+            Next dataOfs
             ' This lands inside the checksum, then the scan finds the next semicolon, so the
             ' checksum width and line ends need not be known. The input must reach a 00 record, or
             ' the scan runs past the end.
-            imi_6 = imi_6 + 2 + imi5 + 2 + (2 * n8Enudat) - 1
-            'n8Enudat = data bytes of the record
-            Do While Chr(sdata(imi_6 + 1)) <> ";"
-                imi_6 = imi_6 + 1
+            pos = pos + 2 + addrChars + 2 + (2 * dataBytes) - 1
+            'dataBytes = data bytes of the record
+            Do While Chr(sdata(pos + 1)) <> ";"
+                pos = pos + 1
             Loop
-        Next imi_6
-        imi_11 = imi_11 - 1
-        ReDim Preserve stuffi8(imi_11)
-        ReDim sdata(imi_11)   'set to equal file length marked by ;00
-        For imi_6 = 0 To imi_11
-            sdata(imi_6) = stuffi8(imi_6)
-        Next imi_6
+        Next pos
+        outCnt = outCnt - 1
+        ReDim Preserve binData(outCnt)
+        ReDim sdata(outCnt)   'set to equal file length marked by ;00
+        For pos = 0 To outCnt
+            sdata(pos) = binData(pos)
+        Next pos
 
         Return sdata
     End Function
 
     Public Function Convert83_TO_16(ByVal sdata As Byte())
-        Dim imi_6, imdl_14, imi_12, imi_3, imi3_28 As Integer
-        Dim stuffi8 As Byte()
-        Dim s8sdatlenz83 As Integer
+        Dim pos, dataPos, outCnt, addrChars, startPos As Integer
+        Dim binData As Byte()
+        Dim sdataLen As Integer
         Dim dataMarker As String = ":"
         Dim endMarker As String
         endMarker = ":00000001FF"
         Dim strx As String = ""
-        Dim crf87 As Integer = 0
+        Dim dataBytes As Integer = 0
 
-        s8sdatlenz83 = sdata.Length
-        ReDim stuffi8(s8sdatlenz83)
-        imi_3 = 4
-        imdl_14 = 0
-        imi_12 = 0   'output counter
-        imi3_28 = 0
+        sdataLen = sdata.Length
+        ReDim binData(sdataLen)
+        addrChars = 4
+        dataPos = 0
+        outCnt = 0   'output counter
+        startPos = 0
         'ignore header data up to the first colon
-        Do While Chr(sdata(imi3_28)) <> ":"
-            imi3_28 = imi3_28 + 1
+        Do While Chr(sdata(startPos)) <> ":"
+            startPos = startPos + 1
         Loop
-        For imi_6 = imi3_28 To sdata.Length - 1
-            If Chr(sdata(imi_6 + 7)) & Chr(sdata(imi_6 + 8)) = "01" Then Exit For  'end of file record
+        For pos = startPos To sdata.Length - 1
+            If Chr(sdata(pos + 7)) & Chr(sdata(pos + 8)) = "01" Then Exit For  'end of file record
             ' Types 02, 03 and 04 carry no data and are skipped. Their address values are not
             ' applied, so data is packed in file order.
-            If Chr(sdata(imi_6 + 7)) & Chr(sdata(imi_6 + 8)) = "02" Then
+            If Chr(sdata(pos + 7)) & Chr(sdata(pos + 8)) = "02" Then
                 ' The 16-character jump stays inside or just past these short records, and the
                 ' colon scan then finds the next one.
-                imi_6 = imi_6 + 8 * 2
-                Do While Chr(sdata(imi_6 + 1)) <> ":"
-                    imi_6 = imi_6 + 1
+                pos = pos + 8 * 2
+                Do While Chr(sdata(pos + 1)) <> ":"
+                    pos = pos + 1
                 Loop
-            ElseIf Chr(sdata(imi_6 + 7)) & Chr(sdata(imi_6 + 8)) = "03" Then
-                imi_6 = imi_6 + 8 * 2
-                Do While Chr(sdata(imi_6 + 1)) <> ":"
-                    imi_6 = imi_6 + 1
+            ElseIf Chr(sdata(pos + 7)) & Chr(sdata(pos + 8)) = "03" Then
+                pos = pos + 8 * 2
+                Do While Chr(sdata(pos + 1)) <> ":"
+                    pos = pos + 1
                 Loop
-            ElseIf Chr(sdata(imi_6 + 7)) & Chr(sdata(imi_6 + 8)) = "04" Then
-                imi_6 = imi_6 + 8 * 2
-                Do While Chr(sdata(imi_6 + 1)) <> ":"
-                    imi_6 = imi_6 + 1
+            ElseIf Chr(sdata(pos + 7)) & Chr(sdata(pos + 8)) = "04" Then
+                pos = pos + 8 * 2
+                Do While Chr(sdata(pos + 1)) <> ":"
+                    pos = pos + 1
                 Loop
             Else
-                strx = Convert.ToChar(sdata(imi_6 + 1)) & Convert.ToChar(sdata(imi_6 + 2))
-                crf87 = Convert.ToInt32(strx, 16)
+                strx = Convert.ToChar(sdata(pos + 1)) & Convert.ToChar(sdata(pos + 2))
+                dataBytes = Convert.ToInt32(strx, 16)
                 ' Data starts 9 characters after the colon: count 2, address 4, type 2.
-                For imdl_14 = imi_6 To imi_6 + (2 * crf87) - 2 Step 2
-                    strx = Convert.ToChar(sdata(imdl_14 + 1 + 2 + imi_3 + 2))
-                    strx = strx & Convert.ToChar(sdata(imdl_14 + 1 + 2 + imi_3 + 2 + 1))  'hexnumber
+                For dataPos = pos To pos + (2 * dataBytes) - 2 Step 2
+                    strx = Convert.ToChar(sdata(dataPos + 1 + 2 + addrChars + 2))
+                    strx = strx & Convert.ToChar(sdata(dataPos + 1 + 2 + addrChars + 2 + 1))  'hexnumber
 
-                    stuffi8(imi_12) = Convert.ToInt32(strx, 16)  'hexnumber
-                    imi_12 = imi_12 + 1
-                Next imdl_14
-                ' This lands on the last checksum character, and the scan leaves imi_6 + 1 on the
+                    binData(outCnt) = Convert.ToInt32(strx, 16)  'hexnumber
+                    outCnt = outCnt + 1
+                Next dataPos
+                ' This lands on the last checksum character, and the scan leaves pos + 1 on the
                 ' next colon so Next lands on it. The input must end with a 01 record.
-                imi_6 = imi_6 + 2 + imi_3 + 2 + (2 * crf87) + 2
-                Do While Chr(sdata(imi_6 + 1)) <> ":"
-                    imi_6 = imi_6 + 1
+                pos = pos + 2 + addrChars + 2 + (2 * dataBytes) + 2
+                Do While Chr(sdata(pos + 1)) <> ":"
+                    pos = pos + 1
                 Loop
             End If
-        Next imi_6
-        imi_12 = imi_12 - 1
-        ReDim Preserve stuffi8(imi_12)
-        ReDim sdata(imi_12)
-        For imi_6 = 0 To imi_12
-            sdata(imi_6) = stuffi8(imi_6)
-        Next imi_6
+        Next pos
+        outCnt = outCnt - 1
+        ReDim Preserve binData(outCnt)
+        ReDim sdata(outCnt)
+        For pos = 0 To outCnt
+            sdata(pos) = binData(pos)
+        Next pos
 
         Return sdata
     End Function
 
     Public Function Convert82_TO_16(ByVal sdata As Byte())
-        Dim imi2 As Integer          'output counter
-        Dim crf87b As Integer        'data bytes in the record
-        Dim imMa As Integer          'last position of the data records
-        Dim imi_11 As Integer
-        Dim nbytyad As Object        'offset of the data after the leading nulls
-        Dim imi_14 As Integer
-        Dim s8sdatlenz82 As Integer
-        Dim nullsFound As Boolean
-        Dim stuffi8 As Byte()
-        Dim imi8 As Integer
-        Dim downersn8 As String
-        Dim nsds As String
+        Dim outCnt As Integer        'output counter
+        Dim dataBytes As Integer     'data bytes in the record
+        Dim lastPos As Integer       'last position of the data records
+        Dim pos As Integer
+        Dim leadingBytes As Object   'offset of the data after the leading nulls
+        Dim dataOfs As Integer
+        Dim sdataLen As Integer
+        Dim foundHeader As Boolean
+        Dim binData As Byte()
+        Dim startPos As Integer
+        Dim strNullsFound As String
         Dim strx As String
-        Dim scs82 As String = "S00B00004441544120492F4FF3" & vbCrLf
+        Dim strHeader As String = "S00B00004441544120492F4FF3" & vbCrLf
         Dim endStr82 As String = "S9030000FC" & vbCrLf
 
-        s8sdatlenz82 = sdata.Length
-        ReDim stuffi8(s8sdatlenz82)
-        nsds = "True"
+        sdataLen = sdata.Length
+        ReDim binData(sdataLen)
+        strNullsFound = "True"
         ' The offset 52 skips 50 nulls plus CR and LF when all of the first 50 bytes are zero. Any
         ' nonzero byte there sets it to 0.
-        nbytyad = 52
+        leadingBytes = 52
         'check for the 50 leading nulls
-        For imi_11 = 0 To 49
-            If sdata(imi_11) <> 0 Then nsds = "False" : nbytyad = 0
-        Next imi_11
-        nullsFound = False
+        For pos = 0 To 49
+            If sdata(pos) <> 0 Then strNullsFound = "False" : leadingBytes = 0
+        Next pos
+        foundHeader = False
         strx = ""
         ' The expected header is 26 characters plus CR LF, 28 in all, and it is skipped only on an
         ' exact match.
-        For imi_11 = 0 To 27
-            strx = strx & Chr(sdata(CInt(imi_11 + nbytyad)))
-        Next imi_11
-        If strx = scs82 Then nullsFound = True
+        For pos = 0 To 27
+            strx = strx & Chr(sdata(CInt(pos + leadingBytes)))
+        Next pos
+        If strx = strHeader Then foundHeader = True
 
         strx = ""
         ' The last 12 bytes must be exactly the S9 record and CR LF. Anything else, trailing
         ' padding included, stops the whole application through End.
-        For imi_11 = 12 To 1 Step -1
-            strx = strx & Chr(sdata(s8sdatlenz82 - imi_11))
-        Next imi_11
+        For pos = 12 To 1 Step -1
+            strx = strx & Chr(sdata(sdataLen - pos))
+        Next pos
         If strx <> endStr82 Then
             Beep()
             MsgBox("End File record not found", CriticalOKOnly)
             End
         End If
 
-        imi8 = 0 + nbytyad 'byte offset of line
-        If nullsFound Then imi8 = imi8 + 28
-        imMa = s8sdatlenz82 - 1 - 12
-        downersn8 = ""
-        For imi_11 = imi8 To imMa
-            strx = Convert.ToChar(sdata(imi_11 + 2)) & Convert.ToChar(sdata(imi_11 + 3))
+        startPos = 0 + leadingBytes 'byte offset of line
+        If foundHeader Then startPos = startPos + 28
+        lastPos = sdataLen - 1 - 12
+        For pos = startPos To lastPos
+            strx = Convert.ToChar(sdata(pos + 2)) & Convert.ToChar(sdata(pos + 3))
             ' Only the S1 layout is handled: the count minus 2 address bytes and 1 checksum byte.
             ' Data starts 8 characters into the record.
-            crf87b = Convert.ToInt32(strx, 16) - 3
-            For imi_14 = 0 To (2 * crf87b) - 2 Step 2
-                strx = Convert.ToChar(sdata(imi_11 + 8 + imi_14))
-                strx = strx & Convert.ToChar(sdata(imi_11 + 9 + imi_14))
-                stuffi8(imi2) = Convert.ToInt32(strx, 16)
-                imi2 = imi2 + 1
-            Next imi_14
+            dataBytes = Convert.ToInt32(strx, 16) - 3
+            For dataOfs = 0 To (2 * dataBytes) - 2 Step 2
+                strx = Convert.ToChar(sdata(pos + 8 + dataOfs))
+                strx = strx & Convert.ToChar(sdata(pos + 9 + dataOfs))
+                binData(outCnt) = Convert.ToInt32(strx, 16)
+                outCnt = outCnt + 1
+            Next dataOfs
             ' The stride is 12 + 2 × the data bytes, minus 1 for Next.
-            imi_11 = imi_11 + 2 + 2 + 4 + (2 * crf87b) + 2 + 2 - 1
-            If imi_11 + 2 > imMa Then imi_11 = imMa
-        Next imi_11
-        imi2 = imi2 - 1
-        ReDim Preserve stuffi8(imi2)
-        ReDim sdata(imi2)
-        For imi_11 = 0 To imi2
-            sdata(imi_11) = stuffi8(imi_11)
-        Next imi_11
+            pos = pos + 2 + 2 + 4 + (2 * dataBytes) + 2 + 2 - 1
+            If pos + 2 > lastPos Then pos = lastPos
+        Next pos
+        outCnt = outCnt - 1
+        ReDim Preserve binData(outCnt)
+        ReDim sdata(outCnt)
+        For pos = 0 To outCnt
+            sdata(pos) = binData(pos)
+        Next pos
 
         Return sdata
     End Function
@@ -552,124 +537,124 @@ Module ModConvFmts
 
     Public Function ConvertD_TO_7(ByVal returnValue As Byte())
         Dim segment As Integer = 0
-        Dim rcud As Integer = 0
+        Dim digitIdx As Integer = 0
         Dim packetsize As Integer = 26 'data bytes per line
-        Dim Byte2 As Integer = 4
-        Dim timeLine As Integer = 0
-        Dim rLb As Integer = 0
-        Dim ctz As Integer
-        Dim cJk As Integer
+        Dim addrDigits As Integer = 4
+        Dim lineAddr As Integer = 0
+        Dim addrVal As Integer = 0
+        Dim idx As Integer
+        Dim charCode As Integer
         Dim checksum As Integer
         Dim locPointer As Integer
         Dim hexz As String
-        Dim asciiz As String
-        Dim asciize As String
+        Dim hexDigit As String
+        Dim strEndRec As String
 
         'converts binary data to ascii hex lines with <cr><lf>
 
-        Dim l16byt As Integer = returnValue.Length
-        If l16byt < packetsize Then packetsize = l16byt
+        Dim dataLen As Integer = returnValue.Length
+        If dataLen < packetsize Then packetsize = dataLen
 
-        Dim bytenum As String = Hex(l16byt - 1)
-        Byte2 = Len(bytenum)
+        Dim lastAddrHex As String = Hex(dataLen - 1)
+        addrDigits = Len(lastAddrHex)
         ' After the percent sign come 2 length characters, '6', 2 checksum characters, 1
         ' address-length digit, the address and the data. Example: 1000 bytes give Hex(999) =
         ' "3E7", so 3 address digits and 6 + 3 + 52 = 61 = "3D".
-        Dim rnum As Integer = 6 + Byte2 + (2 * packetsize)
-        Dim hexnum As String = Hex(rnum).PadLeft(2, "0"c)
-        Dim Byte0 As String = Mid(hexnum, 1, 1)
-        Dim Byte87z As String = Mid(hexnum, 2, 1)
-        Dim rc77(l16byt * 10 + 11) As Byte 'room for the 11 end-record characters after an image of one or two bytes
-        For ctz = 0 To l16byt - 1
+        Dim lineLen As Integer = 6 + addrDigits + (2 * packetsize)
+        Dim lineLenHex As String = Hex(lineLen).PadLeft(2, "0"c)
+        Dim lenChar1 As String = Mid(lineLenHex, 1, 1)
+        Dim lenChar2 As String = Mid(lineLenHex, 2, 1)
+        Dim outBytes(dataLen * 10 + 11) As Byte 'room for the 11 end-record characters after an image of one or two bytes
+        For idx = 0 To dataLen - 1
             ' &H25 is '%' and &H36 is '6'. The two zero bytes hold the place of the checksum
             ' filled in below.
-            rc77(locPointer) = &H25
-            rc77(locPointer + 1) = Asc(Byte0)
-            rc77(locPointer + 2) = Asc(Byte87z)
-            rc77(locPointer + 3) = &H36
-            rc77(locPointer + 4) = &H0
-            rc77(locPointer + 5) = &H0
-            rc77(locPointer + 6) = Asc(CStr(Byte2))
-            For rcud = 1 To Byte2
-                ' rLb is written as Byte2 hex digits, most significant first, taking each digit's
-                ' place value off. Example: rLb 26 with 3 digits gives 0, 1, A.
-                rc77(rcud + locPointer + 6) = Asc(Hex(rLb \ (16 ^ (Byte2 - rcud))))
-                rLb = rLb - ((rLb \ (16 ^ (Byte2 - rcud))) * 16 ^ (Byte2 - rcud))
-            Next rcud
+            outBytes(locPointer) = &H25
+            outBytes(locPointer + 1) = Asc(lenChar1)
+            outBytes(locPointer + 2) = Asc(lenChar2)
+            outBytes(locPointer + 3) = &H36
+            outBytes(locPointer + 4) = &H0
+            outBytes(locPointer + 5) = &H0
+            outBytes(locPointer + 6) = Asc(CStr(addrDigits))
+            For digitIdx = 1 To addrDigits
+                ' addrVal is written as addrDigits hex digits, most significant first, taking each
+                ' digit's place value off. Example: addrVal 26 with 3 digits gives 0, 1, A.
+                outBytes(digitIdx + locPointer + 6) = Asc(Hex(addrVal \ (16 ^ (addrDigits - digitIdx))))
+                addrVal = addrVal - ((addrVal \ (16 ^ (addrDigits - digitIdx))) * 16 ^ (addrDigits - digitIdx))
+            Next digitIdx
 
-            For segment = locPointer + 7 + Byte2 To locPointer + 7 + Byte2 + (packetsize * 2) - 1 Step 2
+            For segment = locPointer + 7 + addrDigits To locPointer + 7 + addrDigits + (packetsize * 2) - 1 Step 2
 
-                hexz = Hex(returnValue(ctz))
+                hexz = Hex(returnValue(idx))
                 If Len(hexz) < 2 Then
-                    rc77(segment) = &H30
-                    rc77(segment + 1) = Asc(hexz)
+                    outBytes(segment) = &H30
+                    outBytes(segment + 1) = Asc(hexz)
                 Else
 
-                    rc77(segment) = Asc(Mid(hexz, 1, 1))
-                    rc77(segment + 1) = Asc(Mid(hexz, 2, 1))
+                    outBytes(segment) = Asc(Mid(hexz, 1, 1))
+                    outBytes(segment + 1) = Asc(Mid(hexz, 2, 1))
                 End If
-                ' ctz advances inside the line, and the -1 after the loop undoes the last step so
+                ' idx advances inside the line, and the -1 after the loop undoes the last step so
                 ' Next moves to the first unread byte.
-                ctz = ctz + 1
+                idx = idx + 1
             Next segment
-            ctz = ctz - 1
+            idx = idx - 1
             checksum = 0
             ' The checksum adds the hex-digit values of characters, not byte values. It takes the
             ' length characters and '6', then everything from the address-length digit through the
             ' data, skipping the checksum slots. Only the last two hex digits are stored. Example:
             ' a sum of 1F3 hex stores "F3".
             For segment = locPointer + 1 To locPointer + 3
-                cJk = rc77(segment)
-                asciiz = Chr(cJk)
-                checksum = checksum + Convert.ToInt32(asciiz, 16)
+                charCode = outBytes(segment)
+                hexDigit = Chr(charCode)
+                checksum = checksum + Convert.ToInt32(hexDigit, 16)
 
             Next segment
-            For segment = locPointer + 6 To locPointer + 6 + Byte2 + (2 * packetsize)
-                cJk = rc77(segment)
-                asciiz = Chr(cJk)
-                checksum = checksum + Convert.ToInt32(asciiz, 16)
+            For segment = locPointer + 6 To locPointer + 6 + addrDigits + (2 * packetsize)
+                charCode = outBytes(segment)
+                hexDigit = Chr(charCode)
+                checksum = checksum + Convert.ToInt32(hexDigit, 16)
             Next segment
             hexz = Hex(checksum)
-            rc77(locPointer + 4) = Asc(Mid(hexz, Len(hexz) - 1, 1))
-            rc77(locPointer + 5) = Asc(Mid(hexz, Len(hexz), 1))
+            outBytes(locPointer + 4) = Asc(Mid(hexz, Len(hexz) - 1, 1))
+            outBytes(locPointer + 5) = Asc(Mid(hexz, Len(hexz), 1))
 
-            locPointer = locPointer + 7 + Byte2 + (2 * packetsize) 'the next line starts right after this one
+            locPointer = locPointer + 7 + addrDigits + (2 * packetsize) 'the next line starts right after this one
             ' The next line's address counts data bytes, not characters.
-            timeLine = timeLine + packetsize
-            rLb = timeLine
+            lineAddr = lineAddr + packetsize
+            addrVal = lineAddr
             ' A short last line gets a smaller packet size and a recomputed length field, padded
             ' to two digits.
-            If (l16byt - (ctz + 1)) < packetsize Then
-                packetsize = (l16byt - (ctz + 1))
-                rnum = 6 + Byte2 + (2 * (packetsize))
-                hexnum = Hex(rnum)
-                If Len(hexnum) < 2 Then hexnum = "0" & hexnum
-                Byte0 = Mid(hexnum, 1, 1)
-                Byte87z = Mid(hexnum, 2, 1)
+            If (dataLen - (idx + 1)) < packetsize Then
+                packetsize = (dataLen - (idx + 1))
+                lineLen = 6 + addrDigits + (2 * (packetsize))
+                lineLenHex = Hex(lineLen)
+                If Len(lineLenHex) < 2 Then lineLenHex = "0" & lineLenHex
+                lenChar1 = Mid(lineLenHex, 1, 1)
+                lenChar2 = Mid(lineLenHex, 2, 1)
 
             End If
-        Next ctz
-        asciize = "%0A81640000"
+        Next idx
+        strEndRec = "%0A81640000"
         For segment = 0 To 10
-            rc77(segment + locPointer) = Asc(Mid(asciize, segment + 1, 1))
+            outBytes(segment + locPointer) = Asc(Mid(strEndRec, segment + 1, 1))
         Next segment
 
-        ' segment is 11 after its loop, so ctz is the total length.
-        ctz = locPointer + segment
-        ReDim Preserve rc77(ctz - 1)
-        ReDim returnValue(ctz - 1)
-        ' The To bound is evaluated once, so reusing ctz as the counter works, and afterwards ctz
+        ' segment is 11 after its loop, so idx is the total length.
+        idx = locPointer + segment
+        ReDim Preserve outBytes(idx - 1)
+        ReDim returnValue(idx - 1)
+        ' The To bound is evaluated once, so reusing idx as the counter works, and afterwards idx
         ' equals the total length.
-        For ctz = 0 To ctz - 1
-            returnValue(ctz) = rc77(ctz)
-        Next ctz
+        For idx = 0 To idx - 1
+            returnValue(idx) = outBytes(idx)
+        Next idx
 
         My.Computer.FileSystem.WriteAllBytes(IO.Path.Combine(IO.Path.GetTempPath(), "test.bin"), returnValue, False)
-        ' Two extra bytes at ctz and ctz + 1 take the final CR LF. The file copy above is written
+        ' Two extra bytes at idx and idx + 1 take the final CR LF. The file copy above is written
         ' without them.
-        ReDim Preserve returnValue(ctz + 1)
-        returnValue(ctz) = &HD     '13
-        returnValue(ctz + 1) = &HA '10
+        ReDim Preserve returnValue(idx + 1)
+        returnValue(idx) = &HD     '13
+        returnValue(idx + 1) = &HA '10
         Return returnValue
 
     End Function
@@ -678,549 +663,545 @@ Module ModConvFmts
         Dim recLen81 As Integer
         Dim strChars() As Char
         Dim asciiToHex() As Byte
-        Dim rsultBytes5, headlength, rsltData81 As Integer
-        Dim recLength81 As Integer
-        Dim overHead81 As Integer
-        Dim reClen5 As Integer
-        Dim rsultData81 As Integer
-        Dim seps87 As String
-        Dim strVal(7) As String
-        Dim quot81 As Integer
+        Dim recBytes, totalLen, dataLen As Integer
+        Dim recOffset As Integer
+        Dim fullRecLen As Integer
+        Dim offsetChars As Integer
+        Dim recPos As Integer
+        Dim strSep As String
+        Dim fullRecords As Integer
         Dim partlyFilld As Integer
-        Dim addess16 As String
-        Dim addyAmt As String
-        Dim AsciiAddy As String
-        Dim strAddy As String
-        Dim imi_2, lomdl5, hexLast3Bytes, totRecords, par5, chkSum81, rstripSav As Integer
+        Dim hexPair As String
+        Dim recStart As String
+        Dim strEndHex As String
+        Dim recCountHex As String
+        Dim i, pairIdx, byteIdx, totRecords, recIdx, chkSum81, recSum As Integer
 
         recLen81 = 128
-        ' The count is two hex digits and overHead81 assumes a 3-character record start, so the
+        ' The count is two hex digits and fullRecLen assumes a 3-character record start, so the
         ' record length must be 1 to 255.
         If frmIOFormat.mtxtRecLength.Text <> "" Then
             recLen81 = Val(frmIOFormat.mtxtRecLength.Text)
         End If
-        rsltData81 = returnValue.Length
-        reClen5 = 4
-        seps87 = ";"
+        dataLen = returnValue.Length
+        offsetChars = 4
+        strSep = ";"
         ' A full line is the semicolon and 2 count characters, 4 offset characters, the data, 4
         ' checksum characters, and CR LF. Example: 128 data bytes give 3 + 4 + 256 + 4 + 2 = 269.
-        overHead81 = 3 + reClen5 + (2 * recLen81) + 4 + 2
+        fullRecLen = 3 + offsetChars + (2 * recLen81) + 4 + 2
         totRecords = 0
         ' Example: 300 bytes at 128 give 2 full records, a 44-byte remainder and 3 records in all.
-        If (rsltData81 / recLen81) >= 1 Then
-            quot81 = Int(rsltData81 / recLen81)
-            partlyFilld = rsltData81 - (quot81 * recLen81)
-            totRecords = quot81
+        If (dataLen / recLen81) >= 1 Then
+            fullRecords = Int(dataLen / recLen81)
+            partlyFilld = dataLen - (fullRecords * recLen81)
+            totRecords = fullRecords
         Else
-            partlyFilld = rsltData81
+            partlyFilld = dataLen
         End If
         If partlyFilld > 0 Then totRecords = totRecords + 1
         ReDim asciiToHex(3)
-        addyAmt = seps87 & Hex(recLen81).PadLeft(2, "0")
-        strChars = addyAmt.ToCharArray
-        For imi_2 = 0 To Len(addyAmt) - 1
-            asciiToHex(imi_2) = Convert.ToByte(strChars(imi_2))
-        Next imi_2
+        recStart = strSep & Hex(recLen81).PadLeft(2, "0")
+        strChars = recStart.ToCharArray
+        For i = 0 To Len(recStart) - 1
+            asciiToHex(i) = Convert.ToByte(strChars(i))
+        Next i
 
-        headlength = headlength + (overHead81 * quot81)
-        If partlyFilld > 0 Then headlength = headlength + 3 + reClen5 + (2 * partlyFilld) + 4 + 2
+        totalLen = totalLen + (fullRecLen * fullRecords)
+        If partlyFilld > 0 Then totalLen = totalLen + 3 + offsetChars + (2 * partlyFilld) + 4 + 2
         ' This adds the 13-byte end record. Example: 300 bytes at 128 give 2 × 269 + 101 + 13 =
         ' 652.
-        headlength = headlength + 13
-        Dim all81Records(headlength - 1) As Byte
-        rsultData81 = 0
-        For par5 = 0 To totRecords - 1
-            If par5 <= quot81 - 1 Then          'is partlyFilld part record or lastrecord
-                rsultBytes5 = recLen81
-                rsultData81 = par5 * overHead81
+        totalLen = totalLen + 13
+        Dim all81Records(totalLen - 1) As Byte
+        recPos = 0
+        For recIdx = 0 To totRecords - 1
+            If recIdx <= fullRecords - 1 Then          'is partlyFilld part record or lastrecord
+                recBytes = recLen81
+                recPos = recIdx * fullRecLen
             Else
-                rsultBytes5 = partlyFilld    'record length, last record
-                rsultData81 = quot81 * overHead81       'location of last record
-                addyAmt = Hex(rsultBytes5).PadLeft(2, "0")
-                addyAmt = seps87 & addyAmt
-                strChars = addyAmt.ToCharArray
-                For imi_2 = 0 To Len(addyAmt) - 1
-                    asciiToHex(imi_2) = Convert.ToByte(strChars(imi_2))
-                Next imi_2
+                recBytes = partlyFilld    'record length, last record
+                recPos = fullRecords * fullRecLen       'location of last record
+                recStart = Hex(recBytes).PadLeft(2, "0")
+                recStart = strSep & recStart
+                strChars = recStart.ToCharArray
+                For i = 0 To Len(recStart) - 1
+                    asciiToHex(i) = Convert.ToByte(strChars(i))
+                Next i
             End If
-            For hexLast3Bytes = 0 To Len(addyAmt) - 1
-                all81Records(rsultData81 + hexLast3Bytes) = asciiToHex(hexLast3Bytes)
-            Next hexLast3Bytes
+            For byteIdx = 0 To Len(recStart) - 1
+                all81Records(recPos + byteIdx) = asciiToHex(byteIdx)
+            Next byteIdx
             ' The offset is the record index × the record length. Only the first four hex
             ' characters are stored, so offsets must stay below 65536.
-            recLength81 = par5 * recLen81
-            byteOffset = Hex(recLength81)
+            recOffset = recIdx * recLen81
+            byteOffset = Hex(recOffset)
             byteOffset = byteOffset.PadLeft(4, "0")
-            all81Records(rsultData81 + 0 + Len(addyAmt)) = Asc(Mid(byteOffset, 1, 1))
-            all81Records(rsultData81 + 1 + Len(addyAmt)) = Asc(Mid(byteOffset, 2, 1))
-            all81Records(rsultData81 + 2 + Len(addyAmt)) = Asc(Mid(byteOffset, 3, 1))
-            all81Records(rsultData81 + 3 + Len(addyAmt)) = Asc(Mid(byteOffset, 4, 1))
-            For hexLast3Bytes = 0 To rsultBytes5 - 1
-                addess16 = Hex(returnValue(hexLast3Bytes + (par5 * recLen81))).PadLeft(2, "0")
-                all81Records(rsultData81 + 4 + Len(addyAmt) + (hexLast3Bytes * 2)) = Asc(Left(addess16, 1))
-                all81Records(rsultData81 + 4 + Len(addyAmt) + (hexLast3Bytes * 2) + 1) = Asc(Right(addess16, 1))
-            Next hexLast3Bytes
+            all81Records(recPos + 0 + Len(recStart)) = Asc(Mid(byteOffset, 1, 1))
+            all81Records(recPos + 1 + Len(recStart)) = Asc(Mid(byteOffset, 2, 1))
+            all81Records(recPos + 2 + Len(recStart)) = Asc(Mid(byteOffset, 3, 1))
+            all81Records(recPos + 3 + Len(recStart)) = Asc(Mid(byteOffset, 4, 1))
+            For byteIdx = 0 To recBytes - 1
+                hexPair = Hex(returnValue(byteIdx + (recIdx * recLen81))).PadLeft(2, "0")
+                all81Records(recPos + 4 + Len(recStart) + (byteIdx * 2)) = Asc(Left(hexPair, 1))
+                all81Records(recPos + 4 + Len(recStart) + (byteIdx * 2) + 1) = Asc(Right(hexPair, 1))
+            Next byteIdx
 
-            rstripSav = 0
+            recSum = 0
             ' This sums the byte values of the count, the two offset bytes and the data, which is
             ' n + 3 pairs starting after the semicolon. The sum is not complemented, and its low
             ' 16 bits go out as 4 hex digits. Example: count 02, offset 0000 and data 10 20 give
             ' 0032.
-            For lomdl5 = 0 To rsultBytes5 + 3 - 1
-                addess16 = Chr(all81Records(rsultData81 + 1 + (2 * lomdl5))) & Chr(all81Records(rsultData81 + 1 + (2 * lomdl5) + 1))
-                rstripSav = rstripSav + Convert.ToInt32(addess16, 16)
-            Next lomdl5
-            addess16 = Right(Hex(rstripSav), 4).PadLeft(4, "0")
-            ' hexLast3Bytes now holds rsultBytes5, its value after the data loop, so the checksum
+            For pairIdx = 0 To recBytes + 3 - 1
+                hexPair = Chr(all81Records(recPos + 1 + (2 * pairIdx))) & Chr(all81Records(recPos + 1 + (2 * pairIdx) + 1))
+                recSum = recSum + Convert.ToInt32(hexPair, 16)
+            Next pairIdx
+            hexPair = Right(Hex(recSum), 4).PadLeft(4, "0")
+            ' byteIdx now holds recBytes, its value after the data loop, so the checksum
             ' lands right after the data.
-            all81Records(rsultData81 + 4 + Len(addyAmt) + (hexLast3Bytes * 2)) = Asc(Mid(addess16, 1, 1))
-            all81Records(rsultData81 + 5 + Len(addyAmt) + (hexLast3Bytes * 2)) = Asc(Mid(addess16, 2, 1))
-            all81Records(rsultData81 + 6 + Len(addyAmt) + (hexLast3Bytes * 2)) = Asc(Mid(addess16, 3, 1))
-            all81Records(rsultData81 + 7 + Len(addyAmt) + (hexLast3Bytes * 2)) = Asc(Mid(addess16, 4, 1))
-            all81Records(rsultData81 + 8 + Len(addyAmt) + (hexLast3Bytes * 2)) = 13
-            all81Records(rsultData81 + 9 + Len(addyAmt) + (hexLast3Bytes * 2)) = 10
+            all81Records(recPos + 4 + Len(recStart) + (byteIdx * 2)) = Asc(Mid(hexPair, 1, 1))
+            all81Records(recPos + 5 + Len(recStart) + (byteIdx * 2)) = Asc(Mid(hexPair, 2, 1))
+            all81Records(recPos + 6 + Len(recStart) + (byteIdx * 2)) = Asc(Mid(hexPair, 3, 1))
+            all81Records(recPos + 7 + Len(recStart) + (byteIdx * 2)) = Asc(Mid(hexPair, 4, 1))
+            all81Records(recPos + 8 + Len(recStart) + (byteIdx * 2)) = 13
+            all81Records(recPos + 9 + Len(recStart) + (byteIdx * 2)) = 10
 
-        Next par5
+        Next recIdx
         'last record
-        rsultData81 = rsultData81 + 9 + Len(addyAmt) + (hexLast3Bytes * 2) + 1
-        ' rsultData81 now points just past the last record (its start + 13 + 2n). The end record
+        recPos = recPos + 9 + Len(recStart) + (byteIdx * 2) + 1
+        ' recPos now points just past the last record (its start + 13 + 2n). The end record
         ' is a semicolon, "00", the record count in 4 hex digits, a 4-digit sum of those two
         ' bytes, and CR LF: 13 bytes. Example: 3 records give ";0000030003".
-        strAddy = Hex(totRecords).PadLeft(4, "0")
-        all81Records(rsultData81) = Asc(seps87)
-        all81Records(rsultData81 + 1) = &H30
-        all81Records(rsultData81 + 2) = &H30
-        all81Records(rsultData81 + 3) = Asc(Mid(strAddy, 1, 1))
-        all81Records(rsultData81 + 4) = Asc(Mid(strAddy, 2, 1))
-        all81Records(rsultData81 + 5) = Asc(Mid(strAddy, 3, 1))
-        all81Records(rsultData81 + 6) = Asc(Mid(strAddy, 4, 1))
+        recCountHex = Hex(totRecords).PadLeft(4, "0")
+        all81Records(recPos) = Asc(strSep)
+        all81Records(recPos + 1) = &H30
+        all81Records(recPos + 2) = &H30
+        all81Records(recPos + 3) = Asc(Mid(recCountHex, 1, 1))
+        all81Records(recPos + 4) = Asc(Mid(recCountHex, 2, 1))
+        all81Records(recPos + 5) = Asc(Mid(recCountHex, 3, 1))
+        all81Records(recPos + 6) = Asc(Mid(recCountHex, 4, 1))
         chkSum81 = 0
 
-        For imi_2 = 3 To 6 Step 2
-            AsciiAddy = Chr(all81Records(rsultData81 + imi_2)) & Chr(all81Records(rsultData81 + imi_2 + 1))
-            chkSum81 = chkSum81 + Convert.ToInt32(AsciiAddy, 16)
-        Next imi_2
-        AsciiAddy = Right(Hex(chkSum81), 4).PadLeft(4, "0")
-        all81Records(rsultData81 + 7) = Asc(Mid(AsciiAddy, 1, 1))
-        all81Records(rsultData81 + 8) = Asc(Mid(AsciiAddy, 2, 1))
-        all81Records(rsultData81 + 9) = Asc(Mid(AsciiAddy, 3, 1))
-        all81Records(rsultData81 + 10) = Asc(Mid(AsciiAddy, 4, 1))
+        For i = 3 To 6 Step 2
+            strEndHex = Chr(all81Records(recPos + i)) & Chr(all81Records(recPos + i + 1))
+            chkSum81 = chkSum81 + Convert.ToInt32(strEndHex, 16)
+        Next i
+        strEndHex = Right(Hex(chkSum81), 4).PadLeft(4, "0")
+        all81Records(recPos + 7) = Asc(Mid(strEndHex, 1, 1))
+        all81Records(recPos + 8) = Asc(Mid(strEndHex, 2, 1))
+        all81Records(recPos + 9) = Asc(Mid(strEndHex, 3, 1))
+        all81Records(recPos + 10) = Asc(Mid(strEndHex, 4, 1))
 
-        all81Records(rsultData81 + 11) = 13
-        all81Records(rsultData81 + 12) = 10
+        all81Records(recPos + 11) = 13
+        all81Records(recPos + 12) = 10
 
-        ReDim returnValue(headlength - 1)
-        For par5 = 0 To headlength - 1
-            returnValue(par5) = all81Records(par5)
-        Next par5
+        ReDim returnValue(totalLen - 1)
+        For recIdx = 0 To totalLen - 1
+            returnValue(recIdx) = all81Records(recIdx)
+        Next recIdx
 
         Return returnValue
     End Function
     Public Function Convert16_TO_83(ByVal returnValue As Byte())
-        Dim pl2260BAddyByte As Integer    'length of a full record line
-        Dim ldeck1b As Integer
+        Dim fullRecLen As Integer         'length of a full record line
+        Dim totalLen As Integer
         Dim rsltData51 As Integer
-        Dim reClen5 As Integer
-        Dim quot51 As Integer
+        Dim addrChars As Integer
+        Dim fullRecords As Integer
         Dim partlyFilld As Integer
         Dim strList As Char()
-        Dim redLen As Integer
-        Dim strDis(7) As String
+        Dim recLen As Integer
         Dim asciiToHex() As Byte
-        Dim rsultBytes5 As Integer
-        Dim recLength83 As Integer
+        Dim recBytes As Integer
+        Dim recOffset As Integer
         Dim byteOffset As String
-        Dim addess16 As String
-        Dim strEnudats As String
+        Dim hexPair As String
+        Dim strSumHex As String
         Dim chkSum16 As Integer
-        Dim imi_2, imi_3, hexLast3Bytes, totRecords, par5 As Integer
-        Dim sep83, seps87 As String
-        Dim AsciiStrtSeq As String
+        Dim i, pairIdx, byteIdx, totRecords, recIdx As Integer
+        Dim strSep, recStart As String
+        Dim asciiEndSeq As String
 
-        redLen = 128
+        recLen = 128
         If frmIOFormat.mtxtRecLength.Text <> "" Then
-            redLen = Val(frmIOFormat.mtxtRecLength.Text)
+            recLen = Val(frmIOFormat.mtxtRecLength.Text)
         End If
         rsltData51 = returnValue.Length
-        reClen5 = 4
-        sep83 = ":"
+        addrChars = 4
+        strSep = ":"
         ' A full line is the colon and 2 count characters, 4 address, 2 type, the data, 2
         ' checksum, and CR LF. Example: 128 data bytes give 269.
-        pl2260BAddyByte = 3 + reClen5 + 2 + (2 * redLen) + 2 + 2
+        fullRecLen = 3 + addrChars + 2 + (2 * recLen) + 2 + 2
         totRecords = 0
-        If (rsltData51 / redLen) >= 1 Then
-            quot51 = Int(rsltData51 / redLen)
-            partlyFilld = rsltData51 - (quot51 * redLen)
-            totRecords = quot51
+        If (rsltData51 / recLen) >= 1 Then
+            fullRecords = Int(rsltData51 / recLen)
+            partlyFilld = rsltData51 - (fullRecords * recLen)
+            totRecords = fullRecords
         Else
             partlyFilld = rsltData51
         End If
         If partlyFilld > 0 Then totRecords = totRecords + 1
         ' This end-of-file record is copied after the data records.
-        AsciiStrtSeq = ":00000001FF" & vbCrLf
-        strList = AsciiStrtSeq.ToCharArray
-        Dim seps83(Len(AsciiStrtSeq) - 1) As Object
-        For imi_2 = 0 To Len(AsciiStrtSeq) - 1
-            seps83(imi_2) = Convert.ToByte(strList(imi_2))
-        Next imi_2
+        asciiEndSeq = ":00000001FF" & vbCrLf
+        strList = asciiEndSeq.ToCharArray
+        Dim endRecBytes(Len(asciiEndSeq) - 1) As Object
+        For i = 0 To Len(asciiEndSeq) - 1
+            endRecBytes(i) = Convert.ToByte(strList(i))
+        Next i
 
         ReDim asciiToHex(3)
-        seps87 = sep83 & Hex(redLen).PadLeft(2, "0")
-        strList = seps87.ToCharArray
-        For imi_2 = 0 To Len(seps87) - 1
-            asciiToHex(imi_2) = Convert.ToByte(strList(imi_2))
-        Next imi_2
+        recStart = strSep & Hex(recLen).PadLeft(2, "0")
+        strList = recStart.ToCharArray
+        For i = 0 To Len(recStart) - 1
+            asciiToHex(i) = Convert.ToByte(strList(i))
+        Next i
 
-        ldeck1b = ldeck1b + pl2260BAddyByte * quot51
-        If partlyFilld > 0 Then ldeck1b = ldeck1b + 1 + 2 + reClen5 + 2 + (2 * partlyFilld) + 2 + 2
-        ldeck1b = ldeck1b + Len(AsciiStrtSeq)
-        Dim all83Records(ldeck1b - 1) As Byte
+        totalLen = totalLen + fullRecLen * fullRecords
+        If partlyFilld > 0 Then totalLen = totalLen + 1 + 2 + addrChars + 2 + (2 * partlyFilld) + 2 + 2
+        totalLen = totalLen + Len(asciiEndSeq)
+        Dim all83Records(totalLen - 1) As Byte
         rsltData51 = 0
-        For par5 = 0 To totRecords - 1
-            If par5 <= quot51 - 1 Then          'is partlyFilld part record or lastrecord
-                rsultBytes5 = redLen
-                rsltData51 = par5 * pl2260BAddyByte
+        For recIdx = 0 To totRecords - 1
+            If recIdx <= fullRecords - 1 Then          'is partlyFilld part record or lastrecord
+                recBytes = recLen
+                rsltData51 = recIdx * fullRecLen
             Else
-                rsultBytes5 = partlyFilld    'record length, last record
-                rsltData51 = quot51 * pl2260BAddyByte       'location of last record
-                seps87 = Hex(rsultBytes5).PadLeft(2, "0")
-                seps87 = sep83 & seps87
-                strList = seps87.ToCharArray
-                For imi_2 = 0 To Len(seps87) - 1
-                    asciiToHex(imi_2) = Convert.ToByte(strList(imi_2))
-                Next imi_2
+                recBytes = partlyFilld    'record length, last record
+                rsltData51 = fullRecords * fullRecLen       'location of last record
+                recStart = Hex(recBytes).PadLeft(2, "0")
+                recStart = strSep & recStart
+                strList = recStart.ToCharArray
+                For i = 0 To Len(recStart) - 1
+                    asciiToHex(i) = Convert.ToByte(strList(i))
+                Next i
             End If
-            For hexLast3Bytes = 0 To Len(seps87) - 1 'copy the record start chars
-                all83Records(rsltData51 + hexLast3Bytes) = asciiToHex(hexLast3Bytes)
-            Next hexLast3Bytes
-            recLength83 = par5 * redLen
+            For byteIdx = 0 To Len(recStart) - 1 'copy the record start chars
+                all83Records(rsltData51 + byteIdx) = asciiToHex(byteIdx)
+            Next byteIdx
+            recOffset = recIdx * recLen
             ' Only four hex characters are stored and no extended address records are written, so
             ' offsets must stay below 65536.
-            byteOffset = Hex(recLength83)
+            byteOffset = Hex(recOffset)
             byteOffset = byteOffset.PadLeft(4, "0")
 
-            all83Records(rsltData51 + 0 + Len(seps87)) = Asc(Mid(byteOffset, 1, 1))
-            all83Records(rsltData51 + 1 + Len(seps87)) = Asc(Mid(byteOffset, 2, 1))
-            all83Records(rsltData51 + 2 + Len(seps87)) = Asc(Mid(byteOffset, 3, 1))
-            all83Records(rsltData51 + 3 + Len(seps87)) = Asc(Mid(byteOffset, 4, 1))
-            all83Records(rsltData51 + 4 + Len(seps87)) = &H30
-            all83Records(rsltData51 + 5 + Len(seps87)) = &H30
-            For hexLast3Bytes = 0 To rsultBytes5 - 1
-                addess16 = Hex(returnValue(hexLast3Bytes + (par5 * redLen))).PadLeft(2, "0")
-                all83Records(rsltData51 + 6 + Len(seps87) + (hexLast3Bytes * 2)) = Asc(Left(addess16, 1))
-                all83Records(rsltData51 + 6 + Len(seps87) + (hexLast3Bytes * 2) + 1) = Asc(Right(addess16, 1))
-            Next hexLast3Bytes
+            all83Records(rsltData51 + 0 + Len(recStart)) = Asc(Mid(byteOffset, 1, 1))
+            all83Records(rsltData51 + 1 + Len(recStart)) = Asc(Mid(byteOffset, 2, 1))
+            all83Records(rsltData51 + 2 + Len(recStart)) = Asc(Mid(byteOffset, 3, 1))
+            all83Records(rsltData51 + 3 + Len(recStart)) = Asc(Mid(byteOffset, 4, 1))
+            all83Records(rsltData51 + 4 + Len(recStart)) = &H30
+            all83Records(rsltData51 + 5 + Len(recStart)) = &H30
+            For byteIdx = 0 To recBytes - 1
+                hexPair = Hex(returnValue(byteIdx + (recIdx * recLen))).PadLeft(2, "0")
+                all83Records(rsltData51 + 6 + Len(recStart) + (byteIdx * 2)) = Asc(Left(hexPair, 1))
+                all83Records(rsltData51 + 6 + Len(recStart) + (byteIdx * 2) + 1) = Asc(Right(hexPair, 1))
+            Next byteIdx
             chkSum16 = 0
             ' This sums the count, the two address bytes, the type and the data, which is n + 4
             ' bytes. Not (sum - 1) is the two's complement, whose low byte brings the record total
             ' to zero modulo 256. Example: 02 0000 00 10 20 sums to 32 hex, so the checksum is CE.
-            For imi_3 = 0 To rsultBytes5 + 5 - 2
-                strEnudats = Chr(all83Records(rsltData51 + 1 + (2 * imi_3))) & Chr(all83Records(rsltData51 + 1 + (2 * imi_3) + 1))
-                chkSum16 = chkSum16 + Convert.ToInt32(strEnudats, 16)
-            Next imi_3
+            For pairIdx = 0 To recBytes + 5 - 2
+                strSumHex = Chr(all83Records(rsltData51 + 1 + (2 * pairIdx))) & Chr(all83Records(rsltData51 + 1 + (2 * pairIdx) + 1))
+                chkSum16 = chkSum16 + Convert.ToInt32(strSumHex, 16)
+            Next pairIdx
             chkSum16 = Not (chkSum16 - 1)
-            strEnudats = Right(Hex(chkSum16), 2)
-            all83Records(rsltData51 + 6 + Len(seps87) + (hexLast3Bytes * 2)) = Asc(Left(strEnudats, 1))
-            all83Records(rsltData51 + 7 + Len(seps87) + (hexLast3Bytes * 2)) = Asc(Right(strEnudats, 1))
-            all83Records(rsltData51 + 8 + Len(seps87) + (hexLast3Bytes * 2)) = 13
-            all83Records(rsltData51 + 9 + Len(seps87) + (hexLast3Bytes * 2)) = 10
-        Next par5
+            strSumHex = Right(Hex(chkSum16), 2)
+            all83Records(rsltData51 + 6 + Len(recStart) + (byteIdx * 2)) = Asc(Left(strSumHex, 1))
+            all83Records(rsltData51 + 7 + Len(recStart) + (byteIdx * 2)) = Asc(Right(strSumHex, 1))
+            all83Records(rsltData51 + 8 + Len(recStart) + (byteIdx * 2)) = 13
+            all83Records(rsltData51 + 9 + Len(recStart) + (byteIdx * 2)) = 10
+        Next recIdx
         ' This points just past the last record, where the end-of-file record goes.
-        rsltData51 = rsltData51 + 9 + Len(seps87) + (hexLast3Bytes * 2) + 1
-        For imi_2 = 0 To Len(AsciiStrtSeq) - 1 'moves the seps83 to the end of the data
-            all83Records(rsltData51 + imi_2) = seps83(imi_2)
-        Next imi_2
+        rsltData51 = rsltData51 + 9 + Len(recStart) + (byteIdx * 2) + 1
+        For i = 0 To Len(asciiEndSeq) - 1 'moves the endRecBytes to the end of the data
+            all83Records(rsltData51 + i) = endRecBytes(i)
+        Next i
 
-        ReDim returnValue(ldeck1b - 1)
-        For par5 = 0 To ldeck1b - 1
-            returnValue(par5) = all83Records(par5)
-        Next par5
+        ReDim returnValue(totalLen - 1)
+        For recIdx = 0 To totalLen - 1
+            returnValue(recIdx) = all83Records(recIdx)
+        Next recIdx
         Return returnValue
     End Function
 
     Public Function Convert16_TO_87(ByVal returnValue As Byte())
         Dim byteOffset As String
-        Dim asciiToHex() As Object
-        Dim rsultBytes5 As Integer
-        Dim seps87() As Object
+        Dim endRecBytes() As Object
+        Dim recBytes As Integer
+        Dim hdrBytes() As Object
         Dim lineStrt87() As Byte
         Dim all87Records() As Byte
-        Dim redLen As Integer
-        Dim listG5 As Char()
-        Dim quot5 As Integer
-        Dim par5, par6 As Integer
-        Dim rdata5 As Integer 'offset bytes
-        Dim recLength87 As Integer
-        Dim pl2260BAddyByte As Integer
-        Dim rsltData81 As Integer
+        Dim recLen As Integer
+        Dim endChars As Char()
+        Dim fullRecords As Integer
+        Dim idx, recIdx As Integer
+        Dim recPos As Integer 'offset bytes
+        Dim recOffset As Integer
+        Dim addrChars As Integer
+        Dim dataLen As Integer
         Dim partlyFilld As Integer
-        Dim seqHead As Integer
-        Dim eds As Integer
-        Dim rsltData53 As Integer
-        Dim strTwosWord As Integer
-        Dim hexLast3Bytes As Integer
-        Dim rsTopcnt5 As Integer
+        Dim hdrLen As Integer
+        Dim pos As Integer
+        Dim totalLen As Integer
+        Dim totRecords As Integer
+        Dim byteIdx As Integer
+        Dim fieldOfs As Integer
         Dim chkSum16 As Integer
-        Dim sepsAsciiLnStrt, list87 As Char()
-        Dim hdr87(7) As String
-        Dim asciiStrtSeq, strEnudats, addyHex, hexy As String
+        Dim hdrChars, recStartChars As Char()
+        Dim asciiStrtSeq, recType, recStart, hexPair As String
         Dim asciiEndSeq As String
-        Dim headymds5, imi_2, imi_3 As Integer
+        Dim fullRecLen, i, j As Integer
 
-        redLen = 128
+        recLen = 128
         If frmIOFormat.mtxtRecLength.Text <> "" Then
-            redLen = Val(frmIOFormat.mtxtRecLength.Text)
+            recLen = Val(frmIOFormat.mtxtRecLength.Text)
         End If
-        rsltData81 = returnValue.Length
-        pl2260BAddyByte = 4
-        strEnudats = "S1"
+        dataLen = returnValue.Length
+        addrChars = 4
+        recType = "S1"
         ' The address width grows with size: 4 characters (S1) up to 65536 bytes, 6 (S2) up to
         ' 16777216, and 8 (S3) above that.
-        If rsltData81 > 65536 Then
-            pl2260BAddyByte = 6
-            strEnudats = "S2"
+        If dataLen > 65536 Then
+            addrChars = 6
+            recType = "S2"
         End If
-        If rsltData81 > 16777216 Then
-            pl2260BAddyByte = 8
-            strEnudats = "S3"
+        If dataLen > 16777216 Then
+            addrChars = 8
+            recType = "S3"
         End If
 
         ' A full line is type and count (4), the address, the data, checksum 2 and CR LF 2.
         ' Example: S1 with 128 bytes gives 4 + 4 + 256 + 4 = 268.
-        headymds5 = 4 + pl2260BAddyByte + (2 * redLen) + 2 + 2
-        strTwosWord = 0
-        If (rsltData81 / redLen) >= 1 Then
-            quot5 = Int(rsltData81 / redLen)
-            partlyFilld = rsltData81 - (quot5 * redLen)
-            strTwosWord = quot5
+        fullRecLen = 4 + addrChars + (2 * recLen) + 2 + 2
+        totRecords = 0
+        If (dataLen / recLen) >= 1 Then
+            fullRecords = Int(dataLen / recLen)
+            partlyFilld = dataLen - (fullRecords * recLen)
+            totRecords = fullRecords
         Else
-            partlyFilld = rsltData81
+            partlyFilld = dataLen
         End If
-        If partlyFilld > 0 Then strTwosWord = strTwosWord + 1
+        If partlyFilld > 0 Then totRecords = totRecords + 1
         'header record
         asciiStrtSeq = "S00A0000504C323236302B64" & vbCrLf
         ' The header record is 24 characters plus CR LF, 26 bytes, and every record follows it.
-        seqHead = Len(asciiStrtSeq)
-        sepsAsciiLnStrt = asciiStrtSeq.ToCharArray
-        ReDim seps87(seqHead - 1)
-        For imi_2 = 0 To seqHead - 1
-            seps87(imi_2) = Convert.ToByte(sepsAsciiLnStrt(imi_2))
-        Next imi_2
+        hdrLen = Len(asciiStrtSeq)
+        hdrChars = asciiStrtSeq.ToCharArray
+        ReDim hdrBytes(hdrLen - 1)
+        For i = 0 To hdrLen - 1
+            hdrBytes(i) = Convert.ToByte(hdrChars(i))
+        Next i
         'termination record
         asciiEndSeq = "S9030000FC" & vbCrLf
-        If strEnudats = "S3" Then asciiEndSeq = "S70500000000" & "FA" & vbCrLf
-        listG5 = asciiEndSeq.ToCharArray
-        ReDim asciiToHex(Len(asciiEndSeq) - 1)
-        For imi_2 = 0 To Len(asciiEndSeq) - 1
-            asciiToHex(imi_2) = Convert.ToByte(listG5(imi_2))
-        Next imi_2
+        If recType = "S3" Then asciiEndSeq = "S70500000000" & "FA" & vbCrLf
+        endChars = asciiEndSeq.ToCharArray
+        ReDim endRecBytes(Len(asciiEndSeq) - 1)
+        For i = 0 To Len(asciiEndSeq) - 1
+            endRecBytes(i) = Convert.ToByte(endChars(i))
+        Next i
         ReDim lineStrt87(3)
         ' The count covers the data, the address bytes and the checksum byte. Example: S1 with 128
         ' data bytes gives 128 + 2 + 1 = 131 = "83".
-        addyHex = strEnudats & Hex(redLen + pl2260BAddyByte / 2 + 1).PadLeft(2, "0")
-        list87 = addyHex.ToCharArray
-        For imi_2 = 0 To Len(addyHex) - 1
-            lineStrt87(imi_2) = Convert.ToByte(list87(imi_2))
-        Next imi_2
+        recStart = recType & Hex(recLen + addrChars / 2 + 1).PadLeft(2, "0")
+        recStartChars = recStart.ToCharArray
+        For i = 0 To Len(recStart) - 1
+            lineStrt87(i) = Convert.ToByte(recStartChars(i))
+        Next i
 
-        rsltData53 = seqHead
-        rsltData53 = rsltData53 + (headymds5 * quot5)
+        totalLen = hdrLen
+        totalLen = totalLen + (fullRecLen * fullRecords)
         If partlyFilld > 0 Then  'adds in remaining data length
-            rsltData53 = rsltData53 + (4 + pl2260BAddyByte + (2 * partlyFilld) + 2 + 2)
+            totalLen = totalLen + (4 + addrChars + (2 * partlyFilld) + 2 + 2)
         End If
-        rsltData53 = rsltData53 + Len(asciiEndSeq)
+        totalLen = totalLen + Len(asciiEndSeq)
 
-        ReDim all87Records(rsltData53 - 1)
-        For imi_2 = 0 To seqHead - 1
-            all87Records(imi_2) = seps87(imi_2)
-        Next imi_2
-        rdata5 = 0
-        For par6 = 0 To strTwosWord - 1
-            If par6 <= quot5 - 1 Then          'is partlyFilld part record or lastrecord
-                rsultBytes5 = redLen
-                rdata5 = par6 * headymds5
+        ReDim all87Records(totalLen - 1)
+        For i = 0 To hdrLen - 1
+            all87Records(i) = hdrBytes(i)
+        Next i
+        recPos = 0
+        For recIdx = 0 To totRecords - 1
+            If recIdx <= fullRecords - 1 Then          'is partlyFilld part record or lastrecord
+                recBytes = recLen
+                recPos = recIdx * fullRecLen
             Else
-                rsultBytes5 = partlyFilld    'record length, last record
-                rdata5 = quot5 * headymds5       'location of last record
-                addyHex = Hex(rsultBytes5 + pl2260BAddyByte / 2 + 1).PadLeft(2, "0")
-                addyHex = strEnudats & addyHex
-                list87 = addyHex.ToCharArray
-                For imi_3 = 0 To Len(addyHex) - 1
-                    lineStrt87(imi_3) = Convert.ToByte(list87(imi_3))
-                Next imi_3
+                recBytes = partlyFilld    'record length, last record
+                recPos = fullRecords * fullRecLen       'location of last record
+                recStart = Hex(recBytes + addrChars / 2 + 1).PadLeft(2, "0")
+                recStart = recType & recStart
+                recStartChars = recStart.ToCharArray
+                For j = 0 To Len(recStart) - 1
+                    lineStrt87(j) = Convert.ToByte(recStartChars(j))
+                Next j
             End If
-            For hexLast3Bytes = 0 To Len(addyHex) - 1 'copy the record start chars
-                all87Records(rdata5 + seqHead + hexLast3Bytes) = lineStrt87(hexLast3Bytes)
-            Next hexLast3Bytes
-            ' Record positions are relative to the end of the header, so seqHead is added to every
+            For byteIdx = 0 To Len(recStart) - 1 'copy the record start chars
+                all87Records(recPos + hdrLen + byteIdx) = lineStrt87(byteIdx)
+            Next byteIdx
+            ' Record positions are relative to the end of the header, so hdrLen is added to every
             ' index.
-            rsTopcnt5 = seqHead  'this is start of the record, after the header
-            recLength87 = par6 * redLen
-            byteOffset = Hex(recLength87)
-            byteOffset = byteOffset.PadLeft(pl2260BAddyByte, "0")
-            For hexLast3Bytes = 0 To pl2260BAddyByte - 1    'inserts ascii of the ram address
-                eds = rdata5 + rsTopcnt5 + Len(addyHex)
-                all87Records(eds) = Asc(Mid(byteOffset, hexLast3Bytes + 1, 1))
-                rsTopcnt5 = rsTopcnt5 + 1
-            Next hexLast3Bytes
-            For hexLast3Bytes = 0 To rsultBytes5 - 1
-                hexy = Hex(returnValue(hexLast3Bytes + (par6 * redLen))).PadLeft(2, "0")
-                eds = rdata5 + rsTopcnt5 + Len(addyHex) + (hexLast3Bytes * 2)
-                all87Records(eds) = Asc(Left(hexy, 1))
-                all87Records(eds + 1) = Asc(Right(hexy, 1))
-            Next hexLast3Bytes
+            fieldOfs = hdrLen  'this is start of the record, after the header
+            recOffset = recIdx * recLen
+            byteOffset = Hex(recOffset)
+            byteOffset = byteOffset.PadLeft(addrChars, "0")
+            For byteIdx = 0 To addrChars - 1    'inserts ascii of the ram address
+                pos = recPos + fieldOfs + Len(recStart)
+                all87Records(pos) = Asc(Mid(byteOffset, byteIdx + 1, 1))
+                fieldOfs = fieldOfs + 1
+            Next byteIdx
+            For byteIdx = 0 To recBytes - 1
+                hexPair = Hex(returnValue(byteIdx + (recIdx * recLen))).PadLeft(2, "0")
+                pos = recPos + fieldOfs + Len(recStart) + (byteIdx * 2)
+                all87Records(pos) = Asc(Left(hexPair, 1))
+                all87Records(pos + 1) = Asc(Right(hexPair, 1))
+            Next byteIdx
             chkSum16 = 0
             'sum the count, address and data bytes
-            For imi_3 = 0 To 1 + (pl2260BAddyByte / 2) + rsultBytes5 - 1
-                eds = seqHead + 2 + rdata5 + (2 * imi_3)
-                hexy = Chr(all87Records(eds)) & Chr(all87Records(eds + 1))
-                chkSum16 = chkSum16 + Convert.ToInt32(hexy, 16)
-            Next imi_3
+            For j = 0 To 1 + (addrChars / 2) + recBytes - 1
+                pos = hdrLen + 2 + recPos + (2 * j)
+                hexPair = Chr(all87Records(pos)) & Chr(all87Records(pos + 1))
+                chkSum16 = chkSum16 + Convert.ToInt32(hexPair, 16)
+            Next j
             chkSum16 = Not chkSum16
-            hexy = Right(Hex(chkSum16), 2)
-            all87Records(rdata5 + rsTopcnt5 + Len(addyHex) + (hexLast3Bytes * 2)) = Asc(Left(hexy, 1))
-            all87Records(rdata5 + rsTopcnt5 + 1 + Len(addyHex) + (hexLast3Bytes * 2)) = Asc(Right(hexy, 1))
-            all87Records(rdata5 + rsTopcnt5 + 2 + Len(addyHex) + (hexLast3Bytes * 2)) = 13
-            all87Records(rdata5 + rsTopcnt5 + 3 + Len(addyHex) + (hexLast3Bytes * 2)) = 10
-        Next par6
-        ' rsTopcnt5 still includes seqHead and the address width, so this lands just past the last
+            hexPair = Right(Hex(chkSum16), 2)
+            all87Records(recPos + fieldOfs + Len(recStart) + (byteIdx * 2)) = Asc(Left(hexPair, 1))
+            all87Records(recPos + fieldOfs + 1 + Len(recStart) + (byteIdx * 2)) = Asc(Right(hexPair, 1))
+            all87Records(recPos + fieldOfs + 2 + Len(recStart) + (byteIdx * 2)) = 13
+            all87Records(recPos + fieldOfs + 3 + Len(recStart) + (byteIdx * 2)) = 10
+        Next recIdx
+        ' fieldOfs still includes hdrLen and the address width, so this lands just past the last
         ' record.
-        rdata5 = rdata5 + rsTopcnt5 + 4 + Len(addyHex) + (hexLast3Bytes * 2)
-        For par5 = 0 To Len(asciiEndSeq) - 1 'moves the termination record to the end
-            all87Records(rdata5 + par5) = asciiToHex(par5)
-        Next par5
+        recPos = recPos + fieldOfs + 4 + Len(recStart) + (byteIdx * 2)
+        For idx = 0 To Len(asciiEndSeq) - 1 'moves the termination record to the end
+            all87Records(recPos + idx) = endRecBytes(idx)
+        Next idx
 
-        ReDim returnValue(rsltData53 - 1)
-        For par5 = 0 To rsltData53 - 1
-            returnValue(par5) = all87Records(par5)
-        Next par5
+        ReDim returnValue(totalLen - 1)
+        For idx = 0 To totalLen - 1
+            returnValue(idx) = all87Records(idx)
+        Next idx
         Return returnValue
     End Function
 
     Public Function Convert16_TO_82(ByVal returnValue As Byte())
-        Dim quot5 As Integer
+        Dim fullRecords As Integer
         Dim asciiEndHex() As Object
-        Dim rsultBytes5 As Integer
+        Dim recBytes As Integer
         Dim asciiHdrHex() As Object
         Dim lineStrt82() As Byte
         Dim all82Records() As Byte
-        Dim redLen As Integer
-        Dim par5, hexLast3Bytes, rsultData81, recLength82, rsltData81, partlyFilld, ldeck5, totRecords, lenOfRec82, rstripSav, imi_2, imi_3 As Integer
-        Dim sepsAsciiLnStrt, sepsAsciiEndln, list82 As Char()
-        Dim strTom2(7) As String
-        Dim asciiStrtSeq, asciiEndSeq, addyAmt, byteOffset, strEnudats As String
-        Dim headymds5 As Integer
+        Dim recLen As Integer
+        Dim recIdx, byteIdx, recPos, recOffset, dataLen, partlyFilld, totalLen, totRecords, lenOfRec82, chkSum, i, j As Integer
+        Dim hdrChars, endChars, recStartChars As Char()
+        Dim asciiStrtSeq, asciiEndSeq, recStart, byteOffset, hexPair As String
+        Dim fullRecLen As Integer
 
-        redLen = 128
+        recLen = 128
         If frmIOFormat.mtxtRecLength.Text <> "" Then
-            redLen = Val(frmIOFormat.mtxtRecLength.Text)
+            recLen = Val(frmIOFormat.mtxtRecLength.Text)
         End If
         ' A full S1 line is type, count and 4 address characters (8), the data, the checksum and
         ' CR LF. Example: 128 bytes give 268.
-        headymds5 = 8 + (2 * redLen) + 2 + 2
-        rsltData81 = returnValue.Length
+        fullRecLen = 8 + (2 * recLen) + 2 + 2
+        dataLen = returnValue.Length
         totRecords = 0
-        If (rsltData81 / redLen) >= 1 Then
-            quot5 = Int(rsltData81 / redLen)
-            partlyFilld = rsltData81 - (quot5 * redLen)
-            totRecords = quot5
+        If (dataLen / recLen) >= 1 Then
+            fullRecords = Int(dataLen / recLen)
+            partlyFilld = dataLen - (fullRecords * recLen)
+            totRecords = fullRecords
         Else
-            partlyFilld = rsltData81
+            partlyFilld = dataLen
         End If
         If partlyFilld > 0 Then totRecords = totRecords + 1
         'header record
         asciiStrtSeq = "S00B00004441544120492F4FF3" & vbCrLf
-        sepsAsciiLnStrt = asciiStrtSeq.ToCharArray
+        hdrChars = asciiStrtSeq.ToCharArray
         ReDim asciiHdrHex(Len(asciiStrtSeq) - 1)
-        For imi_2 = 0 To Len(asciiStrtSeq) - 1
-            asciiHdrHex(imi_2) = Convert.ToByte(sepsAsciiLnStrt(imi_2))
-        Next imi_2
+        For i = 0 To Len(asciiStrtSeq) - 1
+            asciiHdrHex(i) = Convert.ToByte(hdrChars(i))
+        Next i
         'termination record
         asciiEndSeq = "S9030000FC" & vbCrLf
-        sepsAsciiEndln = asciiEndSeq.ToCharArray
+        endChars = asciiEndSeq.ToCharArray
         ReDim asciiEndHex(Len(asciiEndSeq) - 1)
-        For imi_2 = 0 To Len(asciiEndSeq) - 1
-            asciiEndHex(imi_2) = Convert.ToByte(sepsAsciiEndln(imi_2))
-        Next imi_2
+        For i = 0 To Len(asciiEndSeq) - 1
+            asciiEndHex(i) = Convert.ToByte(endChars(i))
+        Next i
         ReDim lineStrt82(3)
         ' The S1 count is the data bytes + 2 address bytes + 1 checksum byte. Example: 128 gives
         ' 131 = "83".
-        addyAmt = "S1" & Hex(redLen + 3).PadLeft(2, "0")
-        list82 = addyAmt.ToCharArray
-        For imi_2 = 0 To Len(addyAmt) - 1
-            lineStrt82(imi_2) = Convert.ToByte(list82(imi_2))
-        Next imi_2
+        recStart = "S1" & Hex(recLen + 3).PadLeft(2, "0")
+        recStartChars = recStart.ToCharArray
+        For i = 0 To Len(recStart) - 1
+            lineStrt82(i) = Convert.ToByte(recStartChars(i))
+        Next i
 
         ' The total is 28 for the header, then the full records, the remainder line (2n + 12) and
         ' the 12-byte end record.
-        ldeck5 = 28
-        ldeck5 = ldeck5 + headymds5 * quot5
-        If partlyFilld > 0 Then ldeck5 = ldeck5 + (2 * partlyFilld + 12)
-        ldeck5 = ldeck5 + 12
-        ReDim all82Records(ldeck5 - 1)
-        For imi_2 = 0 To Len(asciiStrtSeq) - 1
-            all82Records(imi_2) = asciiHdrHex(imi_2)
-        Next imi_2
-        rsultData81 = 0
-        For par5 = 0 To totRecords - 1
-            If par5 <= quot5 - 1 Then          'is partlyFilld part record or lastrecord
-                rsultBytes5 = redLen
-                ' lenOfRec82 still holds the previous full record's length, 12 + 2 × redLen, which
-                ' equals headymds5. For the first record it is 0.
-                rsultData81 = par5 * lenOfRec82
+        totalLen = 28
+        totalLen = totalLen + fullRecLen * fullRecords
+        If partlyFilld > 0 Then totalLen = totalLen + (2 * partlyFilld + 12)
+        totalLen = totalLen + 12
+        ReDim all82Records(totalLen - 1)
+        For i = 0 To Len(asciiStrtSeq) - 1
+            all82Records(i) = asciiHdrHex(i)
+        Next i
+        recPos = 0
+        For recIdx = 0 To totRecords - 1
+            If recIdx <= fullRecords - 1 Then          'is partlyFilld part record or lastrecord
+                recBytes = recLen
+                ' lenOfRec82 still holds the previous full record's length, 12 + 2 × recLen, which
+                ' equals fullRecLen. For the first record it is 0.
+                recPos = recIdx * lenOfRec82
             Else
-                rsultBytes5 = partlyFilld    'record length of last record
-                rsultData81 = quot5 * headymds5       'location of last record
-                addyAmt = Hex(rsultBytes5 + 3).PadLeft(2, "0")
-                addyAmt = "S1" & addyAmt
-                list82 = addyAmt.ToCharArray
-                For imi_3 = 0 To Len(addyAmt) - 1
-                    lineStrt82(imi_3) = Convert.ToByte(list82(imi_3))
-                Next imi_3
+                recBytes = partlyFilld    'record length of last record
+                recPos = fullRecords * fullRecLen       'location of last record
+                recStart = Hex(recBytes + 3).PadLeft(2, "0")
+                recStart = "S1" & recStart
+                recStartChars = recStart.ToCharArray
+                For j = 0 To Len(recStart) - 1
+                    lineStrt82(j) = Convert.ToByte(recStartChars(j))
+                Next j
             End If
-            lenOfRec82 = 12 + 2 * rsultBytes5
-            For hexLast3Bytes = 0 To Len(addyAmt) - 1 'copy the record start chars
+            lenOfRec82 = 12 + 2 * recBytes
+            For byteIdx = 0 To Len(recStart) - 1 'copy the record start chars
                 ' Records sit after the 28-byte header, hence the 28 in each index.
-                all82Records(rsultData81 + 28 + hexLast3Bytes) = lineStrt82(hexLast3Bytes)
-            Next hexLast3Bytes
-            recLength82 = par5 * redLen
+                all82Records(recPos + 28 + byteIdx) = lineStrt82(byteIdx)
+            Next byteIdx
+            recOffset = recIdx * recLen
 
-            byteOffset = Hex(recLength82)        'ram address in ascii
+            byteOffset = Hex(recOffset)        'ram address in ascii
             byteOffset = byteOffset.PadLeft(4, "0")
 
-            all82Records(rsultData81 + 28 + Len(addyAmt)) = Asc(Mid(byteOffset, 1, 1))
-            all82Records(rsultData81 + 29 + Len(addyAmt)) = Asc(Mid(byteOffset, 2, 1))
-            all82Records(rsultData81 + 30 + Len(addyAmt)) = Asc(Mid(byteOffset, 3, 1))
-            all82Records(rsultData81 + 31 + Len(addyAmt)) = Asc(Mid(byteOffset, 4, 1))
-            For hexLast3Bytes = 0 To rsultBytes5 - 1
-                strEnudats = Hex(returnValue(hexLast3Bytes + (par5 * redLen))).PadLeft(2, "0")
-                all82Records(rsultData81 + 32 + Len(addyAmt) + (hexLast3Bytes * 2)) = Asc(Left(strEnudats, 1))
-                all82Records(rsultData81 + 32 + Len(addyAmt) + (hexLast3Bytes * 2) + 1) = Asc(Right(strEnudats, 1))
-            Next hexLast3Bytes
-            rstripSav = 0
+            all82Records(recPos + 28 + Len(recStart)) = Asc(Mid(byteOffset, 1, 1))
+            all82Records(recPos + 29 + Len(recStart)) = Asc(Mid(byteOffset, 2, 1))
+            all82Records(recPos + 30 + Len(recStart)) = Asc(Mid(byteOffset, 3, 1))
+            all82Records(recPos + 31 + Len(recStart)) = Asc(Mid(byteOffset, 4, 1))
+            For byteIdx = 0 To recBytes - 1
+                hexPair = Hex(returnValue(byteIdx + (recIdx * recLen))).PadLeft(2, "0")
+                all82Records(recPos + 32 + Len(recStart) + (byteIdx * 2)) = Asc(Left(hexPair, 1))
+                all82Records(recPos + 32 + Len(recStart) + (byteIdx * 2) + 1) = Asc(Right(hexPair, 1))
+            Next byteIdx
+            chkSum = 0
             ' This starts at 30, after the 28-byte header and the "S1" type, and sums the count,
             ' address and data bytes. The ones' complement's low byte is stored.
-            For imi_3 = 0 To rsultBytes5 + 3 - 1
-                strEnudats = Chr(all82Records(rsultData81 + 30 + (2 * imi_3))) & Chr(all82Records(rsultData81 + 30 + (2 * imi_3) + 1))
-                rstripSav = rstripSav + Convert.ToInt32(strEnudats, 16)
-            Next imi_3
-            rstripSav = Not rstripSav
-            strEnudats = Right(Hex(rstripSav), 2)
-            all82Records(rsultData81 + 32 + Len(addyAmt) + (hexLast3Bytes * 2)) = Asc(Left(strEnudats, 1))
-            all82Records(rsultData81 + 33 + Len(addyAmt) + (hexLast3Bytes * 2)) = Asc(Right(strEnudats, 1))
-            all82Records(rsultData81 + 34 + Len(addyAmt) + (hexLast3Bytes * 2)) = 13
-            all82Records(rsultData81 + 35 + Len(addyAmt) + (hexLast3Bytes * 2)) = 10
-        Next par5
+            For j = 0 To recBytes + 3 - 1
+                hexPair = Chr(all82Records(recPos + 30 + (2 * j))) & Chr(all82Records(recPos + 30 + (2 * j) + 1))
+                chkSum = chkSum + Convert.ToInt32(hexPair, 16)
+            Next j
+            chkSum = Not chkSum
+            hexPair = Right(Hex(chkSum), 2)
+            all82Records(recPos + 32 + Len(recStart) + (byteIdx * 2)) = Asc(Left(hexPair, 1))
+            all82Records(recPos + 33 + Len(recStart) + (byteIdx * 2)) = Asc(Right(hexPair, 1))
+            all82Records(recPos + 34 + Len(recStart) + (byteIdx * 2)) = 13
+            all82Records(recPos + 35 + Len(recStart) + (byteIdx * 2)) = 10
+        Next recIdx
         ' This points just past the last record: its start + 28 + 12 + 2n.
-        rsultData81 = rsultData81 + 35 + Len(addyAmt) + (hexLast3Bytes * 2) + 1
-        For par5 = 0 To 11
-            all82Records(rsultData81 + par5) = asciiEndHex(par5)
-        Next par5
+        recPos = recPos + 35 + Len(recStart) + (byteIdx * 2) + 1
+        For recIdx = 0 To 11
+            all82Records(recPos + recIdx) = asciiEndHex(recIdx)
+        Next recIdx
 
-        ReDim returnValue(ldeck5 - 1)
-        For par5 = 0 To ldeck5 - 1
-            returnValue(par5) = all82Records(par5)
-        Next par5
+        ReDim returnValue(totalLen - 1)
+        For recIdx = 0 To totalLen - 1
+            returnValue(recIdx) = all82Records(recIdx)
+        Next recIdx
         Return returnValue
 
     End Function

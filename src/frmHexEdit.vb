@@ -110,8 +110,6 @@ Public Class frmHexEdit
     'Process any changes in presets and disallow any touch to "space" (caused by cursor movements).
     Private Sub rtbHexTbl_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles rtbHexTbl.KeyDown
         Dim strchar As String
-        Dim strCharBefore As String
-        Dim strCharAfter As String
         ' skip over any "space"
         If rtbHexTbl.SelectionStart < Len(rtbHexTbl.Text) - 2 And (e.KeyCode = Keys.Right Or e.KeyCode = Keys.Space Or e.KeyCode = Keys.Return) Then
             ' Looks at the character after the caret. If it is the separating space the caret
@@ -295,15 +293,15 @@ Public Class frmHexEdit
     ' Display file in Hex format, 3 characters per byte for visual spacing 
     Private Sub Populate_Tables()
         Dim intAddr As Integer
-        Dim intRem As Integer = 0
+        Dim intByteValue As Integer = 0
         Dim strTbl As String = ""
-        Dim sByteValue As String
+        Dim sRowAddr As String
         rtbHexTbl.Text = ""
         Dim strLine As String = ""
         Try
             For inx As Integer = 0 To intBlockSize - 1
-                intRem = bytes(inx)
-                strTbl = strTbl & intRem.ToString("X2") & " "
+                intByteValue = bytes(inx)
+                strTbl = strTbl & intByteValue.ToString("X2") & " "
             Next
 
             'Break into 16 bytes per line (48 characters)
@@ -321,19 +319,19 @@ Public Class frmHexEdit
         Try
             ' Display File Offset address at front of each line 
             intAddr = intStartAddr
-            sByteValue = intAddr.ToString("X6")
+            sRowAddr = intAddr.ToString("X6")
             ' Each row holds 16 bytes, so only the first five hex digits of its address are shown
             ' and "x" stands for the column heading. Example: a start of 0x100 gives "00010x",
             ' then "00011x".
-            rtbAddr.Text = Mid(sByteValue, 1, 5) & "x"
+            rtbAddr.Text = Mid(sRowAddr, 1, 5) & "x"
             ' Adds rows until there is one per 48 characters of hex text, e.g. 16 rows for 256
             ' bytes.
             Do
                 'Do until at the last line
                 If rtbAddr.Lines.Length = Math.Ceiling(Len(rtbHexTbl.Text) / 48) Then Exit Do
                 intAddr += 16
-                sByteValue = intAddr.ToString("X6")
-                rtbAddr.AppendText(vbCrLf & Mid(sByteValue, 1, 5) & "x")
+                sRowAddr = intAddr.ToString("X6")
+                rtbAddr.AppendText(vbCrLf & Mid(sRowAddr, 1, 5) & "x")
             Loop
             'Center text on lines
             rtbAddr.SelectAll()
@@ -410,8 +408,8 @@ Public Class frmHexEdit
         ' btnSave.Enabled doubles as the unsaved-changes flag, here and in the paging handlers.
         If btnSave.Enabled Then
             Dim response As String = CStr(MsgBox("There are unsaved changes!" & vbNewLine & vbNewLine & "Ignore changes and exit now?", MsgBoxStyle.Question + vbYesNo))
-            ' CStr of the result gives its number, and 7 is MsgBoxResult.No.
-            If response = 7 Then Exit Sub       'Don't exit
+            ' CStr of the result gives its number, which compares with vbNo as a number.
+            If response = vbNo Then Exit Sub       'Don't exit
         End If
 
         Close() :               'End the dialog; the main menu then removes it from memory
@@ -433,7 +431,7 @@ Public Class frmHexEdit
         If btnSave.Enabled Then
             Dim response As String = CStr(MsgBox("There are unsaved changes!" & vbNewLine & vbNewLine & _
                                                   " Proceed to different block without saving", MsgBoxStyle.Question + vbYesNo))
-            If response = 7 Then Exit Sub
+            If response = vbNo Then Exit Sub
         End If
         SetButtonStates()
         bFirstEnabled = False : bNextEnabled = False : bBackEnabled = False : bLastEnabled = False
@@ -459,7 +457,7 @@ Public Class frmHexEdit
         btn = sender
         If btnSave.Enabled Then
             Dim response As String = CStr(MsgBox("Ignore changes and proceed to different block?", MsgBoxStyle.Question + vbYesNo))
-            If response = 7 Then Exit Sub
+            If response = vbNo Then Exit Sub
         End If
         bFirstEnabled = False : bNextEnabled = False : bBackEnabled = False : bLastEnabled = False
         bExitEnabled = False
@@ -489,7 +487,7 @@ Public Class frmHexEdit
     Private Sub btnBack_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBack.Click
         If btnSave.Enabled Then
             Dim response As String = CStr(MsgBox("Ignore changes and proceed to different block?", MsgBoxStyle.Question + vbYesNo))
-            If response = 7 Then Exit Sub
+            If response = vbNo Then Exit Sub
         End If
         bFirstEnabled = False : bNextEnabled = False : bBackEnabled = False : bLastEnabled = False
         bExitEnabled = False : bSaveEnabled = False
@@ -514,7 +512,7 @@ Public Class frmHexEdit
     Private Sub btnLast_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLast.Click
         If btnSave.Enabled Then
             Dim response As String = CStr(MsgBox("Ignore changes and proceed to different block?", MsgBoxStyle.Question + vbYesNo))
-            If response = 7 Then Exit Sub
+            If response = vbNo Then Exit Sub
         End If
         bFirstEnabled = False : bNextEnabled = False : bBackEnabled = False : bLastEnabled = False
         bExitEnabled = False : bSaveEnabled = False
@@ -522,7 +520,7 @@ Public Class frmHexEdit
 
         ' Start of the last whole block, with the remainder folded into it. Example: a 2300-byte
         ' device and 256-byte blocks give 8 blocks, a start of 1792 and a last block of 508 bytes.
-        intStartAddr = CInt(((intDevBlockSize \ intBlockSize) - 1) * intBlockSize)
+        intStartAddr = ((intDevBlockSize \ intBlockSize) - 1) * intBlockSize
         intLastBlockSize = intDevBlockSize - intStartAddr
 
         bFirstEnabled = True : bBackEnabled = True : bLastEnabled = False : bNextEnabled = False
@@ -659,7 +657,7 @@ Public Class frmHexEdit
 
     ' Retrieve a block of data from Pgmr to RAM
     Private Sub GetDataBlock()
-        Dim sendbytes As Integer
+        Dim intBytesRead As Integer
         Dim strTempOut As String = ""
         Dim strOutput As String = "10A"
         Dim intEndBlk As Integer
@@ -733,8 +731,8 @@ Public Class frmHexEdit
             Try
                 While frmMainMenu.SerialPort1.BytesToRead > 0
                     lngByteRead = frmMainMenu.SerialPort1.BytesToRead
-                    sendbytes = frmMainMenu.SerialPort1.Read(bytesTemp, lngByteCnt, lngByteRead)
-                    lngByteCnt = lngByteCnt + sendbytes
+                    intBytesRead = frmMainMenu.SerialPort1.Read(bytesTemp, lngByteCnt, lngByteRead)
+                    lngByteCnt = lngByteCnt + intBytesRead
                     ' Waits 500 ms after each chunk. The loop ends at the first pause with no new
                     ' bytes, which is the only end-of-reply test.
                     frmMainMenu.wait(500) 'Allow more characters

@@ -286,16 +286,16 @@ Partial Public Class frmMainMenu
             Beep()
             UserResponse = MsgBox("Caution! This will enable the Security Fuse." & vbCrLf & vbCrLf & _
                                   "Click 'OK' to proceed, or 'Cancel' to abort.", CriticalOKCancel, "Security Fuse")
-            ' MsgBox returns 1 for OK; any other answer unchecks the fuse box again.
-            If UserResponse <> 1 Then chkSecFuse.Checked = False
+            ' Any answer but OK unchecks the fuse box again.
+            If UserResponse <> vbOK Then chkSecFuse.Checked = False
         End If
     End Sub
 
     Private Sub BR_Checkedchanged(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim ButtonName As RadioButton = sender
+        Dim rbtChanged As RadioButton = sender
         ' CheckedChanged fires for the button being unchecked as well as the one being checked;
         ' only the newly checked one goes on, so the change is handled once.
-        If Not ButtonName.Checked Then Exit Sub
+        If Not rbtChanged.Checked Then Exit Sub
         If comport = "" Then Exit Sub  'to avoid trying selecting programmer at start.
         ' Cancel below sets a radio button back, which fires this handler again; that call ends
         ' here because the button now matches the port's rate.
@@ -308,7 +308,7 @@ Partial Public Class frmMainMenu
                                   "Must click on 'Establish/Test Connection' again, " & vbCrLf & _
                                   "or Cancel to change back.", CriticalOKCancel)
             ' MsgBox returns 2 for Cancel.
-            If UserResponse = 2 Then
+            If UserResponse = vbCancel Then
                 Select Case SerialPort1.BaudRate
                     Case "9600" : rbtBaud9600.Checked = True
                     Case "19200" : rbtBaud19200.Checked = True
@@ -321,7 +321,7 @@ Partial Public Class frmMainMenu
                 EnableDisableButtons(False)
             End If
         Else
-            Select Case ButtonName.Text
+            Select Case rbtChanged.Text
                 Case "9600" : SerialPort1.BaudRate = 9600
                 Case "19200" : SerialPort1.BaudRate = 19200
                 Case "38400" : SerialPort1.BaudRate = 38400
@@ -337,7 +337,7 @@ Partial Public Class frmMainMenu
         Beep()
         UserResponse = MsgBox("Selected Serial Port has changed or has been deselected." & vbCrLf & _
                               "Must click on 'Establish/Test Connection' again, or Cancel.", CriticalOKCancel)
-        If UserResponse = 2 Then
+        If UserResponse = vbCancel Then
             ' Restoring the selection fires this handler again, which then ends at the comport
             ' check because the selection matches.
             lbxCOMMPort.SelectedItem = comport
@@ -377,7 +377,7 @@ Partial Public Class frmMainMenu
         Beep()
         UserResponse = MsgBox("Makes composite, interleaved files from two user specified files." & vbCrLf & _
                               "Enter one File at a time, or Cancel to abort.", InfoOKCancel, "File + File")
-        If UserResponse = 2 Then Exit Sub
+        If UserResponse = vbCancel Then Exit Sub
         OpenFile("X")    'The X "forces the user to enter the name of a file to open
         If strFileStatus = "Cancel" Then Exit Sub
         Dim strFileName1, strNameOnly1, strNameOnly2, strExtension As String
@@ -390,30 +390,30 @@ Partial Public Class frmMainMenu
         Dim Data1() As Byte
         'convert to byte array
         Data1 = My.Computer.FileSystem.ReadAllBytes(strFileName)
-        Dim leny As Integer = Data1.Length 'Length
+        Dim intLen1 As Integer = Data1.Length 'Length
         Beep()
         OpenFile("X")    'The X "forces the user to enter the name of a file to open
         If strFileStatus = "Cancel" Then Exit Sub
         strNameOnly2 = strNameOnly
-        Dim len As Integer
+        Dim intLen2 As Integer
         Dim Data2() As Byte
         'convert to byte array
         Data2 = My.Computer.FileSystem.ReadAllBytes(strFileName)
-        len = Data2.Length ' this is file length
-        If leny <> len Then
+        intLen2 = Data2.Length ' this is file length
+        If intLen1 <> intLen2 Then
             Beep()
-            Dim strNotEqual As String = "Number of bytes not same: " & leny & " vs " & len & vbCrLf
+            Dim strNotEqual As String = "Number of bytes not same: " & intLen1 & " vs " & intLen2 & vbCrLf
             UserResponse = MsgBox(strNotEqual & "Continue?", QuestionYN)
             ' MsgBox returns 6 for Yes.
-            If UserResponse <> 6 Then Exit Sub
-            If len < leny Then leny = len
+            If UserResponse <> vbYes Then Exit Sub
+            If intLen2 < intLen1 Then intLen1 = intLen2
         End If
         ' The full path and file name are compared, so the same name in two different folders
         ' counts as different files.
         If strFileName1 = strFileName Then
             Beep()
             UserResponse = MsgBox("Same files were selected!" & vbCrLf & "Continue?", QuestionYN)
-            If UserResponse <> 6 Then Exit Sub
+            If UserResponse <> vbYes Then Exit Sub
         End If
         If chkShowInfo.Checked Then
             Beep()
@@ -422,15 +422,15 @@ Partial Public Class frmMainMenu
             UserResponse = MsgBox(strInfo & vbCrLf & _
                                  "Or Cancel to abort.", _
                                  InfoOKCancel, "File + File")
-            If UserResponse = 2 Then Exit Sub
+            If UserResponse = vbCancel Then Exit Sub
         End If
         Dim DataNew() As Byte
-        ' The output is twice the shorter file's length (leny), and both loops take their count
+        ' The output is twice the shorter file's length (intLen1), and both loops take their count
         ' from it.
-        ReDim DataNew(0 To 2 * leny - 1)
+        ReDim DataNew(0 To 2 * intLen1 - 1)
         Dim strInfo1 As String = "Path: " & strPath & vbCrLf
         ChkSum = 0
-        For i As Integer = 0 To 2 * leny - 1 Step 2
+        For i As Integer = 0 To 2 * intLen1 - 1 Step 2
             ' Bytes alternate with the first file at even positions, e.g. Data1 {A0,A1} and
             ' Data2 {B0,B1} give {A0,B0,A1,B1}; i is always even, so i / 2 is a whole index.
             DataNew(i) = Data1(i / 2)
@@ -448,7 +448,7 @@ Partial Public Class frmMainMenu
         ChkSum = 0
         ' Same bytes in the other order, so this sum equals the first one and both names carry
         ' the same checksum suffix.
-        For i As Integer = 0 To 2 * leny - 1 Step 2
+        For i As Integer = 0 To 2 * intLen1 - 1 Step 2
             DataNew(i) = Data2(i / 2)
             DataNew(i + 1) = Data1(i / 2)
             ChkSum = ChkSum + DataNew(i) + DataNew(i + 1)

@@ -68,29 +68,29 @@ Partial Public Class frmMainMenu
 
     Sub PSXFootnoteFind(ByVal strFootnote As String)
         Dim stream As StreamReader
-        Dim FilePath2 As String = "PSX-FN.STR"
-        If My.Computer.FileSystem.FileExists(FilePath2) = False Then
+        Dim FilePath As String = "PSX-FN.STR"
+        If My.Computer.FileSystem.FileExists(FilePath) = False Then
             Beep()
             MsgBox("Footnote defintion file not found!", CriticalOKOnly, "Get 'PSX-FN.STR' Definition File")
             Exit Sub
         Else
             Try
-                stream = My.Computer.FileSystem.OpenTextFileReader(FilePath2)
+                stream = My.Computer.FileSystem.OpenTextFileReader(FilePath)
             Catch exc As Exception
                 MessageBox.Show(strFootnote & " footnote not find the error definition file: PSX-FN.STR." & vbCrLf & "Will abort.")
                 Exit Sub
             End Try
-            Dim strFoundFootnote As String, strError As String, sLQpos As Integer
+            Dim strFoundFootnote As String, strError As String, sLineLen As Integer
             Dim sline As String
             strError = "Error: " & strFootnote 'built-up footnote- a string could have multiple lines
             While Not stream.EndOfStream
                 sline = stream.ReadLine() 'get next line
                 If sline.Contains("|-F") Then
                     'these 2 lines of code find the cell in follow line
-                    sLQpos = Len(sline)
+                    sLineLen = Len(sline)
                     ' The footnote key is the text from the fourth character of the "|-F" line to
                     ' the end of the line.
-                    strFoundFootnote = Mid(sline, 4, sLQpos - 3)
+                    strFoundFootnote = Mid(sline, 4, sLineLen - 3)
 
                     If strFoundFootnote = strFootnote Then
                         sline = stream.ReadLine() 'get next line
@@ -117,11 +117,11 @@ Partial Public Class frmMainMenu
     Sub ErrorFind(ByVal strFailCode As String)
         'This subroutine looks up a failcode found in the Pl_Error.STR file and displays details about the failure
 
-        Dim FilePath2 As String
+        Dim FilePath As String
         If Not strModel = "Stag3000" Then
-            FilePath2 = "PLERROR.STR"
+            FilePath = "PLERROR.STR"
         Else
-            FilePath2 = "StagErr.STR"
+            FilePath = "StagErr.STR"
             ' Stag3000 fail codes are cut down to their third and fourth characters before lookup.
             strFailCode = Mid$(strFailCode, 3, 2) '"R2,31]" -> 31
         End If
@@ -131,38 +131,38 @@ Partial Public Class frmMainMenu
             MsgBox("A programmer must be selected", CriticalOKOnly, "Establish Connection")
             Exit Sub
         Else
-            If My.Computer.FileSystem.FileExists(FilePath2) = False Then
+            If My.Computer.FileSystem.FileExists(FilePath) = False Then
                 Beep()
-                MsgBox("Error defintion file not found!", CriticalOKOnly, "Get '" & FilePath2 & "', Error Definition File")
+                MsgBox("Error defintion file not found!", CriticalOKOnly, "Get '" & FilePath & "', Error Definition File")
                 Exit Sub
             End If
-            Dim testresult As Integer, stream As StreamReader, strError As String, sLQpos, sDotPos, DecAlgoMode_Bin As Integer, strFoundFailCode, strDigiAlgo As String
-            Dim str2 As String
+            Dim testresult As Integer, stream As StreamReader, strError As String, sLineLen, sDotPos, DecAlgoMode_Bin As Integer, strFoundFailCode, strDigiAlgo As String
+            Dim sline As String
 
 TryAgain:
             Try
-                stream = My.Computer.FileSystem.OpenTextFileReader(FilePath2)
+                stream = My.Computer.FileSystem.OpenTextFileReader(FilePath)
             Catch exc As Exception
                 MessageBox.Show(strFailCode & " error occured but did not find the error definition file: PLERROR.STR." & vbCrLf & "Will abort.")
                 Exit Sub
             End Try
             strError = "Error: " & strFailCode 'built-up error
             While Not stream.EndOfStream
-                str2 = stream.ReadLine() 'get next line
-                If str2.Contains("|-") Then
-                    If Not InStr(str2, "~") = 0 Then
-                        str2 = Strings.Left(str2, (InStr(str2, "~") - 1))
-                        str2 = Trim(str2)
+                sline = stream.ReadLine() 'get next line
+                If sline.Contains("|-") Then
+                    If Not InStr(sline, "~") = 0 Then
+                        sline = Strings.Left(sline, (InStr(sline, "~") - 1))
+                        sline = Trim(sline)
                     End If
                     'these 2 lines of code find the cell in follow line
-                    sLQpos = Len(str2)
-                    sDotPos = InStr(str2, ".")
+                    sLineLen = Len(sline)
+                    sDotPos = InStr(sline, ".")
                     ' The fail code is taken from the fourth character up to the dot, and the hex
                     ' after the dot is a mask of programmer codes. For example, "|- 42.1A ~ text"
                     ' is cut to "|- 42.1A", giving code "42" and mask &H1A = 26. A header with no
                     ' dot, or with non-hex text after the dot, throws here.
-                    strFoundFailCode = Mid$(str2, 4, (sDotPos - 4))
-                    strDigiAlgo = Strings.Right(str2, sLQpos - sDotPos)
+                    strFoundFailCode = Mid$(sline, 4, (sDotPos - 4))
+                    strDigiAlgo = Strings.Right(sline, sLineLen - sDotPos)
                     DecAlgoMode_Bin = Convert.ToInt32(strDigiAlgo, 16)
                     testresult = DecAlgoMode_Bin And DecProgTest  'make sure the test program code matches selected program code
                     ' The header only matches when every bit of DecProgTest is in its mask. With
@@ -170,10 +170,10 @@ TryAgain:
                     If testresult = DecProgTest Then 'make sure the test program code matches selected program code
                         'this line of code look for the failcode of error found in pl_error.STR file that was sent by programmer
                         If strFoundFailCode = Strings.Left(strFailCode, 2) Then
-                            str2 = stream.ReadLine() 'get next line
-                            While str2.Contains("|-") = False And Not stream.EndOfStream
-                                strError = strError & vbCrLf & str2 'next line
-                                str2 = stream.ReadLine() ' read next line
+                            sline = stream.ReadLine() 'get next line
+                            While sline.Contains("|-") = False And Not stream.EndOfStream
+                                strError = strError & vbCrLf & sline 'next line
+                                sline = stream.ReadLine() ' read next line
                             End While
                             stream.Close()
                             Beep()
