@@ -303,9 +303,10 @@ Bailout:
     End Sub
 
     Private Sub btnXlateFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnXlateFile.Click
-        ' The flag is set before the modal dialog opens and is not cleared in this method.
+        ' The flag is True only while the modal dialog is open, however it is closed.
         bfrmXlateFormOpen = True
         frmXlateFormat.ShowDialog()
+        bfrmXlateFormOpen = False
         frmXlateFormat.Dispose()
     End Sub
 

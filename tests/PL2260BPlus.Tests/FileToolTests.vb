@@ -106,6 +106,12 @@ Public Class FileToolTests
                    ' Binary to Motorola over 16 MB: S3 records, ended by the whole S7 record.
                    Dim big = CType(PL2260B_Plus.ModConvFmts.Convert16_TO_87(New Byte(16777216) {}), Byte())
                    Assert.Equal("S70500000000FA" & vbCrLf, Text.Encoding.ASCII.GetString(big, big.Length - 16, 16))
+                   ' Closed by its close box instead of Exit: Chk File Frmt asks for its file and checks it.
+                   UI.Answer(New Action(Of Form)(Sub(x) x.Close()))
+                   UI.Fire(UI.Main().btnXlateFile, "OnClick")
+                   UI.Seen.Clear() : UI.Answer(bin, "OK")
+                   UI.Fire(UI.Main().btnIOP, "OnClick")
+                   Assert.True(UI.Said("Select File to Load") AndAlso UI.Said("File: img.bin"), String.Join(" | ", UI.Seen))
                End Sub)
     End Sub
 
