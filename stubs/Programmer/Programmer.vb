@@ -97,8 +97,6 @@ Module Programmer
                     Pending = l ' a two-line command: the reply comes after its second line
                 ElseIf l <> "" Then
                     Execute(l, Nothing)
-                    ' One write is one command: further lines that came with it get no reply of their own.
-                    If Mode = "" Then Exit For
                 End If
             ElseIf b <> 10 AndAlso b <> 0 Then
                 Line.Append(ChrW(b))
